@@ -88,7 +88,7 @@ Partial Public Module CustomModule
     ''' Params(i−1), so the first parameter fills "param1". Params must not be Nothing; pass an
     ''' empty array when there is nothing to substitute.
     ''' </summary>
-    Function Loading_Message(ByVal MT As MSG_TYPE, ByVal MS As MSG_KEY, ByVal Params() As String) As Boolean
+    Function Loading_Message(ByVal MT As MSG_TYPE, ByVal MS As MSG_KEY, ByVal ParamArray Params() As String) As Boolean
         Dim dt As DataTable = GetTable("ame_sys_msg", "var_msg", Nothing, {"var_keyword", "=", MS.ToString})
         ' If no row matches, no box is shown and False is returned.
         If dt.Rows.Count > 0 Then
@@ -97,15 +97,15 @@ Partial Public Module CustomModule
                 Msg = Msg.Replace("param" & i, Params(i - 1))
             Next
             Select Case MT
-                Case MSG_TYPE.错误
+                Case MSG_TYPE.ERR
                     Return MsgBox(Msg, MsgBoxStyle.Critical, AppMsg)
-                Case MSG_TYPE.信息
+                Case MSG_TYPE.INF
                     Return MsgBox(Msg, MsgBoxStyle.Information, AppMsg)
-                Case MSG_TYPE.警告
-                    ' Only the warning type asks Yes/No, and it returns True only for Yes. The
+                Case MSG_TYPE.QUE
+                    ' Only the question type asks Yes/No, and it returns True only for Yes. The
                     ' other types convert the non-zero MsgBox result to True.
                     Return MsgBox(Msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, AppMsg) = MsgBoxResult.Yes
-                Case MSG_TYPE.叹号
+                Case MSG_TYPE.WAR
                     Return MsgBox(Msg, MsgBoxStyle.Exclamation, AppMsg)
             End Select
         End If

@@ -301,7 +301,7 @@ Partial Public Module CustomModule
         Catch ex As Exception
             ' Errors are shown to the user and not rethrown, so the grid may be left cleared or
             ' only partly filled.
-            Loading_Message(MSG_TYPE.eERROR, MSG_KEY.CHECK_DISPLAY_ERROR, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
             Return
         End Try
     End Sub

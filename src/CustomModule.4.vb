@@ -381,8 +381,8 @@ Partial Public Module CustomModule
 
 #Region "         *** INTEGRATION TEXTBOX WITH SUPER DOUBLE/INTEGER FUNCTION SECTION ***"
 
-    Public Function NullOK(ByVal Str As Object) As String
-        Return If(IsDBNull(Str), "", If(String.IsNullOrEmpty(Str), "", Str.ToString))
+    Public Function NullOK(ByVal Str As Object, Optional ByVal Def As String = "") As String
+        Return If(IsDBNull(Str), Def, If(String.IsNullOrEmpty(Str), Def, Str.ToString))
     End Function
 
     ''' <summary>

@@ -73,9 +73,9 @@ Partial Public Module CustomModule
         If dt.Rows.Count = 1 Then
             type = ""
             Select Case p_people
-                Case Enum_People.Vendor : type = "vendor"
-                Case Enum_People.Customer : type = "customer"
-                Case Enum_People.Bank : type = "cash/bank"
+                Case Enum_People.VEN : type = "vendor"
+                Case Enum_People.CUS : type = "customer"
+                Case Enum_People.CASH : type = "cash/bank"
             End Select
             MsgBox("The currency of accounts must be the same currency of " & type & _
                    " or home currency.", MsgBoxStyle.Exclamation, AppMsg)
@@ -166,19 +166,19 @@ Partial Public Module CustomModule
         Dim dt, a_dt As DataTable
 
         Select Case P1
-            Case FrmRep.Form
+            Case FrmRep.FRM
                 sSQL = ""
                 Select Case P2
-                    Case Permission.View : sSQL = "COALESCE(T2.tin_per1, 0)"
-                    Case Permission.Create : sSQL = "COALESCE(T2.tin_per2, 0)"
-                    Case Permission.Edit : sSQL = "COALESCE(T2.tin_per3, 0)"
-                    Case Permission.Delete : sSQL = "COALESCE(T2.tin_per4, 0)"
-                    Case Permission.Copy : sSQL = "COALESCE(T2.tin_per5, 0)"
-                    Case Permission.Print : sSQL = "COALESCE(T2.tin_per6, 0)"
-                    Case Permission.Attachment : sSQL = "COALESCE(T2.tin_per7, 0)"
-                    Case Permission.Comment : sSQL = "COALESCE(T2.tin_per8, 0)"
-                    Case Permission.Void : sSQL = "COALESCE(T2.tin_per9, 0)"
-                    Case Permission.ReOpen : sSQL = "COALESCE(T2.tin_per10, 0)"
+                    Case Permission.VIEW : sSQL = "COALESCE(T2.tin_per1, 0)"
+                    Case Permission.ADD : sSQL = "COALESCE(T2.tin_per2, 0)"
+                    Case Permission.EDIT : sSQL = "COALESCE(T2.tin_per3, 0)"
+                    Case Permission.DELETE : sSQL = "COALESCE(T2.tin_per4, 0)"
+                    Case Permission.POST : sSQL = "COALESCE(T2.tin_per5, 0)"
+                    Case Permission.REPOST : sSQL = "COALESCE(T2.tin_per6, 0)"
+                    Case Permission.DELETE_POSTED : sSQL = "COALESCE(T2.tin_per7, 0)"
+                    Case Permission.PRINT : sSQL = "COALESCE(T2.tin_per8, 0)"
+                    Case Permission.IMPORT : sSQL = "COALESCE(T2.tin_per9, 0)"
+                    Case Permission.EXPORT : sSQL = "COALESCE(T2.tin_per10, 0)"
                 End Select
                 ' "LIMIT 1" rides on the order argument because only the existence of a row
                 ' matters.
@@ -197,7 +197,7 @@ Partial Public Module CustomModule
                     Return True
                 End If
 
-            Case FrmRep.Report
+            Case FrmRep.REP
                 a_dt = GetTable("ame_user_role T1 LEFT JOIN ame_user_per_rep T2 ON T1.int_id = T2.int_id LEFT JOIN ame_sys_role T3 ON T1.int_id = T3.int_id", _
                                   "T1.int_id", "T1.int_id LIMIT 1", _
                                   New Object() {"T1.var_id", "=", UID, _
@@ -238,7 +238,7 @@ Partial Public Module CustomModule
             dtVal.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XPANEL.dtVal)
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
 
     End Sub
@@ -268,7 +268,7 @@ Partial Public Module CustomModule
             dt.Rows.Cast(Of DataRow).ToList.Where(Function(X) CBool(datCheck(X) = True)).ToList.ForEach(AddressOf chkPanel.chkData)
 
             If chkPanel.hasErr = True Then
-                Loading_Message(MSG_TYPE.Warning, MSG_KEY.FPRequireMsg, chkPanel.constName)
+                Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_BLANK_OPT, chkPanel.constName)
                 ' The tab page must sit inside a TabControl for the failing field to be brought
                 ' into view and focused.
                 CType(chkPanel.tp.Parent, TabControl).SelectedTab = chkPanel.tp
@@ -276,7 +276,7 @@ Partial Public Module CustomModule
             End If
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
 
         Return chkPanel.hasErr
@@ -324,7 +324,7 @@ Partial Public Module CustomModule
             Da_OPT(0).Update(Ds_OPT.Tables(0))
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
 
     End Sub
@@ -342,7 +342,7 @@ Partial Public Module CustomModule
                 _result = _TBL.GetControlFromPosition(1, 0)
             End If
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
         Return _result
 
@@ -366,7 +366,7 @@ Partial Public Module CustomModule
                 End Select
             End If
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
         Return _result
 
@@ -402,7 +402,7 @@ Partial Public Module CustomModule
             dtList.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XIpanel.LoadOptionField)
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.Error, MSG_KEY.Others, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 

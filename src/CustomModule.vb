@@ -325,25 +325,25 @@ Partial Public Module CustomModule
         If ctrl.Length > 0 And Focused Then ctrl(0).Focus()
     End Sub
 
-    Public Sub EnableCtrl(b As Boolean, Ctrl() As Control)
+    Public Sub EnableCtrl(b As Boolean, ParamArray Ctrl() As Control)
         Ctrl.ToList.ForEach(Sub(c)
                                 c.Enabled = b
                             End Sub)
     End Sub
 
-    Public Sub EnableCtrl(b As Boolean, Ctrl() As ToolStripMenuItem)
+    Public Sub EnableCtrl(b As Boolean, ParamArray Ctrl() As ToolStripMenuItem)
         Ctrl.ToList.ForEach(Sub(c)
                                 c.Enabled = b
                             End Sub)
     End Sub
 
-    Public Sub VisibleCtrl(b As Boolean, ctrl() As Control)
+    Public Sub VisibleCtrl(b As Boolean, ParamArray ctrl() As Control)
         ctrl.ToList.ForEach(Sub(c)
                                 c.Visible = b
                             End Sub)
     End Sub
 
-    Public Sub LoadSysType(Keys As String, Cmb() As ComboBox, Param() As String)
+    Public Sub LoadSysType(Keys As String, Cmb() As ComboBox, ParamArray Param() As String)
         Dim DT As DataTable = GetProcedure("AME_PRO_SYS_TYPE", "P1", Keys).Tables(0)
         ' One procedure call serves every combo box. Each box keeps the rows whose first column
         ' equals its entry in Param, so Param needs at least as many entries as Cmb.
@@ -378,19 +378,19 @@ Partial Public Module CustomModule
     Public Function InvalidLineNumber(Dgv As CustomDataGridView, Operators As MyOperator) As Boolean
         ' Only visible rows are counted.
         Dim RowCount As Integer = Dgv.Rows.Cast(Of DataGridViewRow).Where(Function(c) c.Visible = True).Count
-        ' GreatherThan fails on zero rows, and NotEqual fails unless there is exactly one row. Any
+        ' EqualZero fails on zero rows, and BigThanOne fails unless there is exactly one row. Any
         ' other operator always passes. True means the check failed.
         Select Case Operators
-            Case MyOperator.GreatherThan
+            Case MyOperator.EqualZero
                 If RowCount = 0 Then
-                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_ATLEAST, {"Line Number"})
+                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_BLANK, {"Line Number"})
                     Dgv.Focus()
                     Dgv.Select()
                     Return True
                 End If
-            Case MyOperator.NotEqual
+            Case MyOperator.BigThanOne
                 If Not RowCount = 1 Then
-                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_ATLEAST, {"Line Number"})
+                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_BLANK, {"Line Number"})
                     Dgv.Focus()
                     Dgv.Select()
                     Return True
@@ -464,7 +464,7 @@ Partial Public Module CustomModule
         ' and P2 are used only in the message.
         Dim DT As DataTable = GetTable("ame_sys_lock T1", "T1.var_id", Nothing, {"T1.int_year", "=", Year(P3), "AND", "T1.int_month", "=", Month(P3), "AND", "tin_lock", "=", 1}, Nothing, Nothing)
         If DT.Rows.Count > 0 Then
-            Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_LOCK, {P1, P2, P3.ToString("dd-MMM-yyyy")})
+            Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_LOCK_PERIOD, {P1, P2, P3.ToString("dd-MMM-yyyy")})
             Return True
         Else
             Return False

@@ -201,7 +201,7 @@ Public Class DIALOG
             End If
 
         Catch ex As Exception
-            Call Loading_Message(MSG_TYPE.MsgError, MSG_KEY.Modify, ex.Message)
+            Call Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 
@@ -349,7 +349,7 @@ Public Class DIALOG
 
             Call LoadImage()
         Catch ex As Exception
-            Call Loading_Message(MSG_TYPE.MsgError, MSG_KEY.Modify, ex.Message)
+            Call Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 

@@ -5,9 +5,6 @@ Partial Public Class GL_JE
     Inherits System.Windows.Forms.Form
 
     Private WithEvents BTN_GRID As System.Windows.Forms.Button
-    Private WithEvents T_CUR As System.Windows.Forms.TextBox
-    Private WithEvents T_RATE1 As System.Windows.Forms.TextBox
-    Private WithEvents T_RATE2 As System.Windows.Forms.TextBox
 
     ''' <summary>
     ''' Opens the account master as a modal dialog in new-record mode. When it returns Yes, the new
@@ -177,7 +174,7 @@ Partial Public Class GL_JE
                 Int_Id = T_ID.Text.Trim
                 ' Only entries still in Open status can be edited.
                 If Exist("ame_gl_je", "int_jid", {"int_jid", "=", Int_Id, "AND", "var_status", "=", "Open"}, {"journal entry", CStr(Int_Id)}, False) = False Then
-                    Loading_Message(MSG_TYPE.WARNING, MSG_KEY.NotFound, "journal entry", Int_Id)
+                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU, "journal entry", Int_Id)
                     Exit Sub
                 End If
             End If
@@ -200,7 +197,7 @@ Partial Public Class GL_JE
                 T_ID.Text = Int_Id
                 T_NUM.Text = Str_Docid
                 MyLog(ModuleType.GL_JE, ActionType.INSERT, T_ID.Text.Trim)
-                Loading_Message(MSG_TYPE.MsgBox, MSG_KEY.AddNew, "journal entry", Int_Id)
+                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_INS, "journal entry", Int_Id)
 
             Else
                 Insert_Detail(Int_Id)
@@ -214,11 +211,11 @@ Partial Public Class GL_JE
                     "dou_funamt", ToDouble(T_CR_FUN.T_1.Text.Trim, P_DEC_AMT_FOR), "dou_funnet", ToDouble(T_CR_FUN.T_1.Text.Trim, P_DEC_AMT_FOR))
 
                 MyLog(ModuleType.GL_JE, ActionType.UPDATE, T_ID.Text.Trim)
-                Loading_Message(MSG_TYPE.MsgBox, MSG_KEY.Update, "journal entry", Int_Id)
+                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_UPD, "journal entry", Int_Id)
             End If
             MyStatus()
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.ERROR, MSG_KEY.Exception, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 
@@ -228,10 +225,10 @@ Partial Public Class GL_JE
             ' Deleting is only possible for Open entries. The row is kept, and its status is set
             ' to Deleted.
             If Exist("ame_gl_je", "var_status", {"var_status", "=", "Open", "AND", "int_jid", "=", T_ID.Text.Trim}, New String() {}, False) Then
-                If Loading_Message(MSG_TYPE.CONFIRM, MSG_KEY.Confirm_Delete, "journal entry", T_ID.Text.Trim) Then
+                If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_DEL, "journal entry", T_ID.Text.Trim) Then
                     UpdateTable("ame_gl_je", {"int_jid", "=", T_ID.Text.Trim}, "var_status", "Deleted")
                     MyLog(ModuleType.GL_JE, ActionType.DELETE, T_ID.Text.Trim)
-                    Loading_Message(MSG_TYPE.MsgBox, MSG_KEY.Delete, "journal entry", T_ID.Text.Trim)
+                    Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_DEL, "journal entry", T_ID.Text.Trim)
                     ' Moves the navigation index to the deleted id's position, then B_N reloads
                     ' the screen from there.
                     ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
@@ -240,7 +237,7 @@ Partial Public Class GL_JE
                 End If
             End If
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.ERROR, MSG_KEY.Exception, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
 
     End Sub

@@ -10,7 +10,6 @@ Imports CustomClass.SA
 Partial Public Class GL_JE
     Inherits System.Windows.Forms.Form
 
-    Private Property T_RATE1 As System.Windows.Forms.TextBox
 
 #Region "Method"
 
@@ -120,7 +119,7 @@ Partial Public Class GL_JE
             ' Pagination runs after the move with the ID then shown in T_ID.
             Pagination(T_ID.Text.Trim)
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.ERR, MSG_KEY._ERROR, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
     ''' <summary>

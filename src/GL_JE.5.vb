@@ -555,7 +555,7 @@ Partial Public Class GL_JE
             ' Every failure in this handler, including a bad cast, a missing selection or an
             ' out-of-range item index, is shown as a crash message and not rethrown. The click
             ' then ends with nothing opened.
-            Loading_Message(MSG_TYPE.ERRO, MSG_KEY.CRASH, ex.Message)
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 

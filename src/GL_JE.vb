@@ -78,7 +78,7 @@ Partial Public Class GL_JE
     ''' These private fields are not declared WithEvents, so their events can only be hooked with
     ''' AddHandler.
     ''' </summary>
-    Private CTRL As CTRL_KEYPRESS
+    Private CTRL As SYS_GEN.CTRL_KEYPRESS
     Private Changed As Boolean
 
     Friend WithEvents TXT_GRID As System.Windows.Forms.TextBox

@@ -38,14 +38,14 @@ Partial Public Class GL_JE
 
                     If Permission_Save() Then Exit Sub
 
-                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.CONFIRM_POST, {"journal entry", T_ID.Text.Trim}) Then
+                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS, {"journal entry", T_ID.Text.Trim}) Then
 
                         ' Call procedure
                         ExecuteProcedue("AME_PRO_POST_GL_JE_1", {"P1", T_ID.Text.Trim, "P2", UID})
 
                         MyLog(ModuleType.GL_JE, ActionType.POST, T_ID.Text.Trim)
 
-                        Loading_Message(MSG_TYPE.SUC, MSG_KEY.SUC_RECORD, {"Post"})
+                        Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {"Post"})
 
                         ' The index is refreshed before the B_N click, so the click sees the value
                         ' for this entry.
@@ -69,7 +69,7 @@ Partial Public Class GL_JE
 
                 If Exist("ame_gl_je", "var_status", {"var_status", "=", "Posted", "AND", "int_jid", "=", T_ID.Text.Trim}, New String() {}, False) Then
 
-                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.CONFIRM_REPOST, {"journal entry", T_ID.Text.Trim}) Then
+                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS_REV, {"journal entry", T_ID.Text.Trim}) Then
 
                         ' A blank, zero or negative rate is stored as 1. For example, "0" gives an
                         ' exchange rate of 1.
@@ -87,7 +87,7 @@ Partial Public Class GL_JE
 
                         MyLog(ModuleType.GL_JE, ActionType.REPOST, T_ID.Text.Trim)
 
-                        Loading_Message(MSG_TYPE.SUC, MSG_KEY.SUC_RECORD, {"Repost"})
+                        Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {"Repost"})
 
                         ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
 
@@ -100,7 +100,7 @@ Partial Public Class GL_JE
             End If
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.ERR, MSG_KEY.WAR, {ex.Message})
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, {ex.Message})
         End Try
 
     End Sub
@@ -115,13 +115,13 @@ Partial Public Class GL_JE
 
             If Exist("ame_gl_je", "var_status", {"var_status", "=", "Posted", "AND", "int_jid", "=", T_ID.Text.Trim}, New String() {}, False) Then
 
-                If Loading_Message(MSG_TYPE.INF, MSG_KEY.CONFIRM_DELETE_POSTED, {"journal entry", T_ID.Text.Trim}) Then
+                If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS_DEL, {"journal entry", T_ID.Text.Trim}) Then
 
                     ExecuteProcedue("AME_PRO_POST_GL_JE_2", {"P1", T_ID.Text.Trim, "P2", UID, "P3", 0})
 
                     MyLog(ModuleType.GL_JE, ActionType.DELETE_POSTED, T_ID.Text.Trim)
 
-                    Loading_Message(MSG_TYPE.SUC, MSG_KEY.SUC_RECORD, {"Delete Posted Transaction"})
+                    Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {"Delete Posted Transaction"})
 
                     ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
 
@@ -132,7 +132,7 @@ Partial Public Class GL_JE
             End If
 
         Catch ex As Exception
-            Loading_Message(MSG_TYPE.ERR, MSG_KEY.WAR, {ex.Message})
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, {ex.Message})
         End Try
 
     End Sub
@@ -173,7 +173,7 @@ Partial Public Class GL_JE
                 Nothing
             )
                 If (dtian.Rows.Count = 0) Then
-                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.C_MSG, {"Edit"})
+                    Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_PER, {"Edit"})
                     Return True
                 End If
             End If
@@ -205,7 +205,7 @@ Partial Public Class GL_JE
                 Where Ro.IsNewRow = False AndAlso DtAcc.Rows.Find(NullOK(Ro.Cells(C_ACC.Name).Value, "")) Is Nothing
                 Select Ro.Cells(C_ACC.Name)).FirstOrDefault
         If Not IsNothing(Cell) Then
-            Loading_Message(MSG_TYPE.WAR, MSG_KEY.INVALID_LINE, {"Account"})
+            Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, {"Account"})
             DGV.CurrentCell = Cell
             Return True
         End If
@@ -223,7 +223,7 @@ Partial Public Class GL_JE
         ' Only the first matching line's class is passed to SysClass.
         If Not IsNothing(Cell) Then
             If SysClass(NullOK(Cell.Value)) Then
-                Loading_Message(MSG_TYPE.WAR, MSG_KEY.INVALID_LINE, {"Class"})
+                Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, {"Class"})
                 DGV.CurrentCell = Cell
                 Return True
             End If

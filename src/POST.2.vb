@@ -1062,7 +1062,7 @@ Partial Public Class POST
                     Case Action.DeletedPosted : _type = "Delete Posted Transaction"
                 End Select
                 ' One message for the whole batch, naming the action that ran.
-                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUCS_POST, {_type})
+                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {_type})
                 LoadSysPost()
             End If
         End If

@@ -8,7 +8,7 @@ Partial Public Class POST
     Public Function MyValidJournal(P1 As String) As Boolean
         Dim v = GetFunction("AME_FUN_VALID_GL_JE", "P1", P1)
         If v = 1 Then
-            Loading_Message(MSG_TYPE.MSG_WARNING, MSG_KEY.MSG_INVALID_ACCOUNT_CODE, "Account")
+            Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, "Account")
             Return True
         ElseIf v = 2 Then
             MsgBox("The transaction is not in balance. Please make sure the total amount in the debit column equals the total amount in the credit column.", MsgBoxStyle.Exclamation, AppMsg)

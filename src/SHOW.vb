@@ -204,7 +204,7 @@ Public Class SHOW
 
         Catch ex As Exception
             ' Any failure ends up as one general error message.
-            Loading_Message(MSG_TYPE.ERROR_MSG, MSG_KEY.GeneralError, New String() {ex.Message})
+            Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, New String() {ex.Message})
         End Try
     End Sub
 

@@ -90,7 +90,7 @@ Public Class SYS_GEN
             C_RANGE.SelectedIndex = 0 : C_STATUS.SelectedIndex = 1
             CustomModule.EnableCtrl(False, D_F, D_T)
             Call Load_Data() : System.Windows.Forms.SendKeys.Send("{TAB}")
-        Catch ex As Exception : Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_GENERAL, ex.Message)
+        Catch ex As Exception : Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 
@@ -157,7 +157,7 @@ Public Class SYS_GEN
                     End Select
                 End With
             End If
-        Catch ex As Exception : Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_GENERAL, ex.Message)
+        Catch ex As Exception : Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
         End Try
     End Sub
 
