@@ -21,10 +21,15 @@ Partial Public Class GL_JE
         GridProperty("GL-JE", "GL-JE", DGV)
         DGV.Columns.Cast(Of DataGridViewColumn).ToList.ForEach(Sub(es)
                                                                    Select Case es.Name
+                                                                       Case "Account Id" : C_ACC = es
+                                                                       Case "Class Id" : C_CLA = es
+                                                                       Case "Date" : C_DAT = es
+                                                                       Case "Description" : C_DESC = es
                                                                    End Select
                                                                End Sub)
         DGV.Columns(2).DefaultCellStyle.Format = "dd-MMM-yyyy"
 
+        T_MOD.Text = "GL-JE"
         Prefix()
         MyCurrency(1)
 
@@ -51,6 +56,13 @@ Partial Public Class GL_JE
     Dim T_CUR As New TextBox
     Dim T_RATE1 As New TextBox
     Dim T_RATE2 As New TextBox
+    ' The functional-currency rounding difference of the lines, set by Calculate_Master.
+    Dim T_RND1 As New TextBox
+    Dim T_RND2 As New TextBox
+    ' The grid's "Account Id", "Class Id", "Date" and "Description" columns.
+    Dim C_ACC, C_CLA, C_DAT, C_DESC As DataGridViewColumn
+    ' No transaction: the adapter's commands run on their own connections.
+    Dim Tr As MySqlTransaction
     Public Sub MyMaximumnCurrency(P1 As String, P2() As Object)
         ' Rows with no account or account id 0 are left out, so blank lines never affect the
         ' currency check.

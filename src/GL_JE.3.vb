@@ -134,9 +134,9 @@ Partial Public Class GL_JE
     Sub Click_New()
         Enable(True)
         Clear()
+        T_MOD.Text = "GL-JE"
         Prefix()
         T_ID.Text = "***NEW***"
-        T_MOD.Text = "GL-JE"
         M_SAVE.Tag = ""
         M_ATTACH.Image = Nothing
         BTN_GRID.Visible = False

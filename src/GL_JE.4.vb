@@ -79,6 +79,9 @@ Partial Public Class GL_JE
         T_CR.T_1.Text = ToDoubleFormat(CrForTotal, P_DEC_AMT_FOR)
         T_DR_FUN.T_1.Text = ToDoubleFormat(DrFunTotal, P_DEC_AMT_FUN)
         T_CR_FUN.T_1.Text = ToDoubleFormat(CrFunTotal, P_DEC_AMT_FUN)
+        ' What the line-by-line conversion leaves out of balance in the functional currency.
+        T_RND1.Text = ToDouble(DrFunTotal - CrFunTotal, P_DEC_AMT_FUN)
+        T_RND2.Text = T_RND1.Text
     End Sub
 
     Public Sub Calculate_Detail_Again()
@@ -168,6 +171,87 @@ Partial Public Class GL_JE
         ElseIf sender Is M_CLOSE Then
             Me.Close()
         End If
+    End Sub
+
+    Public Sub GL_JE_Load(sender As Object, e As EventArgs) Handles Me.Load
+        MyIcon(Me)
+        MyOverFlowMenuStrip(MAIN)
+    End Sub
+
+    Public Sub T_ID_KeyPress(sender As Object, e As KeyPressEventArgs) Handles T_ID.KeyPress
+        ' Enter finds the typed entry: the index stops one row before it and B_N steps onto it.
+        If e.KeyChar = ControlChars.Cr Then
+            If Not Exist("ame_gl_je", "int_jid", {"int_jid", "=", T_ID.Text.Trim}, {}, False) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU) : Exit Sub
+            ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+            B_N.PerformClick()
+        End If
+    End Sub
+
+    Public Sub C_PREFIX_MouseDown(sender As Object, e As MouseEventArgs) Handles C_PREFIX.MouseDown
+        Prefix_Refresh(C_PREFIX)
+    End Sub
+
+    ''' <summary>
+    ''' The grid sends F12 for Enter: the cell is committed and the line converted, a typed account
+    ''' fills its line, and the next editable cell follows, on a new line after the last column.
+    ''' </summary>
+    Public Sub DGV_KeyDown(sender As Object, e As KeyEventArgs) Handles DGV.KeyDown
+        If e.KeyCode <> Keys.F12 OrElse DGV.CurrentCell Is Nothing Then Exit Sub
+        Dim C As DataGridViewCell = DGV.CurrentCell
+        Dim R As DataGridViewRow = C.OwningRow
+        ' The line as it was before the edit, for MyMaximumnCurrency to restore.
+        Dim Arr() As Object = {R.Cells(C_ACC.Name).Value, R.Cells("Account Name").Value, R.Cells(C_DAT.Name).Value, R.Cells(C_CLA.Name).Value}
+        DGV.EndEdit()
+        Calculate_Detail(C.ColumnIndex, C.RowIndex)
+        If C.ColumnIndex = 5 Or C.ColumnIndex = 6 Then R.Cells(3).Value = If(ToDouble(R.Cells(5).Value) <> 0, "DR", "CR")
+        If C.OwningColumn Is C_ACC AndAlso NullOK(C.Value) <> "" Then MyAccount(R, Arr)
+        Dim Col As DataGridViewColumn = DGV.Columns.GetNextColumn(C.OwningColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.ReadOnly)
+        If Col Is Nothing Then
+            DGV.CurrentCell = DGV.Rows(R.Index + 1).Cells(C_ACC.Index)
+            DGV.Auto_NewRow()
+        Else
+            DGV.CurrentCell = R.Cells(Col.Index)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The cell button of the account and class columns: OK fills the cell, Yes (Add New) creates
+    ''' the record. A pick on the new row goes into a line added above it.
+    ''' </summary>
+    Public Sub BTN_GRID_Click(sender As Object, e As EventArgs) Handles BTN_GRID.Click
+        If DGV.CurrentRow.IsNewRow Then
+            DGV.Rows.Add()
+            DGV.CurrentCell = DGV.Rows(DGV.RowCount - 2).Cells(DGV.CurrentCell.ColumnIndex)
+        End If
+        Dim R As DataGridViewRow = DGV.CurrentRow
+        Dim Arr() As Object = {R.Cells(C_ACC.Name).Value, R.Cells("Account Name").Value, R.Cells(C_DAT.Name).Value, R.Cells(C_CLA.Name).Value}
+        Dim Acc As Boolean = BTN_GRID.Tag = C_ACC.Name
+        With New DIALOG
+            .Pro_ProcedureName = If(Acc, "AME_PRO_DIALOG_MT_ACC", "AME_PRO_DIALOG_MT_CLA")
+            .Pro_Param.Add(NullOK(DGV.CurrentCell.Value))
+            .Pro_AddNew = True
+            Select Case .ShowDialog
+                Case DialogResult.OK
+                    DGV.CurrentCell.Value = .dgv.SelectedRows(0).Cells(0).Value
+                    If Acc Then MyAccount(R, Arr)
+                Case DialogResult.Yes
+                    If Acc Then MyAddNewAccount(R) Else MyAddNewClass(R)
+            End Select
+        End With
+        ' A line left empty by Close goes again.
+        DGV.RemoveRowNothing()
+    End Sub
+
+    ''' <summary>
+    ''' Fills the name and date of a line from its account and checks the entry's currency. An
+    ''' unknown account only clears the name; Save refuses it.
+    ''' </summary>
+    Sub MyAccount(R As DataGridViewRow, Arr() As Object)
+        Dim Dt As DataTable = GetTable("ame_mt_acc", "var_desc, COALESCE(var_cur, '')", Nothing, {"var_id", "=", NullOK(R.Cells(C_ACC.Name).Value), "AND", "tin_inactive", "=", 0})
+        If Dt.Rows.Count = 0 Then R.Cells("Account Name").Value = Nothing : Exit Sub
+        R.Cells("Account Name").Value = Dt(0)(0)
+        If T_MOD.Text.Trim = "GL-JE" Then R.Cells(C_DAT.Name).Value = D_DATE.Value.Date.Add(Now.TimeOfDay)
+        MyMaximumnCurrency(Dt(0)(1).ToString.ToUpper, Arr)
     End Sub
 #End Region
 

@@ -300,8 +300,7 @@ Partial Public Class GL_JE
             Dim ListEach = From Row As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)()
                            Where CBool(Row.IsNewRow) = False
                            Select Row
-            ListEach.ToList.ForEach(Sub(Row)
-                                    End Sub)
+            ListEach.ToList.ForEach(Sub(Row) Add_Detail(Num, Row))
 
             ' The rounding line is added only when the grid has more than one row and the rounding
             ' is non-zero.
@@ -367,9 +366,7 @@ Partial Public Class GL_JE
                            Where CBool(Row.IsNewRow) = False
                            Select Row
 
-            ListEach.ToList.ForEach(Sub(Row)
-
-                                    End Sub)
+            ListEach.ToList.ForEach(Sub(Row) Add_Detail(Num, Row))
 
             ' Then insert the detail to the temp file
 
@@ -377,9 +374,7 @@ Partial Public Class GL_JE
 
             ' After AcceptChanges, the rows already in the table are Unchanged. Update then
             ' inserts only rows added afterwards, such as the rounding line.
-            Ds.Tables(0).Rows.Cast(Of DataRow)().ToList.ForEach(Sub(Row)
-
-                                                                End Sub)
+            Ds.Tables(0).Rows.Cast(Of DataRow)().ToList.ForEach(Sub(Row) Row.SetModified())
 
             ' This branch uses T_RND2 instead of T_RND1.
             If DGV.RowCount > 1 And T_RND1.Text.Trim <> 0 Then
@@ -432,6 +427,18 @@ Partial Public Class GL_JE
         Da(0).ContinueUpdateOnError = False
     End Sub
 
+    ''' <summary>
+    ''' One grid line as a row of ame_gl_je_det, with the amounts signed: debit positive, credit
+    ''' negative.
+    ''' </summary>
+    Sub Add_Detail(ByVal Num As Integer, ByVal Row As DataGridViewRow)
+        Ds.Tables(0).Rows.Add(Num, Row.Index + 1, Row.Cells(C_ACC.Name).Value, ToDateTime(Row.Cells(C_DAT.Name).Value),
+                              Row.Cells(C_DESC.Name).Value, Row.Cells("Remark").Value, Row.Cells(3).Value,
+                              ToDouble(Row.Cells(5).Value, P_DEC_AMT_FOR) - ToDouble(Row.Cells(6).Value, P_DEC_AMT_FOR),
+                              ToDouble(Row.Cells(9).Value, P_DEC_AMT_FUN) - ToDouble(Row.Cells(10).Value, P_DEC_AMT_FUN),
+                              Row.Cells(C_CLA.Name).Value)
+    End Sub
+
 #Region "Pagination"
 
 
@@ -450,9 +457,7 @@ Partial Public Class GL_JE
             ' Load detail
 
             Dim Ds As DataSet = GetProcedure("AME_PRO_LOAD_DETAIL", {"P1", "GL-JE", "P2", "", "P3", Num})
-            Ds.Tables(0).Rows.Cast(Of DataRow)().ToList.ForEach(Sub(ro)
-
-                                                                End Sub)
+            Ds.Tables(0).Rows.Cast(Of DataRow)().ToList.ForEach(Sub(ro) DGV.Rows.Add(ro.ItemArray))
 
             ' A loaded entry is saved as an update, and its grid tools are hidden.
             M_SAVE.Tag = "SAVE"
