@@ -247,7 +247,7 @@ Partial Public Class GL_JE
     ''' unknown account only clears the name; Save refuses it.
     ''' </summary>
     Sub MyAccount(R As DataGridViewRow, Arr() As Object)
-        Dim Dt As DataTable = GetTable("ame_mt_acc", "var_desc, COALESCE(var_cur, '')", Nothing, {"var_id", "=", NullOK(R.Cells(C_ACC.Name).Value), "AND", "tin_inactive", "=", 0})
+        Dim Dt As DataTable = GetTable("ame_mt_acc", "var_name, COALESCE(var_cur, '')", Nothing, {"var_id", "=", NullOK(R.Cells(C_ACC.Name).Value), "AND", "tin_inactive", "=", 0})
         If Dt.Rows.Count = 0 Then R.Cells("Account Name").Value = Nothing : Exit Sub
         R.Cells("Account Name").Value = Dt(0)(0)
         If T_MOD.Text.Trim = "GL-JE" Then R.Cells(C_DAT.Name).Value = D_DATE.Value.Date.Add(Now.TimeOfDay)

@@ -1,17 +1,18 @@
 
 -- == journal entry (GL_JE): entries, accounts, classes, currencies, rates, prefixes, dialogs ==
 -- tin_def marks the home currency (TINYINT(1) reads as a Boolean)
-CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_desc VARCHAR(100), int_dec_amt INT DEFAULT 2,
+CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_name VARCHAR(100), int_dec_amt INT DEFAULT 2,
   int_dec_rate INT DEFAULT 6, tin_def TINYINT(1) DEFAULT 0);
 INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0);
--- dou_rate: home currency for one unit of var_cur from dat_date on
-CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), dat_date DATE, dou_rate DOUBLE, PRIMARY KEY (var_cur, dat_date));
-INSERT INTO ame_mt_exc_rat VALUES ('EUR', '2000-01-01', 1.1);
-CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_desc VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_acc (var_id, var_desc, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
+-- dou_rate: home currency for one unit of var_cur, in module var_mod (AP, AR, CB, GL), from dat_date on
+CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE, dou_rate DOUBLE,
+  PRIMARY KEY (var_cur, var_mod, dat_date));
+INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1);
+CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
+INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
   ('4000', 'Sales', 'USD'), ('6000', 'Expenses', 'USD'), ('7900', 'Rounding Difference', 'USD');
-CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_desc VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_cla (var_id, var_desc) VALUES ('HQ', 'Head Office');
+CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
+INSERT INTO ame_mt_cla (var_id, var_name) VALUES ('HQ', 'Head Office');
 INSERT INTO ame_sys_config VALUES ('GAINLOSS-ROU', '7900');
 
 CREATE TABLE ame_gl_je (int_jid INT PRIMARY KEY, var_modid VARCHAR(20), var_doctype VARCHAR(50), var_docid VARCHAR(50),
@@ -44,10 +45,10 @@ INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_GL_JE', 'Entry No;Reference;D
   ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', '');
 
 DELIMITER $$
--- P1 currency ('' = home) on date P3: decimals, rate (home per unit) and whether it is the home currency
+-- P1 currency ('' = home) in module P2 on date P3: decimals, rate (home per unit) and whether it is the home currency
 CREATE PROCEDURE AME_PRO_LOAD_CUR_RATE_DEC_NEW(IN P1 VARCHAR(10), IN P2 VARCHAR(10), IN P3 DATE)
 BEGIN
-  DECLARE r DOUBLE DEFAULT COALESCE((SELECT dou_rate FROM ame_mt_exc_rat WHERE var_cur = P1 AND dat_date <= P3
+  DECLARE r DOUBLE DEFAULT COALESCE((SELECT dou_rate FROM ame_mt_exc_rat WHERE var_cur = P1 AND var_mod = P2 AND dat_date <= P3
     ORDER BY dat_date DESC LIMIT 1), 1);
   SELECT var_id AS C_CUR, int_dec_amt AS C_DEC_AMT, int_dec_rate AS C_DEC_RATE, IF(tin_def, 1, r) AS C_RATE,
          IF(tin_def, 1, r) AS C_VALUE, 'Foreign To Home' AS C_TYPE, tin_def AS C_DEF
@@ -78,7 +79,7 @@ END$$
 -- the lines of entry P3 in the grid's column order
 CREATE PROCEDURE AME_PRO_LOAD_DETAIL(IN P1 VARCHAR(20), IN P2 VARCHAR(50), IN P3 INT)
 BEGIN
-  SELECT D.var_accid, A.var_desc, D.dat_date, UPPER(D.var_drcr), D.var_claid, GREATEST(D.dou_amt, 0), GREATEST(-D.dou_amt, 0),
+  SELECT D.var_accid, A.var_name, D.dat_date, UPPER(D.var_drcr), D.var_claid, GREATEST(D.dou_amt, 0), GREATEST(-D.dou_amt, 0),
          D.var_desc, D.var_rem, GREATEST(D.dou_funamt, 0), GREATEST(-D.dou_funamt, 0)
     FROM ame_gl_je_det D LEFT JOIN ame_mt_acc A ON A.var_id = D.var_accid WHERE D.int_jid = P3 ORDER BY D.int_line;
 END$$
@@ -162,10 +163,10 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_ACC(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Account Id`, var_desc AS `Account Name`,
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Account Id`, var_name AS `Account Name`,
          var_cur AS `Currency`
     FROM ame_mt_acc
-   WHERE tin_inactive = 0 AND (tin_count = 1 OR CASE var_column WHEN 'Account Name' THEN var_desc
+   WHERE tin_inactive = 0 AND (tin_count = 1 OR CASE var_column WHEN 'Account Name' THEN var_name
           WHEN 'Currency' THEN var_cur ELSE var_id END LIKE CONCAT('%', P1, '%'));
   CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
@@ -174,9 +175,9 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_CLA(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Class Id`, var_desc AS `Class Name`
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Class Id`, var_name AS `Class Name`
     FROM ame_mt_cla
-   WHERE tin_inactive = 0 AND (tin_count = 1 OR IF(var_column = 'Class Name', var_desc, var_id) LIKE CONCAT('%', P1, '%'));
+   WHERE tin_inactive = 0 AND (tin_count = 1 OR IF(var_column = 'Class Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
   CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
 DELIMITER ;
