@@ -179,14 +179,14 @@ Partial Public Module CustomModule
         Ds = CustomModule.GetProcedure(SpName, _
                                        "P1", KeyWord)
         LS = New List(Of List(Of String))
-        ' Each result table adds three lists in this order: its column names each read as a number
-        ' plus one, the column names, then the column names again. Every column name must parse as
-        ' a number, or CDbl throws.
+        ' Each result table adds three lists in this order: the type prefix of each column name (the
+        ' text before the first underscore, as DbType and VBType read it), the column names, then
+        ' the column names again.
         For Idx As Integer = 0 To Ds.Tables.Count - 1
             Dim LS2, LS3 As List(Of String)
             LS2 = Ds.Tables(Idx).Columns.Cast(Of DataColumn).Select(Function(Col) Col.ColumnName).ToList
             LS3 = New List(Of String)
-            LS2.ForEach(Sub(COL) LS3.Add(CType(CDbl(COL) + 1, String)))
+            LS2.ForEach(Sub(COL) LS3.Add(COL.Split("_"c)(0)))
             LS.Add(LS3)
             LS.Add(LS2)
             LS.Add(Ds.Tables(Idx).Columns.Cast(Of DataColumn).Select(Function(Col) Col.ColumnName).ToList)
@@ -216,6 +216,7 @@ Partial Public Module CustomModule
             Ds.Tables.Add(Tables(Idx), Idx)
 
             TMP_Da(Idx) = New MySql.Data.MySqlClient.MySqlDataAdapter()
+            TMP_Da(Idx).SelectCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & String.Join(",", LSS(Uf1)) & " FROM " & Tables(Idx), New MySql.Data.MySqlClient.MySqlConnection(ConString))
 
             '@ BEGIN FOR INSERT STARTEGY DESIGN
             TMP_Da(Idx).InsertCommand = New MySql.Data.MySqlClient.MySqlCommand()

@@ -284,9 +284,9 @@ Partial Public Module CustomModule
 
     Public Sub ClearValueOptionalField(ByVal TP As TabPage)
         Dim FP As FlowLayoutPanel = TP.Controls.Item("FP")
-        ' Only panels with the panel Tag "VisibleTrue" and the TBL Tag "SHOW" are reset. Every
+        ' Only panels whose TBL Tag is "SHOW" are reset (the panel Tag holds the field id). Every
         ' control in FP must be a Panel, or the cast throws.
-        FP.Controls.Cast(Of Panel).Where(Function(X) X.Controls.Item("TBL").Tag = "SHOW" And X.Tag = "VisibleTrue").ToList.ForEach(AddressOf ForEachVisibleTrue)
+        FP.Controls.Cast(Of Panel).Where(Function(X) X.Controls.Item("TBL").Tag = "SHOW").ToList.ForEach(AddressOf ForEachVisibleTrue)
     End Sub
 
     Public Sub SaveOptionField(ByVal TP As TabPage, _
@@ -381,25 +381,25 @@ Partial Public Module CustomModule
     End Function
 
     Public Sub LoadOptionField(ByVal TP As TabPage, ByVal P1 As FIELD_FORM)
-        Dim XFP As New afFrom
-        XFP.TP = TP
+        Dim XFP As New al
+        XFP.im = TP
 
         Try
-            Dim XIpanel As New af_ipanel
-            XIpanel.parent = XFP
-            XIpanel.fp = New FlowLayoutPanel
+            Dim XIpanel As New al.am
+            XIpanel.ip = XFP
+            XIpanel.io = New FlowLayoutPanel
             ' The other optional-field methods look this panel up by the name "FP".
-            XIpanel.fp.Name = "FP"
-            XIpanel.fp.Dock = DockStyle.Fill
-            XIpanel.fp.FlowDirection = FlowDirection.TopDown
+            XIpanel.io.Name = "FP"
+            XIpanel.io.Dock = DockStyle.Fill
+            XIpanel.io.FlowDirection = FlowDirection.TopDown
             ' All existing controls on the tab page are removed before the fields are rebuilt.
-            XFP.TP.Controls.Clear()
-            XFP.TP.Controls.Add(XIpanel.fp)
+            XFP.im.Controls.Clear()
+            XFP.im.Controls.Add(XIpanel.io)
 
             Dim dtList As DataTable = GetProcedure("AME_PRO_LOAD_MT_OF", _
                                                    "P1", P1.ToString).Tables(0)
 
-            dtList.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XIpanel.LoadOptionField)
+            dtList.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XIpanel.iq)
 
         Catch ex As Exception
             Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)

@@ -41,9 +41,9 @@ Partial Public Module CustomModule
             ' Any other Type leaves the button without an image. FromFile throws if the file is
             ' missing and keeps it locked while the image lives.
             If Type = "Search" Then
-                MyBase.Image = Image.FromFile(Application.StartupPath & "\File\IMG\Search.png")
+                MyBase.Image = Image.FromFile(Application.StartupPath & "/File/IMG/Search.png")
             ElseIf Type = "Add" Then
-                MyBase.Image = Image.FromFile(Application.StartupPath & "\File\IMG\ADD.ICO")
+                MyBase.Image = Image.FromFile(Application.StartupPath & "/File/IMG/ADD.ICO")
             End If
         End Sub
 

@@ -278,11 +278,13 @@ Partial Public Module CustomModule
                     ' The row is two widths of ip.im wide and 28 pixels high.
                     .Size = New Size(ip.im.Width * 2, 28)
                     .Name = "P_" & r("int_id")
+                    .Tag = CStr(r("int_id"))
                 End With
 
                 Dim Tbl_L As New MyTableLayoutPanel
                 With Tbl_L
                     .Name = "TBL"
+                    .Tag = "SHOW"
                     .CellBorderStyle = TableLayoutPanelCellBorderStyle.None
                     .Dock = DockStyle.Fill
                     ' The columns are label 210, editor 500, search button 30, add button 38,
