@@ -81,7 +81,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
     End Property
 
     Public Function MyConnection() As String
-        Return "server=" & P3 & ";port=" & P4 & ";uid=" & P5 & ";pwd='" & P6 & "';database=" & P7 & ";CharacterSet=utf8;CheckParameters=False;UseProcedureBodies=False;convertzerodatetime=True"
+        Return "server=" & P3 & ";port=" & P4 & ";uid=" & P5 & ";pwd='" & P6 & "';database=" & P7 & ";CharacterSet=utf8;CheckParameters=False;convertzerodatetime=True"
     End Function
 
 

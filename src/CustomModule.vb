@@ -15,7 +15,7 @@ Imports SYSMAIN
 Partial Public Module CustomModule
     Public UID As String
     'Connection Modules
-    Public ConString As String = "SERVER=localhost;PORT=3306;USERNAME=root;PASSWORD='';DATABASE=lab_ame;CharacterSet=utf8;CheckParameters=False;UseProcedureBodies=False;convert zero datetime=True;"
+    Public ConString As String = "SERVER=localhost;PORT=3306;USERNAME=root;PASSWORD='';DATABASE=lab_ame;CharacterSet=utf8;CheckParameters=False;convert zero datetime=True;"
     Public AppMsg As String = "Mimetix AME"
     Public Custom_Database As String
     Public System_EnableLotNumber As Boolean

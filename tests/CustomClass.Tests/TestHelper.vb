@@ -26,7 +26,8 @@ Public Module TestHelper
         Dim f As Form = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not Done.Contains(x)).LastOrDefault
         If IsNothing(f) OrElse Answers.Count = 0 Then Exit Sub
         Done.Add(f)
-        Seen.Add(AllText(f))
+        ' A message box draws its text: it is read from the box's own string fields.
+        Seen.Add(AllText(f) & String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) x.GetValue(f))))
         Dim a = Answers.Dequeue()
         If TypeOf a Is DialogResult Then f.DialogResult = a Else CType(a, Action(Of Form))(f)
     End Sub
