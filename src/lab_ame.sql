@@ -84,10 +84,9 @@ CREATE TABLE ame_mt_of_value (int_id INT AUTO_INCREMENT PRIMARY KEY, var_modid V
   int_ofid INT, var_value VARCHAR(255));
 CREATE TABLE ame_mt_of_list (int_id INT AUTO_INCREMENT PRIMARY KEY, int_ofid INT, var_value VARCHAR(100), var_name VARCHAR(255));
 
--- stock on hand (MyLoadQOH) and what marks a code as used (SysInUsed)
+-- stock on hand (MyLoadQOH) and payment terms (SysDueDate)
 CREATE TABLE ame_ic_qoh (var_iteid VARCHAR(50), var_locid VARCHAR(50), dou_qty DOUBLE DEFAULT 0, dou_cost DOUBLE DEFAULT 0,
   PRIMARY KEY (var_iteid, var_locid));
-CREATE TABLE ame_sys_used (var_modid VARCHAR(50), var_table VARCHAR(64), var_column VARCHAR(64));
 CREATE TABLE ame_mt_term (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(100), int_days INT DEFAULT 0);
 
 DELIMITER $$
@@ -169,26 +168,12 @@ BEGIN
   SELECT COALESCE(SUM(dou_qty), 0), COALESCE(SUM(dou_qty * dou_cost), 0) FROM ame_ic_qoh WHERE var_iteid = P1;
 END$$
 
--- 1 when code P2 of master P1 is used in a table listed in ame_sys_used
+-- 1 when code P2 of master P1 (MT_ACC, MT_CLA) is used on a journal line
 CREATE FUNCTION AME_FUN_SYS_USED(P1 VARCHAR(50), P2 VARCHAR(100)) RETURNS INT
 READS SQL DATA
 BEGIN
-  DECLARE done INT DEFAULT 0;
-  DECLARE t, c VARCHAR(64);
-  DECLARE n INT DEFAULT 0;
-  DECLARE cur CURSOR FOR SELECT var_table, var_column FROM ame_sys_used WHERE var_modid = P1;
-  DECLARE CONTINUE HANDLER FOR NOT FOUND SET done = 1;
-  OPEN cur;
-  l: LOOP
-    FETCH cur INTO t, c;
-    IF done THEN LEAVE l; END IF;
-    IF t = 'ame_gl_je_det' AND c = 'var_accid' THEN
-      SELECT COUNT(0) INTO n FROM ame_gl_je_det WHERE var_accid = P2;
-    END IF;
-    IF n > 0 THEN RETURN 1; END IF;
-  END LOOP;
-  CLOSE cur;
-  RETURN 0;
+  RETURN CASE P1 WHEN 'MT_ACC' THEN EXISTS (SELECT 1 FROM ame_gl_je_det WHERE var_accid = P2)
+                 WHEN 'MT_CLA' THEN EXISTS (SELECT 1 FROM ame_gl_je_det WHERE var_claid = P2) ELSE 0 END;
 END$$
 
 -- the due date of a document dated P2 under payment term P1
