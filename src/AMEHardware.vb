@@ -47,7 +47,7 @@ Public Class AMEHardware
         Dim objDrive As Object
         Dim strSerialNumber As Integer
         objFSO = CreateObject("Scripting.FileSystemObject")
-        objDrive = objFSO.GetDrive(System.IO.Path.GetPathRoot(Environment.SystemDirectory))
+        objDrive = objFSO.GetDrive(System.IO.Path.GetPathRoot(Environment.SystemDirectory & "/"))
         With objDrive
             If .IsReady Then
                 strSerialNumber = .SerialNumber
