@@ -5,6 +5,15 @@
 ''' </summary>
 Module Program
     Sub Main(args As String())
+        ' SYSMAIN.exe /connection COMPANY SERVER PORT USER PASSWORD DATABASE writes AMEConnection.bin
+        ' beside the exe with that one, default entry, and ends.
+        If args.Length = 7 AndAlso args(0) = "/connection" Then
+            Dim DT As New DataTable
+            For i As Integer = 0 To 6 : DT.Columns.Add() : Next
+            DT.Rows.Add(True, args(1), args(2), args(3), args(4), args(5), args(6))
+            Call New AMEConnection().Serialize(DT)
+            Return
+        End If
         Application.EnableVisualStyles()
         Dim ComName As String = "lab_ame"
         If IO.File.Exists(IO.Path.Combine(Application.StartupPath, "AMEConnection.bin")) Then

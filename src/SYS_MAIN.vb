@@ -27,9 +27,32 @@ Namespace Global.SYSMAIN
             Tree.TextFont = New Font("Arial", 10)
             Controls.Add(Tree)
             Tree.AddItem("", "OW", "Open Windows", "", "", "", "", False, "")
+            Tree.AddItem("", "REM", "Reminders", "", "", "", "", False, "")
+            CustomClass.MyLabelReminder = Tree.GetItem("REM").L_NUM
+            CustomClass.MyLabelReminder.Text = ""
             For i As Integer = Screens.GetLength(0) - 1 To 0 Step -1
                 If Not IsNothing(ScreenType(Screens(i, 0))) Then Tree.AddItem("", Screens(i, 0), Screens(i, 1), "", "", "", "", True, Screens(i, 0))
             Next
+        End Sub
+
+        ''' <summary>The link to the alert server, opened when the window loads and IP is given.</summary>
+        Private WithEvents Alert As CustomClass.ClientSocket
+
+        ''' <summary>
+        ''' Asks the alert server for this user's reminders (the Open documents, AME_PRO_ALERT_REM). A
+        ''' failed connection only raises ConnectionFail, so the window works on and REM stays empty.
+        ''' </summary>
+        Private Sub SYS_MAIN_Load(sender As Object, e As EventArgs) Handles Me.Load
+            If IP = "" Then Exit Sub
+            Dim Con As New Data.Common.DbConnectionStringBuilder With {.ConnectionString = CustomClass.ConString}
+            Alert = New CustomClass.ClientSocket(IP, Port)
+            Alert.Send(New CustomClass.SocketData With {.status = "Login", .dbName = Con("database"), .uID = CustomClass.UID,
+                       .subData = New List(Of CustomClass.SocketSubData) From {New CustomClass.SocketSubData With {.modules = "REM", .sp = "AME_PRO_ALERT_REM"}}})
+        End Sub
+
+        ''' <summary>Each SocketResult comes on a socket thread; its amt is shown on the UI thread.</summary>
+        Private Sub Alert_RecieveData(sender As Object, e As EventArgs) Handles Alert.RecieveData
+            CustomClass.MyLabelReminder.BeginInvoke(Sub() CustomClass.MyLabelReminder.Text = CType(sender, CustomClass.SocketResult).amt)
         End Sub
 
         Private Function ScreenType(Name As String) As Type

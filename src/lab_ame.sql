@@ -198,3 +198,12 @@ BEGIN
   RETURN DATE_ADD(P2, INTERVAL COALESCE((SELECT int_days FROM ame_mt_term WHERE var_id = P1), 0) DAY);
 END$$
 DELIMITER ;
+
+-- == alert server: reminders ==
+-- what waits for user P1: the Open documents POST lists (the alert server's REM count)
+DELIMITER $$
+CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
+BEGIN
+  SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+END$$
+DELIMITER ;

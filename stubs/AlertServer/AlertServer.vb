@@ -27,7 +27,13 @@ Public Module AlertServer
                                 Try
                                     Do
                                         Dim c = l.AcceptTcpClient()
-                                        Dim w As New Thread(Sub() Serve(c)) With {.IsBackground = True}
+                                        Dim w As New Thread(Sub()
+                                                                Try
+                                                                    Serve(c)
+                                                                Catch ex As Exception
+                                                                    Console.WriteLine(ex.Message)
+                                                                End Try
+                                                            End Sub) With {.IsBackground = True}
                                         w.Start()
                                     Loop
                                 Catch ex As SocketException

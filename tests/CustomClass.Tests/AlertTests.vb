@@ -2,7 +2,6 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
-Imports CustomClass
 Imports Newtonsoft.Json.Linq
 
 Public Class AlertTests
@@ -19,11 +18,31 @@ Public Class AlertTests
     End Function
 
     Private Shared Sub WaitFor(done As Func(Of Boolean))
-        Dim t = Environment.TickCount
-        While Not done() AndAlso Environment.TickCount - t < 5000
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
+        For i = 1 To 50
+            If done() Then Exit Sub
+            Pump(100)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SysMain_ShowsTheReminderCountOfTheAlertServer_AndWorksOnWithoutIt()
+        UID = "ADMIN"
+        Dim expected = GetProcedure("AME_PRO_ALERT_REM", "P1", UID).Tables(0).Rows(0)(0).ToString()
+        Dim server = AlertServer.Listen(0)
+        Dim port = CType(server.LocalEndpoint, IPEndPoint).Port
+        MdiForm("127.0.0.1", port, "Test Co")
+        Try
+            WaitFor(Function() MyLabelReminder.Text <> "")
+            Assert.Equal(expected, MyLabelReminder.Text)
+        Finally
+            F.Close()
+            server.Stop()
+        End Try
+        MdiForm("127.0.0.1", port, "Test Co")
+        Pump(500)
+        Assert.True(F.Visible)
+        Assert.Equal("", MyLabelReminder.Text)
+        F.Close()
     End Sub
 
     <Fact>
