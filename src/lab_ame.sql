@@ -412,3 +412,11 @@ CREATE TABLE IF NOT EXISTS ame_mt_cla (var_id VARCHAR(30) PRIMARY KEY, var_name 
   tin_inactive TINYINT DEFAULT 0);
 CREATE TABLE IF NOT EXISTS ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE,
   dou_rate DOUBLE, PRIMARY KEY (var_cur, var_mod, dat_date));
+-- == alert server: reminders ==
+-- what waits for user P1: the Open documents POST lists (the alert server's REM count)
+DELIMITER $$
+CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
+BEGIN
+  SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+END$$
+DELIMITER ;
