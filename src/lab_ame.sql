@@ -405,13 +405,6 @@ CREATE TABLE ame_doc_det (var_mod VARCHAR(20), var_id VARCHAR(30), int_line INT,
   dou_qty DOUBLE DEFAULT 0, PRIMARY KEY (var_mod, var_id, int_line));
 CREATE TABLE ame_mt_ite (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), dou_qoh DOUBLE DEFAULT 0);
 
--- Masters written by MT_ACC, MT_CLA and MT_EXC_RAT (the journal entry's own definitions come first)
-CREATE TABLE IF NOT EXISTS ame_mt_acc (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100),
-  var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
-CREATE TABLE IF NOT EXISTS ame_mt_cla (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100),
-  tin_inactive TINYINT DEFAULT 0);
-CREATE TABLE IF NOT EXISTS ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE,
-  dou_rate DOUBLE, PRIMARY KEY (var_cur, var_mod, dat_date));
 -- == alert server: reminders ==
 -- what waits for user P1: the Open documents POST lists (the alert server's REM count)
 DELIMITER $$

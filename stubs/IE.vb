@@ -73,7 +73,7 @@ Namespace Global.CustomClass.IE
                     Rows.Add(P.ReadFields)
                 End While
             End Using
-            Dim Acc As Integer = Array.IndexOf(Head, "det.var_acc")
+            Dim Acc As Integer = Array.IndexOf(Head, "det.var_accid")
             For Each R In Rows
                 If Not Exist("ame_mt_acc", "var_id", {"var_id", "=", R(Acc)}, {}, False) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU, "account", R(Acc)) : Return False
             Next
