@@ -37,8 +37,10 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         Public Property Name As String
         Public Property CurrentValues As New CrystalDecisions.Shared.ParameterValues
 
+        ' The values are copied, as the engine does: AddParameter reuses one discrete value object.
         Public Sub ApplyCurrentValues(Values As CrystalDecisions.Shared.ParameterValues)
-            CurrentValues = Values
+            CurrentValues = New CrystalDecisions.Shared.ParameterValues
+            CurrentValues.AddRange(Values.Select(Function(v) New CrystalDecisions.Shared.ParameterDiscreteValue With {.Value = v.Value}))
         End Sub
     End Class
 

@@ -41,7 +41,7 @@ Namespace Global.CustomClass.IE
                 ElseIf Not Import(T_FILE.Text.Trim) Then
                     Exit Sub
                 End If
-                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, CAPTION)
+                Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, IE_TYPE.ToString & " of " & CAPTION)
                 DialogResult = DialogResult.OK
             Catch ex As Exception
                 Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)

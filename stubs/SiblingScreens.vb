@@ -16,7 +16,8 @@ Namespace Global.Lib1
 
         Sub New(pTable As String, pIndex As OFFSET, pModule As String, Optional pCond() As Object = Nothing)
             TBL = pTable : IDX = pIndex : MODID = pModule : COND = pCond
-            Tag = Me.GetType.Name
+            Name = Me.GetType.Name
+            Tag = Name
             Text = pModule
             Size = New Size(640, 480)
             DGV.Columns.Add("Field", "Field")
