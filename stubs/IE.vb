@@ -75,7 +75,7 @@ Namespace Global.CustomClass.IE
             End Using
             Dim Acc As Integer = Array.IndexOf(Head, "det.var_accid")
             For Each R In Rows
-                If Not Exist("ame_mt_acc", "var_id", {"var_id", "=", R(Acc)}, {}, False) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU, "account", R(Acc)) : Return False
+                If Not Exist("ame_mt_acc", "var_id", {"var_id", "=", R(Acc)}, {}, False) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, "account " & R(Acc)) : Return False
             Next
             Dim Id As Integer = GetTable("ame_gl_je", "COALESCE(MAX(int_jid), 0)")(0)(0)
             For Each G In Rows.GroupBy(Function(r) r(Array.IndexOf(Head, "int_jid")))
