@@ -91,13 +91,13 @@ Partial Public Class POST
                             If EntryPeriod.Rows.Count > 0 Then
                                 If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
                                 ' The same _2 procedure serves both repost and delete posted, and
-                                ' P3 picks between them: 1 here and 0 under DeletedPosted.
+                                ' P3 picks between them: 1 here and 0 under DELETE.
                                 ExecuteProcedue("AME_PRO_POST_AP_IN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AP_IN, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AP_IN") = True Then : Exit Sub : End If
                         ' Confirmation is asked once for the whole batch, before any row is read.
                         ' Declining touches nothing, shows no message and skips the reload, but
@@ -171,7 +171,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AP_RET") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -226,7 +226,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AP_DN") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -278,7 +278,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AP_PY") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -332,7 +332,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AP_RF") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -384,7 +384,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_IN") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -437,7 +437,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_RET") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -495,7 +495,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_CN") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -551,7 +551,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_PY") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -604,7 +604,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_RF") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -653,7 +653,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "IC_TF") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -713,7 +713,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "IC_IU") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -765,7 +765,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "IC_ICUOM") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -816,7 +816,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "IC_IP") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -850,7 +850,7 @@ Partial Public Class POST
                                 If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
                                 ' Adjustments check stock both on post and on delete posted.
                                 If SysNegativeMsg("IC-IA", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
-                                ExecuteProcedue("AME_PRO_POST_IC_IP_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
+                                ExecuteProcedue("AME_PRO_POST_IC_IA_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.IC_IA, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
                             End If
@@ -868,7 +868,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "IC_IA") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -923,7 +923,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "GL_JE") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -975,7 +975,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "AR_IN_POS") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -1023,7 +1023,7 @@ Partial Public Class POST
                                 SM = True
                             End If
                         Next
-                    Case Action.DeletedPosted
+                    Case Action.DELETE
                         If MyPermission(FrmRep.FRM, Permission.DELETE_POSTED, "POS_CARD_TRAN") = True Then : Exit Sub : End If
                         If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, New String() {}) = True Then
                             For Each row As DataGridViewRow In GRD
@@ -1044,7 +1044,7 @@ Partial Public Class POST
                     With CType(Child, POS.POS_CARD_TRAN)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(33) = INDEX_NUM("pos_card_tran", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(40) = INDEX_NUM("pos_card_tran", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -1059,7 +1059,7 @@ Partial Public Class POST
                 Select Case AT
                     Case Action.Post : _type = "Post"
                     Case Action.Repost : _type = "Repost"
-                    Case Action.DeletedPosted : _type = "Delete Posted Transaction"
+                    Case Action.DELETE : _type = "Delete Posted Transaction"
                 End Select
                 ' One message for the whole batch, naming the action that ran.
                 Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {_type})
