@@ -95,14 +95,14 @@ BEGIN
   SELECT var_group, var_name FROM ame_sys_type WHERE var_key = P1 ORDER BY var_group, int_order;
 END$$
 
--- the number of rows of table P1 whose primary key sorts before P2
+-- the number of rows of table P1 whose primary key sorts before P2 (of refund side P3 in ame_refund)
 CREATE PROCEDURE AME_PRO_ROW_NUM(IN P1 VARCHAR(64), IN P2 VARCHAR(100), IN P3 VARCHAR(64))
 BEGIN
   DECLARE col VARCHAR(64);
   SELECT COLUMN_NAME INTO col FROM information_schema.KEY_COLUMN_USAGE
    WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = P1 AND CONSTRAINT_NAME = 'PRIMARY' ORDER BY ORDINAL_POSITION LIMIT 1;
   SET @row_id = P2;
-  SET @row_sql = CONCAT('SELECT COUNT(0) FROM `', P1, '` WHERE `', COALESCE(NULLIF(P3, ''), col), '` < ?');
+  SET @row_sql = CONCAT('SELECT COUNT(0) FROM `', P1, '` WHERE `', COALESCE(col, 'var_id'), '` < ?', IF(P3 = '', '', CONCAT(' AND tin_type = ', P3 + 0)));
   PREPARE s FROM @row_sql;
   EXECUTE s USING @row_id;
   DEALLOCATE PREPARE s;
@@ -418,5 +418,195 @@ DELIMITER $$
 CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
 BEGIN
   SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+END$$
+DELIMITER ;
+
+-- == batch posting (POST): list, post, repost and delete posted of every type in POST_TT ==
+-- payment status of the invoices (AME_PRO_UPDATE_PMT_STATUS) and the balance of the POS cards
+ALTER TABLE ame_ap_in ADD var_pmt VARCHAR(10) DEFAULT 'Unpaid';
+ALTER TABLE ame_ar_in ADD var_pmt VARCHAR(10) DEFAULT 'Unpaid';
+CREATE TABLE pos_card (var_id VARCHAR(30) PRIMARY KEY, dou_bal DOUBLE DEFAULT 0);
+
+-- sample documents to post: invoices with item lines, a payment applied to PI-0001, a usage, a POS sale, a card top-up
+INSERT INTO ame_mt_ite VALUES ('ITEM-A', 'Widget', 5), ('ITEM-B', 'Bolt', 0);
+INSERT INTO ame_ap_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('PI-0001', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 100, 'Widgets'),
+  ('PI-0002', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 40, 'Bolts');
+INSERT INTO ame_ap_py (var_id, dat_date, var_type, var_ven_cus, var_ref, var_cur, dou_amt, var_remark) VALUES
+  ('PY-0001', CURDATE(), 'Payment', 'V001', 'PI-0001', 'USD', 50, 'Part payment');
+INSERT INTO ame_ar_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('SI-0001', CURDATE(), 'General Item Sale', 'C001', 'USD', 30, '3 widgets'),
+  ('SI-0002', CURDATE(), 'General Item Sale', 'C001', 'USD', 50, '10 bolts');
+INSERT INTO ame_ic_iu (var_id, dat_date, var_type, var_remark) VALUES ('IU-0001', CURDATE(), 'Internal Usage', 'Workshop');
+INSERT INTO pos_ar_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('PS-0001', CURDATE(), 'POS Sale', 'C001', 'USD', 10, 'Counter sale');
+INSERT INTO pos_card_tran (var_id, datt_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('CT-0001', NOW(), 'Top Up', 'CARD-01', 'USD', 20, 'Card top-up');
+INSERT INTO ame_doc_det VALUES ('AP-IN', 'PI-0001', 1, 'ITEM-A', 10), ('AP-IN', 'PI-0002', 1, 'ITEM-B', 4),
+  ('AR-IN', 'SI-0001', 1, 'ITEM-A', -3), ('AR-IN', 'SI-0002', 1, 'ITEM-B', -10),
+  ('IC-IU', 'IU-0001', 1, 'ITEM-A', -2), ('POS-AR-IN', 'PS-0001', 1, 'ITEM-A', -1);
+
+DELIMITER $$
+-- the table of POST type P1 (AP-IN -> ame_ap_in, POS-AR-IN -> pos_ar_in); NULL for a type not in POST_TT
+CREATE FUNCTION AME_FUN_POST_TABLE(P1 VARCHAR(20)) RETURNS VARCHAR(64)
+READS SQL DATA
+BEGIN
+  IF NOT EXISTS (SELECT 0 FROM ame_sys_type WHERE var_key = 'POST' AND var_group = 'POST_TT' AND var_name = P1) THEN RETURN NULL; END IF;
+  RETURN LOWER(REPLACE(IF(P1 = 'GL-JE' OR P1 LIKE 'POS-%', P1, CONCAT('ame-', P1)), '-', '_'));
+END$$
+
+-- the rows POST lists for type P1 (without the tick column)
+CREATE FUNCTION AME_FUN_POST_SQL(P1 VARCHAR(20)) RETURNS VARCHAR(1000)
+READS SQL DATA
+BEGIN
+  IF P1 = 'GL-JE' THEN
+    RETURN 'SELECT int_jid AS `Entry No`, DATE(dat_date) AS `Date`, var_status AS `Status`, var_desc AS `Description`,
+      var_doctype AS `Source`, var_cur AS `Currency`, dou_tamt AS `Amount`, var_ref AS `Remark` FROM ame_gl_je';
+  END IF;
+  RETURN CONCAT('SELECT var_id AS `Entry No`, DATE(', IF(P1 = 'POS-CARD-TRAN', 'datt_date', 'dat_date'), ') AS `Date`,
+    var_status AS `Status`, var_ven_cus AS `Vendor / Customer`, var_type AS `Type`, var_ref AS `Reference`,
+    var_cur AS `Currency`, dou_amt AS `Amount`, var_remark AS `Remark` FROM ', AME_FUN_POST_TABLE(P1));
+END$$
+
+-- rows of type P1 in status P2, column P3 ('All': any) holding P4, dated P6..P7 unless range P5 is 'All'
+CREATE PROCEDURE AME_PRO_LOAD_POST(IN P1 VARCHAR(20), IN P2 VARCHAR(20), IN P3 VARCHAR(64), IN P4 VARCHAR(100),
+  IN P5 VARCHAR(20), IN P6 DATE, IN P7 DATE)
+BEGIN
+  SET @post_st = P2, @post_val = CONCAT('%', P4, '%'), @post_f = P6, @post_t = P7;
+  SET @post_sql = CONCAT('SELECT 0 AS `Tick`, T.* FROM (', AME_FUN_POST_SQL(P1), ') T WHERE `Status` = ?',
+    IF(P3 IN ('', 'All') OR P4 = '', ' AND ? <> ''''', CONCAT(' AND `', REPLACE(P3, '`', ''), '` LIKE ?')),
+    IF(P5 = 'All', ' AND ? IS NOT NULL AND ? IS NOT NULL', ' AND `Date` BETWEEN ? AND ?'), ' ORDER BY `Entry No`');
+  PREPARE s FROM @post_sql;
+  EXECUTE s USING @post_st, @post_val, @post_f, @post_t;
+  DEALLOCATE PREPARE s;
+END$$
+
+-- the search columns of type P1: 'All', then the listed columns
+CREATE PROCEDURE AME_PRO_LOAD_POST_SEARCH(IN P1 VARCHAR(20))
+BEGIN
+  SET @post_sql = CONCAT('SELECT NULL AS `All`, T.* FROM (', AME_FUN_POST_SQL(P1), ') T LIMIT 0');
+  PREPARE s FROM @post_sql;
+  EXECUTE s;
+  DEALLOCATE PREPARE s;
+END$$
+
+-- the posting of document P1 of type M by user P2: P3 = 2 posts (Open -> Posted), 1 reposts (stays
+-- Posted), 0 deletes the posting (Posted -> Open); posting adds the item lines to the stock on hand,
+-- deleting it takes them off again
+CREATE PROCEDURE AME_PRO_POST_DOC(IN M VARCHAR(20), IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT)
+BEGIN
+  DECLARE n INT;
+  SET @doc_new = IF(P3 = 0, 'Open', 'Posted'), @doc_old = IF(P3 = 2, 'Open', 'Posted'), @doc_uid = P2, @doc_id = P1;
+  SET @doc_sql = CONCAT('UPDATE ', AME_FUN_POST_TABLE(M), ' SET var_status = ?, var_post = ?, dat_post = NOW() WHERE var_id = ? AND var_status = ?');
+  PREPARE s FROM @doc_sql;
+  EXECUTE s USING @doc_new, @doc_uid, @doc_id, @doc_old;
+  SET n = ROW_COUNT();
+  DEALLOCATE PREPARE s;
+  IF n > 0 AND P3 <> 1 THEN
+    UPDATE ame_mt_ite I JOIN (SELECT var_item, SUM(dou_qty) AS q FROM ame_doc_det WHERE var_mod = M AND var_id = P1 GROUP BY var_item) D
+        ON D.var_item = I.var_id
+       SET I.dou_qoh = I.dou_qoh + IF(P3 = 2, D.q, -D.q);
+  END IF;
+END$$
+
+CREATE PROCEDURE AME_PRO_POST_AP_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-IN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-IN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_RET_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-RET', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_RET_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-RET', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_DN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-DN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_DN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-DN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_PY_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT) CALL AME_PRO_POST_DOC('AP-PY', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_PY_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-PY', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('AR-IN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-IN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_RET_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AR-RET', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_RET_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-RET', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_CN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AR-CN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_CN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-CN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_PY_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT) CALL AME_PRO_POST_DOC('AR-PY', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_PY_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-PY', P1, P2, P3)$$
+-- refunds: P5 / P4 tell the supplier (0, AP-RF) from the customer (1, AR-RF) side of ame_refund
+CREATE PROCEDURE AME_PRO_POST_REFUND_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC(IF(P5 = 1, 'AR-RF', 'AP-RF'), P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_REFUND_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 VARCHAR(20)) CALL AME_PRO_POST_DOC(P4, P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_TF_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC('IC-TF', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_TF_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-TF', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IU_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC('IC-IU', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IU_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IU', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_ICUOM_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-ICUOM', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_ICUOM_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-ICUOM', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IP_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-IP', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IP_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IP', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IA_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-IA', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IA_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IA', P1, P2, P3)$$
+CREATE PROCEDURE POS_PRO_POST_AR_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('POS-AR-IN', P1, P2, 2)$$
+CREATE PROCEDURE POS_PRO_POST_AR_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('POS-AR-IN', P1, P2, P3)$$
+CREATE PROCEDURE POS_PRO_POST_CARD_TRAN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('POS-CARD-TRAN', P1, P2, P3)$$
+
+-- posting a card transaction adds its amount to the card's balance
+CREATE PROCEDURE POS_PRO_POST_CARD_TRAN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT)
+BEGIN
+  IF EXISTS (SELECT 0 FROM pos_card_tran WHERE var_id = P1 AND var_status = 'Open') THEN
+    CALL AME_PRO_POST_DOC('POS-CARD-TRAN', P1, P2, 2);
+    INSERT INTO pos_card (var_id, dou_bal) SELECT var_ven_cus, dou_amt FROM pos_card_tran WHERE var_id = P1
+      ON DUPLICATE KEY UPDATE dou_bal = pos_card.dou_bal + VALUES(dou_bal);
+  END IF;
+END$$
+
+-- P2 = 0 takes card transaction P1 off its card's balance (1 puts it back)
+CREATE PROCEDURE POS_PRO_CARD_TRAN_REVERSE(IN P1 VARCHAR(30), IN P2 INT)
+BEGIN
+  UPDATE pos_card C JOIN pos_card_tran T ON T.var_ven_cus = C.var_id
+     SET C.dou_bal = C.dou_bal + IF(P2 = 1, T.dou_amt, -T.dou_amt) WHERE T.var_id = P1;
+END$$
+
+-- the payment status of the invoice: P2 itself (AP-IN, AR-IN) or the invoice the return P2 applies to;
+-- Paid / Partial / Unpaid by the posted payments, returns and notes in currency P3 applied to it
+CREATE PROCEDURE AME_PRO_UPDATE_PMT_STATUS(IN P1 VARCHAR(20), IN P2 VARCHAR(30), IN P3 VARCHAR(10))
+BEGIN
+  DECLARE inv VARCHAR(30);
+  DECLARE paid DOUBLE;
+  IF P1 LIKE 'AP-%' THEN
+    SET inv = IF(P1 = 'AP-IN', P2, (SELECT var_ref FROM ame_ap_ret WHERE var_id = P2));
+    SELECT COALESCE(SUM(dou_amt), 0) INTO paid FROM (SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_py
+      UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_ret UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_dn) D
+     WHERE var_ref = inv AND var_status = 'Posted' AND var_cur = P3;
+    UPDATE ame_ap_in SET var_pmt = IF(var_status <> 'Posted' OR paid = 0, 'Unpaid', IF(paid >= dou_amt, 'Paid', 'Partial')) WHERE var_id = inv;
+  ELSE
+    SET inv = IF(P1 = 'AR-IN', P2, (SELECT var_ref FROM ame_ar_ret WHERE var_id = P2));
+    SELECT COALESCE(SUM(dou_amt), 0) INTO paid FROM (SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_py
+      UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_ret UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_cn) D
+     WHERE var_ref = inv AND var_status = 'Posted' AND var_cur = P3;
+    UPDATE ame_ar_in SET var_pmt = IF(var_status <> 'Posted' OR paid = 0, 'Unpaid', IF(paid >= dou_amt, 'Paid', 'Partial')) WHERE var_id = inv;
+  END IF;
+END$$
+
+-- the documents (not Deleted) that apply to document P2, one a line; '' when none
+CREATE FUNCTION AME_FUN_EDIT_VEN_CUS(P1 VARCHAR(20), P2 VARCHAR(30), P3 VARCHAR(30), P4 INT) RETURNS VARCHAR(2000)
+READS SQL DATA
+BEGIN
+  RETURN COALESCE((SELECT GROUP_CONCAT(CONCAT(M, ' ', var_id) SEPARATOR '\r\n') FROM (
+      SELECT 'AP-RET' AS M, var_id, var_ref, var_status FROM ame_ap_ret UNION ALL SELECT 'AP-DN', var_id, var_ref, var_status FROM ame_ap_dn
+      UNION ALL SELECT 'AP-PY', var_id, var_ref, var_status FROM ame_ap_py UNION ALL SELECT 'AR-RET', var_id, var_ref, var_status FROM ame_ar_ret
+      UNION ALL SELECT 'AR-CN', var_id, var_ref, var_status FROM ame_ar_cn UNION ALL SELECT 'AR-PY', var_id, var_ref, var_status FROM ame_ar_py
+      UNION ALL SELECT IF(tin_type = 1, 'AR-RF', 'AP-RF'), var_id, var_ref, var_status FROM ame_refund) D
+    WHERE var_ref = P2 AND var_status <> 'Deleted'), '');
+END$$
+
+-- the items that posting (P3 POST, *_SAVE_POST) or deleting the posting (DELETEPOST) of document P2 of
+-- type P1 takes below zero: '' when none, or when STOCK_NEGATIVE allows it; P3 *_SAVE_POST answers
+-- "message;flag" (flag 0 refuses, 1 asks) and also when negative stock is allowed
+CREATE FUNCTION AME_FUN_ITEM_NEG(P1 VARCHAR(20), P2 VARCHAR(30), P3 VARCHAR(30)) RETURNS VARCHAR(2000)
+READS SQL DATA
+BEGIN
+  DECLARE msg VARCHAR(2000);
+  DECLARE allow INT DEFAULT NOT EXISTS (SELECT 0 FROM ame_sys_config WHERE var_id = 'STOCK_NEGATIVE' AND var_name = 'FALSE');
+  SELECT GROUP_CONCAT(CONCAT(I.var_id, ' ', I.var_name, ': on hand ', I.dou_qoh, ', after ', I.dou_qoh + IF(P3 = 'DELETEPOST', -D.q, D.q)) SEPARATOR '\r\n')
+    INTO msg FROM ame_mt_ite I JOIN (SELECT var_item, SUM(dou_qty) AS q FROM ame_doc_det WHERE var_mod = P1 AND var_id = P2 GROUP BY var_item) D
+      ON D.var_item = I.var_id
+   WHERE I.dou_qoh + IF(P3 = 'DELETEPOST', -D.q, D.q) < 0;
+  IF msg IS NULL THEN RETURN ''; END IF;
+  SET msg = CONCAT('These items would go below zero:\r\n', msg, '\r\n');
+  IF P3 LIKE '%_SAVE_POST' THEN RETURN CONCAT(msg, ';', allow); END IF;
+  RETURN IF(allow, '', msg);
 END$$
 DELIMITER ;
