@@ -128,7 +128,7 @@ Public Class GroupCheckBox
         ' Rows are grouped by value, so each distinct value is passed once, taking its display
         ' text from the first row of its group.
         _list.Rows.Cast(Of DataRow)().GroupBy(Function(r) r(ValueIndex).ToString()).ToList().ForEach(Sub(ctl)
-                                                                                                         AddChecked(ctl(0)(ValueIndex).ToString(), ctl(0)(DisplayIndex).ToString())
+                                                                                                         Add(ctl(0)(ValueIndex).ToString(), ctl(0)(DisplayIndex).ToString())
                                                                                                      End Sub)
     End Sub
     ''' <summary>
