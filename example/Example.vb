@@ -33,7 +33,7 @@ Module Example
                                         Home.Controls.Clear()
                                         Home.Controls.Add(Tree.FP_TRA(i), 0, 0) : Home.Controls.Add(Tree.FP_MT(i), 0, 1) : Home.Controls.Add(Tree.FP_ST(i), 0, 2)
                                         Say("MyTree CLICK_ITEM: " & s.Text)
-                                    End Sub)
+                                    End Sub
         For Each M In Tree.FP_TRA.Concat(Tree.FP_MT).Concat(Tree.FP_ST).SelectMany(Function(p) p.Controls.Cast(Of Control)).Select(Function(c) c.ContextMenuStrip).Append(Tree.CMTS).Distinct
             For Each It As ToolStripItem In M.Items
                 AddHandler It.Click, Sub(s, e) Say(s.Text & ": " & s.Owner.SourceControl.Text & " - " & Cnt("ame_sys_menu_fev", "var_uid", "=", UID) & " favorites stored")

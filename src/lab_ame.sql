@@ -198,3 +198,83 @@ BEGIN
   RETURN DATE_ADD(P2, INTERVAL COALESCE((SELECT int_days FROM ame_mt_term WHERE var_id = P1), 0) DAY);
 END$$
 DELIMITER ;
+
+-- ---------------------------------------------------------------------------------------------
+-- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
+-- picker SYS_GEN, and MyTree's favorites.
+-- ---------------------------------------------------------------------------------------------
+CREATE TABLE ame_mt_ven (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_cus (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_ite (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
+INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
+INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
+INSERT INTO ame_mt_ite VALUES ('I001', 'A4 Paper Box', 0), ('I002', 'Office Chair', 0), ('I003', 'Desk Lamp', 0);
+
+CREATE TABLE ame_ap_po (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_ven VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
+CREATE TABLE ame_ar_so (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_cus VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
+CREATE TABLE IF NOT EXISTS ame_ar_in (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_cus VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
+INSERT INTO ame_ap_po VALUES ('PO-0001', CURDATE() - INTERVAL 20 DAY, 'V001', 'Open', 450),
+  ('PO-0002', CURDATE() - INTERVAL 5 DAY, 'V001', 'Open', 1200.5), ('PO-0003', CURDATE() - INTERVAL 40 DAY, 'V001', 'Fully Received', 300),
+  ('PO-0004', CURDATE(), 'V002', 'Open', 2500);
+INSERT INTO ame_ar_so VALUES ('SO-0001', CURDATE() - INTERVAL 3 DAY, 'C001', 'Open', 980), ('SO-0002', CURDATE(), 'C002', 'Close - Won', 150);
+
+DELIMITER $$
+-- The four finders share one body: rows of var_tbl matching P1 (in the Search By column, or in
+-- id and name for All), active ones only when P2 is TRUE, 50 to a page. tin_count 1 and 2 give
+-- page 1, 3 the page int_offset, 4 the last page. First result: row to preselect, page shown.
+CREATE PROCEDURE AME_PRO_DIALOG_MT(IN var_tbl VARCHAR(30), IN var_label VARCHAR(30), IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
+BEGIN
+  DECLARE n, pg INT;
+  DROP TEMPORARY TABLE IF EXISTS tmp_dialog_mt;
+  SET @q = CONCAT('CREATE TEMPORARY TABLE tmp_dialog_mt AS SELECT var_id, var_name, tin_inactive FROM ', var_tbl);
+  PREPARE st FROM @q; EXECUTE st; DEALLOCATE PREPARE st;
+  SET P1 = CONCAT('%', IFNULL(P1, ''), '%');
+  DELETE FROM tmp_dialog_mt WHERE (P2 = 'TRUE' AND tin_inactive = 1) OR NOT (CASE
+    WHEN var_column LIKE '% Id' THEN var_id LIKE P1 WHEN var_column LIKE '% Name' THEN var_name LIKE P1
+    ELSE var_id LIKE P1 OR var_name LIKE P1 END);
+  SELECT COUNT(*) INTO n FROM tmp_dialog_mt;
+  SET pg = CASE WHEN n = 0 THEN 0 WHEN tin_count = 4 THEN CEIL(n / 50) WHEN tin_count = 3 THEN LEAST(GREATEST(int_offset, 1), CEIL(n / 50)) ELSE 1 END;
+  SELECT -1 AS tin_row, pg AS int_page;
+  SET @q = CONCAT('SELECT var_id AS `', var_label, ' Id`, var_name AS `', var_label, ' Name` FROM tmp_dialog_mt ORDER BY var_id LIMIT ', (GREATEST(pg, 1) - 1) * 50, ', 50');
+  PREPARE st FROM @q; EXECUTE st; DEALLOCATE PREPARE st;
+END$$
+CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
+  CALL AME_PRO_DIALOG_MT('ame_mt_ven', 'Vendor', int_offset, tin_count, var_column, P1, P2)$$
+CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
+  CALL AME_PRO_DIALOG_MT('ame_mt_cus', 'Customer', int_offset, tin_count, var_column, P1, P2)$$
+CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+  CALL AME_PRO_DIALOG_MT('ame_mt_ite', 'Item', int_offset, tin_count, var_column, P1, P2)$$
+CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+  CALL AME_PRO_DIALOG_MT('ame_mt_emp', 'Employee', int_offset, tin_count, var_column, P1, P2)$$
+
+-- SYS_GEN: orders of module P1 (AP-PO, AR-SO, AR-IN) for vendor/customer P2 with status P3 (All
+-- for any), inside dat_df..dat_dt unless var_range is All. The first column is the tick box.
+CREATE PROCEDURE AME_PRO_DIALOG_ORDER(IN var_column VARCHAR(100), IN var_range VARCHAR(30), IN dat_df DATETIME, IN dat_dt DATETIME, IN P1 VARCHAR(10), IN P2 VARCHAR(50), IN P3 VARCHAR(30), IN P4 VARCHAR(50))
+BEGIN
+  SELECT 0 AS tin_pick, var_id AS `Order No`, dat_date AS `Date`, var_status AS `Status`, dou_total AS `Amount`
+  FROM (SELECT 'AP-PO' AS var_mod, var_id, dat_date, var_ven AS var_people, var_status, dou_total FROM ame_ap_po
+        UNION ALL SELECT 'AR-SO', var_id, dat_date, var_cus, var_status, dou_total FROM ame_ar_so
+        UNION ALL SELECT 'AR-IN', var_id, dat_date, var_cus, var_status, dou_total FROM ame_ar_in) o
+  WHERE var_mod = P1 AND var_people = P2 AND (P3 = 'All' OR var_status = P3)
+    AND (var_range = 'All' OR DATE(dat_date) BETWEEN DATE(dat_df) AND DATE(dat_dt))
+  ORDER BY dat_date, var_id;
+END$$
+DELIMITER ;
+
+-- MyTree favorites: one row per user and screen, int_sort is the place in its group.
+INSERT INTO ame_sys_adapter VALUES ('SYS_FEV', 'ame_sys_menu_fev', 1);
+CREATE TABLE ame_sys_menu_fev (var_name VARCHAR(50), var_uid VARCHAR(50), var_text VARCHAR(100), int_sort INT, var_tag VARCHAR(50), var_status VARCHAR(30), PRIMARY KEY (var_uid, var_name, var_tag));
+-- The screens a user can add to favorites (the example's MyTree and ctrHome list them).
+CREATE TABLE ame_sys_menu (var_cat VARCHAR(20), var_name VARCHAR(50), var_text VARCHAR(100), var_tag VARCHAR(50), var_status VARCHAR(30), int_sort INT, PRIMARY KEY (var_name, var_tag));
+INSERT INTO ame_sys_menu VALUES ('GL', 'GL_JE', 'Make Journal Entry', 'GL_JE', 'Transactions', 1),
+  ('GL', 'POST', 'Post Transactions', 'POST', 'Transactions', 2), ('GL', 'MT_ACC', 'Chart of Accounts', 'MT_ACC', 'Maintain', 3),
+  ('GL', 'MT_CLA', 'Classes', 'MT_CLA', 'Maintain', 4), ('GL', 'GL_SET', 'GL Settings', 'GL_SET', 'Setting', 5),
+  ('AP', 'AP_IN', 'Vendor Invoice', 'AP_IN', 'Transactions', 6), ('AP', 'AP_PY', 'Vendor Payment', 'AP_PY', 'Transactions', 7),
+  ('AP', 'MT_VEN', 'Vendors', 'MT_VEN', 'Maintain', 8);
+DELIMITER $$
+-- Adds screen P1/P2 at the end of user P3's favorites of its group.
+CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3 VARCHAR(50))
+  INSERT IGNORE INTO ame_sys_menu_fev (var_name, var_uid, var_text, int_sort, var_tag, var_status)
+  SELECT var_name, P3, var_text, (SELECT COUNT(*) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status), var_tag, var_status
+  FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2$$
+DELIMITER ;
