@@ -49,7 +49,7 @@ Module Example
         Middle.Controls.AddRange({H, Home})
 
         ' ctrCustomTree: a branch that opens and closes, and an open-windows item.
-        Dim CT As New ctrCustomTree With {.Dock = DockStyle.Left, .Width = 200, .ItemHeight = 30, .SubMenuSpace = 15}
+        Dim CT As New ctrCustomTree With {.Dock = DockStyle.Left, .Width = 200, .ItemHeight = 30, .SubMenuSpace = 15, .ShowCheckBox = False}
         CT.AddItem("", "OW", "Open Windows", "", "", "", "", False, "")
         CT.AddItem("OW", "EXAMPLE", "This example", "", "", "", "", True, "1")
         CT.AddItem("", "GL", "General Ledger", "", "", "", "", False, "")
@@ -86,11 +86,13 @@ Module Example
         AddHandler TB.MyKeyUp, Sub(s, e) Say("CustomTextBox: " & s.Text)
 
         ' CustomDataGridView: tick column with a header check box, a CalendarColumn, number columns.
-        Dim D As New CustomDataGridView With {.Size = New Size(640, 190), .IsDisplayRowNumber = True}
+        Dim D As New CustomDataGridView With {.Size = New Size(640, 190), .IsDisplayRowNumber = True, .Anchor = AnchorStyles.None}
         GridHeader(D, {"", "Date", "Item", "Qty", "Amount"}, {4, 12, 20, 8, 12}, {"", "Date"}, {ColumnType.CheckBox, ColumnType.DateTimePicker})
         D.IsNumberIntegerIndex = {3} : D.IsNumberIntegerFormatIndex = {"N0"}
         D.IsNumberDoubleIndex = {4} : D.IsNumberDoubleFormatIndex = {"N2"}
-        For Each r As DataRow In GetTable("ame_mt_ite", "var_name", "var_id").Rows : D.Rows.Add(False, Today, r(0), 1, 10) : Next
+        For Each r As DataRow In GetTable("ame_mt_ite", "var_name", "var_id").Rows
+            Dim Row As New DataGridViewRow : Row.CreateCells(D, False, Today, r(0), 1, 10) : D.Rows.Add(Row)
+        Next
         AddHandler D.CellValueChanged, Sub(s, e) If e.RowIndex >= 0 Then Say("CustomDataGridView row " & e.RowIndex + 1 & " " & D.Columns(e.ColumnIndex).HeaderText & " = " & D(e.ColumnIndex, e.RowIndex).FormattedValue)
 
         ' Optional fields of vendor V001 on a tab page.

@@ -74,15 +74,16 @@ Public Class CustomDataGridView : Inherits DataGridView
         Me.ShowEditingIcon = False
         Me.BackgroundColor = Color.White
         Me.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
-        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft}
+        ' Mono fills no unset colour of these styles from the defaults, so the colours are given.
+        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft, .ForeColor = SystemColors.ControlText}
         Me.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.RowHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
         Me.BorderStyle = BorderStyle.Fixed3D
         Me.RowTemplate.Height = 23
         Me.GridColor = SystemColors.Control
-        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText}
         Me.RowHeadersDefaultCellStyle.Padding = New System.Windows.Forms.Padding(10, 0, 0, 0)
-        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText, .BackColor = SystemColors.Window, .SelectionForeColor = SystemColors.HighlightText, .SelectionBackColor = SystemColors.Highlight}
         ' The index and format arrays start empty so the Length checks never meet Nothing.
         att_IsNumberIntegerFormatIndex = {}
         att_IsNumberDoubleFormatIndex = {}
@@ -333,9 +334,9 @@ Public Class CustomDataGridView : Inherits DataGridView
         If att_IsRowNumber Then
             Using B As New SolidBrush(Color.Black)
                 ' The number is RowIndex + 1, drawn 12 px in and centred on the measured text
-                ' height.
-                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), e.InheritedRowStyle.Font).Height) / 2)
-                e.Graphics.DrawString((e.RowIndex + 1), e.InheritedRowStyle.Font, B, P)
+                ' height. Mono hands shared rows a style without a font: the grid's font is used then.
+                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font)).Height) / 2)
+                e.Graphics.DrawString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font), B, P)
             End Using
         End If
         Using BCurrent As New SolidBrush(Color.Black)

@@ -278,3 +278,5 @@ CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3
   SELECT var_name, P3, var_text, (SELECT COUNT(*) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status), var_tag, var_status
   FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2$$
 DELIMITER ;
+INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
+  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
