@@ -91,7 +91,7 @@ Module Example
         D.IsNumberIntegerIndex = {3} : D.IsNumberIntegerFormatIndex = {"N0"}
         D.IsNumberDoubleIndex = {4} : D.IsNumberDoubleFormatIndex = {"N2"}
         For Each r As DataRow In GetTable("ame_mt_ite", "var_name", "var_id").Rows
-            Dim Row As New DataGridViewRow : Row.CreateCells(D, False, Today, r(0), 1, 10) : D.Rows.Add(Row)
+            Dim Row As New DataGridViewRow : Row.CreateCells(D, False, Today, r(0), 1, 10.0) : D.Rows.Add(Row)
         Next
         AddHandler D.CellValueChanged, Sub(s, e) If e.RowIndex >= 0 Then Say("CustomDataGridView row " & e.RowIndex + 1 & " " & D.Columns(e.ColumnIndex).HeaderText & " = " & D(e.ColumnIndex, e.RowIndex).FormattedValue)
 

@@ -209,8 +209,8 @@ Public Class CustomDataGridView : Inherits DataGridView
         ElseIf e.KeyCode = Keys.Tab Then
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
-                ' one cell right.
-                Dim LastColInSelectedCells As Integer = Me.Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None).Index
+                ' one cell right. (Mono's GetLastColumn finds no column by the Visible state.)
+                Dim LastColInSelectedCells As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Last.Index
                 If Me.CurrentCell.ColumnIndex = LastColInSelectedCells Then
                     ProcessTabKey(e.KeyData) : Return True
                 Else
