@@ -84,10 +84,9 @@ CREATE TABLE ame_mt_of_value (int_id INT AUTO_INCREMENT PRIMARY KEY, var_modid V
   int_ofid INT, var_value VARCHAR(255));
 CREATE TABLE ame_mt_of_list (int_id INT AUTO_INCREMENT PRIMARY KEY, int_ofid INT, var_value VARCHAR(100), var_name VARCHAR(255));
 
--- stock on hand (MyLoadQOH) and what marks a code as used (SysInUsed)
+-- stock on hand (MyLoadQOH) and payment terms (SysDueDate)
 CREATE TABLE ame_ic_qoh (var_iteid VARCHAR(50), var_locid VARCHAR(50), dou_qty DOUBLE DEFAULT 0, dou_cost DOUBLE DEFAULT 0,
   PRIMARY KEY (var_iteid, var_locid));
-CREATE TABLE ame_sys_used (var_modid VARCHAR(50), var_table VARCHAR(64), var_column VARCHAR(64));
 CREATE TABLE ame_mt_term (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(100), int_days INT DEFAULT 0);
 
 DELIMITER $$
@@ -169,26 +168,12 @@ BEGIN
   SELECT COALESCE(SUM(dou_qty), 0), COALESCE(SUM(dou_qty * dou_cost), 0) FROM ame_ic_qoh WHERE var_iteid = P1;
 END$$
 
--- 1 when code P2 of master P1 is used in a table listed in ame_sys_used
+-- 1 when code P2 of master P1 (MT_ACC, MT_CLA) is used on a journal line
 CREATE FUNCTION AME_FUN_SYS_USED(P1 VARCHAR(50), P2 VARCHAR(100)) RETURNS INT
 READS SQL DATA
 BEGIN
-  DECLARE done INT DEFAULT 0;
-  DECLARE t, c VARCHAR(64);
-  DECLARE n INT DEFAULT 0;
-  DECLARE cur CURSOR FOR SELECT var_table, var_column FROM ame_sys_used WHERE var_modid = P1;
-  DECLARE CONTINUE HANDLER FOR NOT FOUND SET done = 1;
-  OPEN cur;
-  l: LOOP
-    FETCH cur INTO t, c;
-    IF done THEN LEAVE l; END IF;
-    IF t = 'ame_gl_je_det' AND c = 'var_accid' THEN
-      SELECT COUNT(0) INTO n FROM ame_gl_je_det WHERE var_accid = P2;
-    END IF;
-    IF n > 0 THEN RETURN 1; END IF;
-  END LOOP;
-  CLOSE cur;
-  RETURN 0;
+  RETURN CASE P1 WHEN 'MT_ACC' THEN EXISTS (SELECT 1 FROM ame_gl_je_det WHERE var_accid = P2)
+                 WHEN 'MT_CLA' THEN EXISTS (SELECT 1 FROM ame_gl_je_det WHERE var_claid = P2) ELSE 0 END;
 END$$
 
 -- the due date of a document dated P2 under payment term P1
@@ -199,84 +184,341 @@ BEGIN
 END$$
 DELIMITER ;
 
--- ---------------------------------------------------------------------------------------------
--- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
--- picker SYS_GEN, and MyTree's favorites.
--- ---------------------------------------------------------------------------------------------
-CREATE TABLE ame_mt_ven (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
-CREATE TABLE ame_mt_cus (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
-CREATE TABLE ame_mt_ite (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(200), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
-INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
-INSERT INTO ame_mt_ite VALUES ('I001', 'A4 Paper Box', 0), ('I002', 'Office Chair', 0), ('I003', 'Desk Lamp', 0);
+-- == journal entry (GL_JE): entries, accounts, classes, currencies, rates, prefixes, dialogs ==
+-- tin_def marks the home currency (TINYINT(1) reads as a Boolean)
+CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_name VARCHAR(100), int_dec_amt INT DEFAULT 2,
+  int_dec_rate INT DEFAULT 6, tin_def TINYINT(1) DEFAULT 0);
+INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0);
+-- dou_rate: home currency for one unit of var_cur, in module var_mod (AP, AR, CB, GL), from dat_date on
+CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE, dou_rate DOUBLE,
+  PRIMARY KEY (var_cur, var_mod, dat_date));
+INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1);
+CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
+INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
+  ('4000', 'Sales', 'USD'), ('6000', 'Expenses', 'USD'), ('7900', 'Rounding Difference', 'USD');
+CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
+INSERT INTO ame_mt_cla (var_id, var_name) VALUES ('HQ', 'Head Office');
+INSERT INTO ame_sys_config VALUES ('GAINLOSS-ROU', '7900');
 
-CREATE TABLE ame_ap_po (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_ven VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
-CREATE TABLE ame_ar_so (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_cus VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
-CREATE TABLE IF NOT EXISTS ame_ar_in (var_id VARCHAR(50) PRIMARY KEY, dat_date DATETIME, var_cus VARCHAR(50), var_status VARCHAR(30), dou_total DOUBLE);
-INSERT INTO ame_ap_po VALUES ('PO-0001', CURDATE() - INTERVAL 20 DAY, 'V001', 'Open', 450),
-  ('PO-0002', CURDATE() - INTERVAL 5 DAY, 'V001', 'Open', 1200.5), ('PO-0003', CURDATE() - INTERVAL 40 DAY, 'V001', 'Fully Received', 300),
-  ('PO-0004', CURDATE(), 'V002', 'Open', 2500);
-INSERT INTO ame_ar_so VALUES ('SO-0001', CURDATE() - INTERVAL 3 DAY, 'C001', 'Open', 980), ('SO-0002', CURDATE(), 'C002', 'Close - Won', 150);
+CREATE TABLE ame_gl_je (int_jid INT PRIMARY KEY, var_modid VARCHAR(20), var_doctype VARCHAR(50), var_docid VARCHAR(50),
+  var_ref VARCHAR(100), var_desc VARCHAR(255), var_status VARCHAR(20) DEFAULT 'Open', dat_date DATETIME,
+  var_prefix VARCHAR(20), var_acctype VARCHAR(10), var_cur VARCHAR(10), dou_rate DOUBLE, dou_rate1 DOUBLE,
+  dou_tamt DOUBLE, dou_tnet DOUBLE, dou_funamt DOUBLE, dou_funnet DOUBLE, var_create VARCHAR(50), dat_create DATETIME,
+  var_modify VARCHAR(50), dat_modify DATETIME, var_post VARCHAR(50), dat_post DATETIME);
+-- amounts are signed: debit positive, credit negative
+CREATE TABLE ame_gl_je_det (int_jid INT, int_line INT, var_accid VARCHAR(50), dat_date DATETIME, var_desc VARCHAR(255),
+  var_rem VARCHAR(255), var_drcr VARCHAR(2), dou_amt DOUBLE, dou_funamt DOUBLE, var_claid VARCHAR(50),
+  PRIMARY KEY (int_jid, int_line));
+INSERT INTO ame_sys_adapter VALUES ('GL_JE', 'ame_gl_je_det', 1);
+
+-- document numbers: one prefix per module
+CREATE TABLE ame_sys_prefix (var_modid VARCHAR(20) PRIMARY KEY, var_format VARCHAR(20), int_next INT DEFAULT 1);
+INSERT INTO ame_sys_prefix (var_modid, var_format) VALUES ('GL-JE', 'JE');
+
+INSERT INTO ame_sys_grid (var_modid, var_type, var_id, var_desc, var_deckey, int_width, tin_readonly, tin_showbutton, int_sortor) VALUES
+  ('GL-JE', 'GL-JE', 0, 'Account Id', '-1', 8, 0, 1, 0), ('GL-JE', 'GL-JE', 1, 'Account Name', '-1', 18, 1, 0, 1),
+  ('GL-JE', 'GL-JE', 2, 'Date', '-1', 9, 0, 0, 2), ('GL-JE', 'GL-JE', 3, 'DR/CR', '-1', 5, 1, 0, 3),
+  ('GL-JE', 'GL-JE', 4, 'Class Id', '-1', 7, 0, 1, 4), ('GL-JE', 'GL-JE', 5, 'Debit', 'DEC_AMT', 10, 0, 0, 5),
+  ('GL-JE', 'GL-JE', 6, 'Credit', 'DEC_AMT', 10, 0, 0, 6), ('GL-JE', 'GL-JE', 7, 'Description', '-1', 18, 0, 0, 7),
+  ('GL-JE', 'GL-JE', 8, 'Remark', '-1', 12, 0, 0, 8), ('GL-JE', 'GL-JE', 9, 'Debit (Fun. Currency)', 'DEC_AMT', 11, 1, 0, 9),
+  ('GL-JE', 'GL-JE', 10, 'Credit (Fun. Currency)', 'DEC_AMT', 11, 1, 0, 10);
+
+-- the search dialogs: the Search By list (;-separated) and whether a date range applies
+CREATE TABLE ame_sys_dialog (var_id VARCHAR(64) PRIMARY KEY, var_column VARCHAR(255), var_range VARCHAR(10) DEFAULT '');
+INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_GL_JE', 'Entry No;Reference;Description;Status', 'Y'),
+  ('AME_PRO_DIALOG_GL_JE_1', 'Source Entry No;Source;Entry No', ''),
+  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', '');
 
 DELIMITER $$
--- The four finders share one body: rows of var_tbl matching P1 (in the Search By column, or in
--- id and name for All), active ones only when P2 is TRUE, 50 to a page. tin_count 1 and 2 give
--- page 1, 3 the page int_offset, 4 the last page. First result: row to preselect, page shown.
-CREATE PROCEDURE AME_PRO_DIALOG_MT(IN var_tbl VARCHAR(30), IN var_label VARCHAR(30), IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
+-- P1 currency ('' = home) in module P2 on date P3: decimals, rate (home per unit) and whether it is the home currency
+CREATE PROCEDURE AME_PRO_LOAD_CUR_RATE_DEC_NEW(IN P1 VARCHAR(10), IN P2 VARCHAR(10), IN P3 DATE)
 BEGIN
-  DECLARE n, pg INT;
-  DROP TEMPORARY TABLE IF EXISTS tmp_dialog_mt;
-  SET @q = CONCAT('CREATE TEMPORARY TABLE tmp_dialog_mt AS SELECT var_id, var_name, tin_inactive FROM ', var_tbl);
-  PREPARE st FROM @q; EXECUTE st; DEALLOCATE PREPARE st;
-  SET P1 = CONCAT('%', IFNULL(P1, ''), '%');
-  DELETE FROM tmp_dialog_mt WHERE (P2 = 'TRUE' AND tin_inactive = 1) OR NOT (CASE
-    WHEN var_column LIKE '% Id' THEN var_id LIKE P1 WHEN var_column LIKE '% Name' THEN var_name LIKE P1
-    ELSE var_id LIKE P1 OR var_name LIKE P1 END);
-  SELECT COUNT(*) INTO n FROM tmp_dialog_mt;
-  SET pg = CASE WHEN n = 0 THEN 0 WHEN tin_count = 4 THEN CEIL(n / 50) WHEN tin_count = 3 THEN LEAST(GREATEST(int_offset, 1), CEIL(n / 50)) ELSE 1 END;
-  SELECT -1 AS tin_row, pg AS int_page;
-  SET @q = CONCAT('SELECT var_id AS `', var_label, ' Id`, var_name AS `', var_label, ' Name` FROM tmp_dialog_mt ORDER BY var_id LIMIT ', (GREATEST(pg, 1) - 1) * 50, ', 50');
-  PREPARE st FROM @q; EXECUTE st; DEALLOCATE PREPARE st;
+  DECLARE r DOUBLE DEFAULT COALESCE((SELECT dou_rate FROM ame_mt_exc_rat WHERE var_cur = P1 AND var_mod = P2 AND dat_date <= P3
+    ORDER BY dat_date DESC LIMIT 1), 1);
+  SELECT var_id AS C_CUR, int_dec_amt AS C_DEC_AMT, int_dec_rate AS C_DEC_RATE, IF(tin_def, 1, r) AS C_RATE,
+         IF(tin_def, 1, r) AS C_VALUE, 'Foreign To Home' AS C_TYPE, tin_def AS C_DEF
+    FROM ame_mt_cur WHERE var_id = P1 OR (P1 = '' AND tin_def = 1);
 END$$
-CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
-  CALL AME_PRO_DIALOG_MT('ame_mt_ven', 'Vendor', int_offset, tin_count, var_column, P1, P2)$$
-CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10))
-  CALL AME_PRO_DIALOG_MT('ame_mt_cus', 'Customer', int_offset, tin_count, var_column, P1, P2)$$
-CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
-  CALL AME_PRO_DIALOG_MT('ame_mt_ite', 'Item', int_offset, tin_count, var_column, P1, P2)$$
-CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count TINYINT, IN var_column VARCHAR(100), IN P1 VARCHAR(200), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
-  CALL AME_PRO_DIALOG_MT('ame_mt_emp', 'Employee', int_offset, tin_count, var_column, P1, P2)$$
 
--- SYS_GEN: orders of module P1 (AP-PO, AR-SO, AR-IN) for vendor/customer P2 with status P3 (All
--- for any), inside dat_df..dat_dt unless var_range is All. The first column is the tick box.
-CREATE PROCEDURE AME_PRO_DIALOG_ORDER(IN var_column VARCHAR(100), IN var_range VARCHAR(30), IN dat_df DATETIME, IN dat_dt DATETIME, IN P1 VARCHAR(10), IN P2 VARCHAR(50), IN P3 VARCHAR(30), IN P4 VARCHAR(50))
+CREATE PROCEDURE AME_PRO_SYS_PREFIX_CUSTOM()
 BEGIN
-  SELECT 0 AS tin_pick, var_id AS `Order No`, dat_date AS `Date`, var_status AS `Status`, dou_total AS `Amount`
-  FROM (SELECT 'AP-PO' AS var_mod, var_id, dat_date, var_ven AS var_people, var_status, dou_total FROM ame_ap_po
-        UNION ALL SELECT 'AR-SO', var_id, dat_date, var_cus, var_status, dou_total FROM ame_ar_so
-        UNION ALL SELECT 'AR-IN', var_id, dat_date, var_cus, var_status, dou_total FROM ame_ar_in) o
-  WHERE var_mod = P1 AND var_people = P2 AND (P3 = 'All' OR var_status = P3)
-    AND (var_range = 'All' OR DATE(dat_date) BETWEEN DATE(dat_df) AND DATE(dat_dt))
-  ORDER BY dat_date, var_id;
+  SELECT var_modid AS `Module Id`, var_format AS `Format` FROM ame_sys_prefix;
+END$$
+
+CREATE FUNCTION AME_FUN_PREFIX_CUSTOM_DEF(P1 VARCHAR(50), P2 VARCHAR(20)) RETURNS VARCHAR(20)
+READS SQL DATA
+BEGIN
+  RETURN (SELECT var_modid FROM ame_sys_prefix WHERE var_modid = P2);
+END$$
+
+-- the next document number of prefix P1; P3 = 1 takes it
+CREATE FUNCTION AME_FUN_PREFIX_CUSTOM(P1 VARCHAR(20), P2 VARCHAR(20), P3 INT) RETURNS VARCHAR(50)
+MODIFIES SQL DATA
+BEGIN
+  DECLARE s VARCHAR(50);
+  SELECT CONCAT(var_format, LPAD(int_next, 5, '0')) INTO s FROM ame_sys_prefix WHERE var_modid = P1;
+  IF P3 = 1 THEN UPDATE ame_sys_prefix SET int_next = int_next + 1 WHERE var_modid = P1; END IF;
+  RETURN s;
+END$$
+
+-- the lines of entry P3 in the grid's column order
+CREATE PROCEDURE AME_PRO_LOAD_DETAIL(IN P1 VARCHAR(20), IN P2 VARCHAR(50), IN P3 INT)
+BEGIN
+  SELECT D.var_accid, A.var_name, D.dat_date, UPPER(D.var_drcr), D.var_claid, GREATEST(D.dou_amt, 0), GREATEST(-D.dou_amt, 0),
+         D.var_desc, D.var_rem, GREATEST(D.dou_funamt, 0), GREATEST(-D.dou_funamt, 0)
+    FROM ame_gl_je_det D LEFT JOIN ame_mt_acc A ON A.var_id = D.var_accid WHERE D.int_jid = P3 ORDER BY D.int_line;
+END$$
+
+CREATE PROCEDURE AME_LOAD_DEF_ACC(IN P1 VARCHAR(50))
+BEGIN
+  SELECT var_name FROM ame_sys_config WHERE var_id = P1;
+END$$
+
+CREATE PROCEDURE AME_PRO_POST_GL_JE_1(IN P1 INT, IN P2 VARCHAR(50))
+BEGIN
+  UPDATE ame_gl_je SET var_status = 'Posted', var_post = P2, dat_post = NOW() WHERE int_jid = P1 AND var_status = 'Open';
+END$$
+
+-- P3 = 1 reposts, P3 = 0 deletes the posting
+CREATE PROCEDURE AME_PRO_POST_GL_JE_2(IN P1 INT, IN P2 VARCHAR(50), IN P3 INT)
+BEGIN
+  UPDATE ame_gl_je SET var_status = IF(P3 = 1, 'Posted', 'Open'), var_post = P2, dat_post = NOW()
+   WHERE int_jid = P1 AND var_status = 'Posted';
+END$$
+
+-- 1: a line without an active account, 2: not in balance, 0: valid
+CREATE FUNCTION AME_FUN_VALID_GL_JE(P1 INT) RETURNS INT
+READS SQL DATA
+BEGIN
+  IF EXISTS (SELECT 0 FROM ame_gl_je_det D LEFT JOIN ame_mt_acc A ON A.var_id = D.var_accid AND A.tin_inactive = 0
+             WHERE D.int_jid = P1 AND A.var_id IS NULL) THEN RETURN 1; END IF;
+  IF (SELECT ROUND(COALESCE(SUM(dou_amt), 0), 6) FROM ame_gl_je_det WHERE int_jid = P1) <> 0 THEN RETURN 2; END IF;
+  RETURN 0;
+END$$
+
+CREATE PROCEDURE AME_PRO_LOAD_DIALOG(IN P1 VARCHAR(64))
+BEGIN
+  SELECT var_column, var_range FROM ame_sys_dialog WHERE var_id = P1;
+  SELECT MAKEDATE(YEAR(CURDATE()), 1), CURDATE();
+END$$
+
+-- pages the rows a dialog procedure put in t_dialog (n: row number, k: key), 20 a page. tin_count 1: the
+-- page of key P1, 2: search, 3: page int_offset, 4: last page. First result: row to select, page.
+CREATE PROCEDURE ame_dialog_page(IN int_offset INT, IN tin_count INT, IN P1 VARCHAR(100))
+BEGIN
+  DECLARE cnt, pos, pg INT;
+  SELECT COUNT(0), COALESCE(MIN(IF(k = P1, n, NULL)), 0) INTO cnt, pos FROM t_dialog;
+  SET pg = CASE tin_count WHEN 1 THEN CEIL(pos / 20) WHEN 3 THEN int_offset WHEN 4 THEN CEIL(cnt / 20) ELSE 1 END;
+  SET pg = LEAST(GREATEST(pg, 1), GREATEST(CEIL(cnt / 20), 1));
+  SELECT IF(tin_count = 1 AND pos > 0, (pos - 1) % 20, -1) AS tin_row, pg AS int_page;
+  DELETE FROM t_dialog WHERE n <= (pg - 1) * 20 OR n > pg * 20;
+  ALTER TABLE t_dialog DROP COLUMN n, DROP COLUMN k;
+  SELECT * FROM t_dialog;
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_GL_JE(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN var_range VARCHAR(50),
+  IN dat_df DATE, IN dat_dt DATE, IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY int_jid) AS n, CAST(int_jid AS CHAR) AS k, CAST(int_jid AS CHAR) AS `Entry No`,
+         dat_date AS `Date`, var_modid AS `Source`, var_docid AS `Source Entry No`, var_ref AS `Reference`,
+         var_desc AS `Description`, var_status AS `Status`, dou_tamt AS `Amount`
+    FROM ame_gl_je
+   WHERE (var_range = 'All' OR DATE(dat_date) BETWEEN dat_df AND dat_dt)
+     AND (tin_count = 1 OR CASE var_column WHEN 'Reference' THEN var_ref WHEN 'Description' THEN var_desc
+          WHEN 'Status' THEN var_status ELSE int_jid END LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- entries that come from the documents of other modules
+CREATE PROCEDURE AME_PRO_DIALOG_GL_JE_1(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY int_jid) AS n, CAST(int_jid AS CHAR) AS k, CAST(int_jid AS CHAR) AS `Entry No`,
+         var_docid AS `Source Entry No`, var_modid AS `Source`, dat_date AS `Date`, var_status AS `Status`, dou_tamt AS `Amount`
+    FROM ame_gl_je
+   WHERE var_modid <> 'GL-JE' AND (tin_count = 1 OR CASE var_column WHEN 'Source' THEN var_modid
+          WHEN 'Entry No' THEN int_jid ELSE var_docid END LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_ACC(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Account Id`, var_name AS `Account Name`,
+         var_cur AS `Currency`
+    FROM ame_mt_acc
+   WHERE tin_inactive = 0 AND (tin_count = 1 OR CASE var_column WHEN 'Account Name' THEN var_name
+          WHEN 'Currency' THEN var_cur ELSE var_id END LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_CLA(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Class Id`, var_name AS `Class Name`
+    FROM ame_mt_cla
+   WHERE tin_inactive = 0 AND (tin_count = 1 OR IF(var_column = 'Class Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
 DELIMITER ;
 
--- MyTree favorites: one row per user and screen, int_sort is the place in its group.
-INSERT INTO ame_sys_adapter VALUES ('SYS_FEV', 'ame_sys_menu_fev', 1);
-CREATE TABLE ame_sys_menu_fev (var_name VARCHAR(50), var_uid VARCHAR(50), var_text VARCHAR(100), int_sort INT, var_tag VARCHAR(50), var_status VARCHAR(30), PRIMARY KEY (var_uid, var_name, var_tag));
--- The screens a user can add to favorites (the example's MyTree and ctrHome list them).
-CREATE TABLE ame_sys_menu (var_cat VARCHAR(20), var_name VARCHAR(50), var_text VARCHAR(100), var_tag VARCHAR(50), var_status VARCHAR(30), int_sort INT, PRIMARY KEY (var_name, var_tag));
+-- ============================================================================================
+-- Sibling module documents (stand-ins of Lib1..Lib4, POS; read by GL_JE's source documents,
+-- POST and the posting procedures): one layout for every document table, status Open / Posted /
+-- Deleted, var_post/dat_post stamp the posting; var_ref is the document this one was made from
+-- or applies to. Supplier (tin_type 0) and customer (1) refunds share ame_refund.
+-- ============================================================================================
+CREATE TABLE ame_ap_in (var_id VARCHAR(30) PRIMARY KEY, dat_date DATETIME, var_type VARCHAR(50),
+  var_ven_cus VARCHAR(30), var_ref VARCHAR(30), var_cur VARCHAR(10), dou_amt DOUBLE DEFAULT 0,
+  var_remark VARCHAR(255), var_status VARCHAR(10) DEFAULT 'Open', var_create VARCHAR(30),
+  dat_create DATETIME, var_post VARCHAR(30), dat_post DATETIME);
+CREATE TABLE ame_ap_ret LIKE ame_ap_in;
+CREATE TABLE ame_ap_dn LIKE ame_ap_in;
+CREATE TABLE ame_ap_py LIKE ame_ap_in;
+CREATE TABLE ame_ar_in LIKE ame_ap_in;
+CREATE TABLE ame_ar_ret LIKE ame_ap_in;
+CREATE TABLE ame_ar_cn LIKE ame_ap_in;
+CREATE TABLE ame_ar_py LIKE ame_ap_in;
+CREATE TABLE ame_ic_tf LIKE ame_ap_in;
+CREATE TABLE ame_ic_iu LIKE ame_ap_in;
+CREATE TABLE ame_ic_icuom LIKE ame_ap_in;
+CREATE TABLE ame_ic_ip LIKE ame_ap_in;
+CREATE TABLE ame_ic_ia LIKE ame_ap_in;
+CREATE TABLE ame_cb_car LIKE ame_ap_in;
+CREATE TABLE ame_cb_cac LIKE ame_ap_in;
+CREATE TABLE pos_ar_in LIKE ame_ap_in;
+CREATE TABLE pos_card_tran LIKE ame_ap_in;
+ALTER TABLE pos_card_tran CHANGE dat_date datt_date DATETIME;
+CREATE TABLE ame_refund LIKE ame_ap_in;
+ALTER TABLE ame_refund ADD tin_type TINYINT DEFAULT 0;
+CREATE VIEW ame_ap_rf AS SELECT * FROM ame_refund WHERE tin_type = 0;
+CREATE VIEW ame_ar_rf AS SELECT * FROM ame_refund WHERE tin_type = 1;
+
+-- Item lines of the documents that move stock (var_mod is the module id, AP-IN ... POS-AR-IN);
+-- dou_qty is the stock change the posting makes: + in, - out. dou_qoh is the quantity on hand.
+CREATE TABLE ame_doc_det (var_mod VARCHAR(20), var_id VARCHAR(30), int_line INT, var_item VARCHAR(30),
+  dou_qty DOUBLE DEFAULT 0, PRIMARY KEY (var_mod, var_id, int_line));
+CREATE TABLE ame_mt_ite (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), dou_qoh DOUBLE DEFAULT 0);
+
+-- Masters written by MT_ACC, MT_CLA and MT_EXC_RAT (the journal entry's own definitions come first)
+CREATE TABLE IF NOT EXISTS ame_mt_acc (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100),
+  var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS ame_mt_cla (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100),
+  tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE,
+  dou_rate DOUBLE, PRIMARY KEY (var_cur, var_mod, dat_date));
+-- == alert server: reminders ==
+-- what waits for user P1: the Open documents POST lists (the alert server's REM count)
+DELIMITER $$
+CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
+BEGIN
+  SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+END$$
+DELIMITER ;
+-- ============================================================================================
+-- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
+-- picker SYS_GEN (AP-PO, AR-SO and AR-IN orders), MyTree's favorites and the menu they come from.
+-- ============================================================================================
+CREATE TABLE ame_mt_ven (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_cus LIKE ame_mt_ven;
+INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
+INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
+INSERT INTO ame_mt_ite (var_id, var_name) VALUES ('I001', 'A4 Paper Box'), ('I002', 'Office Chair'), ('I003', 'Desk Lamp');
+INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
+  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
+INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_MT_VEN', 'Vendor Id;Vendor Name', ''), ('AME_PRO_DIALOG_MT_CUS', 'Customer Id;Customer Name', ''),
+  ('AME_PRO_DIALOG_MT_ITE', 'Item Id;Item Name', ''), ('AME_PRO_DIALOG_MT_EMP', 'Employee Id;Employee Name', '');
+
+-- purchase and sales orders (statuses as SYS_GEN lists them)
+CREATE TABLE ame_ap_po (var_id VARCHAR(30) PRIMARY KEY, dat_date DATETIME, var_ven_cus VARCHAR(30), dou_amt DOUBLE DEFAULT 0,
+  var_status VARCHAR(30) DEFAULT 'Open');
+CREATE TABLE ame_ar_so LIKE ame_ap_po;
+INSERT INTO ame_ap_po VALUES ('PO-0001', CURDATE() - INTERVAL 20 DAY, 'V001', 450, 'Open'),
+  ('PO-0002', CURDATE() - INTERVAL 5 DAY, 'V001', 1200.5, 'Open'), ('PO-0003', CURDATE() - INTERVAL 40 DAY, 'V001', 300, 'Fully Received'),
+  ('PO-0004', CURDATE(), 'V002', 2500, 'Open');
+INSERT INTO ame_ar_so VALUES ('SO-0001', CURDATE() - INTERVAL 3 DAY, 'C001', 980, 'Open'), ('SO-0002', CURDATE(), 'C002', 150, 'Close - Won');
+
+DELIMITER $$
+-- P2 TRUE: active ones only
+CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Vendor Id`, var_name AS `Vendor Name`
+    FROM ame_mt_ven
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Vendor Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Customer Id`, var_name AS `Customer Name`
+    FROM ame_mt_cus
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Customer Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Item Id`, var_name AS `Item Name`, dou_qoh AS `On Hand`
+    FROM ame_mt_ite
+   WHERE tin_count = 1 OR IF(var_column = 'Item Name', var_name, var_id) LIKE CONCAT('%', P1, '%');
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Employee Id`, var_name AS `Employee Name`
+    FROM ame_mt_emp
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Employee Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- SYS_GEN: orders of module P1 for vendor/customer P2 with status P3 (All: any), inside dat_df..dat_dt
+-- unless var_range is All; the first column is the tick box.
+CREATE PROCEDURE AME_PRO_DIALOG_ORDER(IN var_column VARCHAR(50), IN var_range VARCHAR(50), IN dat_df DATETIME, IN dat_dt DATETIME,
+  IN P1 VARCHAR(10), IN P2 VARCHAR(30), IN P3 VARCHAR(30), IN P4 VARCHAR(30))
+BEGIN
+  SELECT 0 AS tin_pick, var_id AS `Order No`, dat_date AS `Date`, var_status AS `Status`, dou_amt AS `Amount`
+    FROM (SELECT 'AP-PO' AS var_mod, var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ap_po
+          UNION ALL SELECT 'AR-SO', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_so
+          UNION ALL SELECT 'AR-IN', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_in) o
+   WHERE var_mod = P1 AND var_ven_cus = P2 AND (P3 = 'All' OR var_status = P3)
+     AND (var_range = 'All' OR DATE(dat_date) BETWEEN DATE(dat_df) AND DATE(dat_dt))
+   ORDER BY dat_date, var_id;
+END$$
+DELIMITER ;
+
+-- the screens of the menu, and each user's favorites among them (int_sort: place in its group)
+CREATE TABLE ame_sys_menu (var_cat VARCHAR(20), var_name VARCHAR(50), var_text VARCHAR(100), var_tag VARCHAR(50),
+  var_status VARCHAR(30), int_sort INT, PRIMARY KEY (var_name, var_tag));
 INSERT INTO ame_sys_menu VALUES ('GL', 'GL_JE', 'Make Journal Entry', 'GL_JE', 'Transactions', 1),
   ('GL', 'POST', 'Post Transactions', 'POST', 'Transactions', 2), ('GL', 'MT_ACC', 'Chart of Accounts', 'MT_ACC', 'Maintain', 3),
   ('GL', 'MT_CLA', 'Classes', 'MT_CLA', 'Maintain', 4), ('GL', 'GL_SET', 'GL Settings', 'GL_SET', 'Setting', 5),
   ('AP', 'AP_IN', 'Vendor Invoice', 'AP_IN', 'Transactions', 6), ('AP', 'AP_PY', 'Vendor Payment', 'AP_PY', 'Transactions', 7),
   ('AP', 'MT_VEN', 'Vendors', 'MT_VEN', 'Maintain', 8);
+CREATE TABLE ame_sys_menu_fev (var_name VARCHAR(50), var_uid VARCHAR(50), var_text VARCHAR(100), int_sort INT, var_tag VARCHAR(50),
+  var_status VARCHAR(30), PRIMARY KEY (var_uid, var_name, var_tag));
+INSERT INTO ame_sys_adapter VALUES ('SYS_FEV', 'ame_sys_menu_fev', 1);
+
 DELIMITER $$
--- Adds screen P1/P2 at the end of user P3's favorites of its group.
+-- screen P1 (tag P2) at the end of user P3's favorites of its group
 CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3 VARCHAR(50))
+BEGIN
   INSERT IGNORE INTO ame_sys_menu_fev (var_name, var_uid, var_text, int_sort, var_tag, var_status)
-  SELECT var_name, P3, var_text, (SELECT COUNT(*) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status), var_tag, var_status
-  FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2$$
+  SELECT var_name, P3, var_text, (SELECT COUNT(0) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status),
+         var_tag, var_status
+    FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2;
+END$$
 DELIMITER ;
-INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
-  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
