@@ -36,8 +36,8 @@ Public Class AUTOPAY
                        "Operation not allowed!", MsgBoxStyle.Exclamation, AppMsg)
                 T_CASH.Focus()
                 T_CASH.SelectAll()
-                ' None keeps the dialog open; otherwise B_OK's designer result of Cancel would
-                ' close it.
+                ' None keeps the dialog open. B_OK has no result of its own: Mono closes a modal form
+                ' as soon as a button's result is set.
                 Me.DialogResult = Windows.Forms.DialogResult.None
                 Return
             End If
