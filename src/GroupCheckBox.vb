@@ -155,7 +155,8 @@ Public Class GroupCheckBox
             _listChecked.Rows.Add(CheckBox.Name, CheckBox.Text)
         Else
             Dim data = _listChecked.Rows.Cast(Of DataRow)().Where(Function(r) r("value").ToString() = CheckBox.Name And r("text").ToString() = CheckBox.Text).ToList()
-            _listChecked.Rows.Remove(data.FirstOrDefault)
+            ' RemoveCheck takes the row out before it unticks the box.
+            If data.Count > 0 Then _listChecked.Rows.Remove(data(0))
         End If
         RaiseEvent ItemCheckChange(sender, e)
     End Sub
