@@ -34,6 +34,8 @@ Module Example
                                         Home.Controls.Add(Tree.FP_TRA(i), 0, 0) : Home.Controls.Add(Tree.FP_MT(i), 0, 1) : Home.Controls.Add(Tree.FP_ST(i), 0, 2)
                                         Say("MyTree CLICK_ITEM: " & s.Text)
                                     End Sub
+        CType(Tree.Controls(0).Controls(0), MyLabel).IsSelected = True
+        Home.Controls.Add(Tree.FP_TRA(0), 0, 0) : Home.Controls.Add(Tree.FP_MT(0), 0, 1) : Home.Controls.Add(Tree.FP_ST(0), 0, 2)
         For Each M In Tree.FP_TRA.Concat(Tree.FP_MT).Concat(Tree.FP_ST).SelectMany(Function(p) p.Controls.Cast(Of Control)).Select(Function(c) c.ContextMenuStrip).Append(Tree.CMTS).Distinct
             For Each It As ToolStripItem In M.Items
                 AddHandler It.Click, Sub(s, e) Say(s.Text & ": " & s.Owner.SourceControl.Text & " - " & Cnt("ame_sys_menu_fev", "var_uid", "=", UID) & " favorites stored")
