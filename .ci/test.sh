@@ -13,6 +13,7 @@ if ! xdpyinfo -display :99 >/dev/null 2>&1; then
 fi
 mysql -uroot -h127.0.0.1 < src/lab_ame.sql
 dotnet build SYSMAIN/SYSMAIN.vbproj -nologo -v q
+dotnet build example/Example.vbproj -nologo -v q
 dotnet build tests/CustomClass.Tests/CustomClass.Tests.vbproj -nologo -v q
 cd tests/CustomClass.Tests/bin/Debug/net48
 MONO_IOMAP=all DISPLAY=:99 mono xunit.console.exe CustomClass.Tests.dll -noappdomain | tee /tmp/xunit.out
