@@ -202,9 +202,10 @@ Public Class CustomDataGridView : Inherits DataGridView
 
     Protected Overrides Function ProcessDataGridViewKey(ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
         If e.KeyCode = Keys.Enter Then
-            ' Enter is swallowed and sent on as F12. ProcessDialogKey does the same, so both the
-            ' grid path and the editing-control path map it.
-            SendKeys.Send("{F12}") : Return True
+            ' Enter is swallowed and raised on the grid as an F12 key-down (under Mono SendKeys
+            ' reaches no grid). ProcessDialogKey does the same, so both the grid path and the
+            ' editing-control path map it.
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf e.KeyCode = Keys.Tab Then
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
@@ -236,7 +237,7 @@ Public Class CustomDataGridView : Inherits DataGridView
     End Function
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         If keyData = Keys.Enter Then
-            SendKeys.Send("{F12}") : Return True
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf keyData = Keys.Tab Then
         End If
         Return MyBase.ProcessDialogKey(keyData)
@@ -333,9 +334,9 @@ Public Class CustomDataGridView : Inherits DataGridView
         If att_IsRowNumber Then
             Using B As New SolidBrush(Color.Black)
                 ' The number is RowIndex + 1, drawn 12 px in and centred on the measured text
-                ' height.
-                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), e.InheritedRowStyle.Font).Height) / 2)
-                e.Graphics.DrawString((e.RowIndex + 1), e.InheritedRowStyle.Font, B, P)
+                ' height. Mono hands shared rows a style without a font: the grid's font is used then.
+                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font)).Height) / 2)
+                e.Graphics.DrawString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font), B, P)
             End Using
         End If
         Using BCurrent As New SolidBrush(Color.Black)

@@ -216,7 +216,6 @@ Partial Public Module CustomModule
             Ds.Tables.Add(Tables(Idx), Idx)
 
             TMP_Da(Idx) = New MySql.Data.MySqlClient.MySqlDataAdapter()
-            TMP_Da(Idx).SelectCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & String.Join(",", LSS(Uf1)) & " FROM " & Tables(Idx), New MySql.Data.MySqlClient.MySqlConnection(ConString))
 
             '@ BEGIN FOR INSERT STARTEGY DESIGN
             TMP_Da(Idx).InsertCommand = New MySql.Data.MySqlClient.MySqlCommand()
@@ -224,6 +223,7 @@ Partial Public Module CustomModule
             '@ CONSTANTS FOR LOADING COLUMN NAME AND COLUMN TYPE IN LSS
             Uf1 = ((((Idx * 2) + 2)) + Idx)
             Uf2 = Idx * 3
+            TMP_Da(Idx).SelectCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & String.Join(",", LSS(Uf1)) & " FROM " & Tables(Idx), New MySql.Data.MySqlClient.MySqlConnection(ConString))
 
             With TMP_Da(Idx).InsertCommand
                 '@ SET NEW CONNECTION

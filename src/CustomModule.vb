@@ -312,9 +312,17 @@ Partial Public Module CustomModule
 
     Public Sub ClearCtrl(ctrl() As Control, Optional Focused As Boolean = True)
         ctrl.ToList.ForEach(Sub(c)
-                                ' Clear is late-bound, so every control passed must expose a Clear
-                                ' method.
-                                CType(c, Object).Clear()
+                                ' Text boxes clear themselves (late-bound); a grid loses its rows, a
+                                ' date picker goes back to now and any other control its text.
+                                If TypeOf c Is TextBoxBase Then
+                                    CType(c, Object).Clear()
+                                ElseIf TypeOf c Is DataGridView Then
+                                    CType(c, DataGridView).Rows.Clear()
+                                ElseIf TypeOf c Is DateTimePicker Then
+                                    CType(c, DateTimePicker).Value = Now
+                                Else
+                                    c.Text = ""
+                                End If
                                 If TypeOf c Is FastEdit Then
                                     ' FastEdit shows 0 rather than blank after clearing.
                                     CType(c, FastEdit).Text = 0

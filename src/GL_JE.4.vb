@@ -205,7 +205,7 @@ Partial Public Class GL_JE
         Calculate_Detail(C.ColumnIndex, C.RowIndex)
         If C.ColumnIndex = 5 Or C.ColumnIndex = 6 Then R.Cells(3).Value = If(ToDouble(R.Cells(5).Value) <> 0, "DR", "CR")
         If C.OwningColumn Is C_ACC AndAlso NullOK(C.Value) <> "" Then MyAccount(R, Arr)
-        Dim Col As DataGridViewColumn = DGV.Columns.GetNextColumn(C.OwningColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.ReadOnly)
+        Dim Col As DataGridViewColumn = DGV.Columns.Cast(Of DataGridViewColumn).Where(Function(x) x.Visible AndAlso Not x.ReadOnly AndAlso x.DisplayIndex > C.OwningColumn.DisplayIndex).OrderBy(Function(x) x.DisplayIndex).FirstOrDefault
         If Col Is Nothing Then
             DGV.CurrentCell = DGV.Rows(R.Index + 1).Cells(C_ACC.Index)
             DGV.Auto_NewRow()

@@ -56,8 +56,8 @@ CREATE TABLE ame_sys_lock (var_id VARCHAR(50), int_year INT, int_month INT, tin_
 -- grid layout: var_id is the column's position in int_sortor order
 CREATE TABLE ame_sys_grid (var_modid VARCHAR(50), var_type VARCHAR(50), var_id INT, var_desc VARCHAR(100),
   var_columntype VARCHAR(20) DEFAULT 'textbox', var_deckey VARCHAR(20) DEFAULT '-1', int_width INT DEFAULT 10,
-  int_displayindex INT DEFAULT -1, tin_visible TINYINT DEFAULT 1, tin_readonly TINYINT DEFAULT 0,
-  tin_showbutton TINYINT DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
+  int_displayindex INT DEFAULT -1, tin_visible TINYINT(1) DEFAULT 1, tin_readonly TINYINT(1) DEFAULT 0,
+  tin_showbutton TINYINT(1) DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
   PRIMARY KEY (var_modid, var_type, var_id));
 
 -- lists of the combo boxes (LoadSysType: group, item)
