@@ -407,10 +407,11 @@ Public Class CustomDataGridView : Inherits DataGridView
     Public WithEvents att_Button As CustomButton
     Protected Overrides Sub OnCellPainting(ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs)
         ' Not binds looser than the comparison, so this block runs only for column header cells
-        ' (row -1, real column). The in-cell button is hidden on every header paint and shown
-        ' again by ResetButton during row painting.
+        ' (row -1, real column). The in-cell button is hidden on a header paint when the current
+        ' cell is out of view; ResetButton shows it again during row painting. (Hiding it on every
+        ' paint makes X11 repaint the grid beneath it, and so on without end.)
         If Not e.ColumnIndex = -1 And e.RowIndex = -1 Then
-            att_Button.Visible = False
+            If IsNothing(CurrentCell) OrElse GetCellDisplayRectangle(CurrentCell.ColumnIndex, CurrentCell.RowIndex, False).IsEmpty Then att_Button.Visible = False
             ' Only columns with an empty Name get a header checkbox.
             If Me.Columns(e.ColumnIndex).Name = "" Then
                 ResetCheckBox(e.ColumnIndex, e.RowIndex)

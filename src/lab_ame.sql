@@ -188,13 +188,13 @@ DELIMITER ;
 -- tin_def marks the home currency (TINYINT(1) reads as a Boolean)
 CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_name VARCHAR(100), int_dec_amt INT DEFAULT 2,
   int_dec_rate INT DEFAULT 6, tin_def TINYINT(1) DEFAULT 0);
-INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0);
+INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0), ('GBP', 'Pound', 2, 6, 0);
 -- dou_rate: home currency for one unit of var_cur, in module var_mod (AP, AR, CB, GL), from dat_date on
 CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE, dou_rate DOUBLE,
   PRIMARY KEY (var_cur, var_mod, dat_date));
-INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1);
+INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1), ('GBP', 'GL', '2000-01-01', 1.3);
 CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
+INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'), ('1200', 'Bank GBP', 'GBP'),
   ('4000', 'Sales', 'USD'), ('6000', 'Expenses', 'USD'), ('7900', 'Rounding Difference', 'USD');
 CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
 INSERT INTO ame_mt_cla (var_id, var_name) VALUES ('HQ', 'Head Office');
