@@ -74,15 +74,16 @@ Public Class CustomDataGridView : Inherits DataGridView
         Me.ShowEditingIcon = False
         Me.BackgroundColor = Color.White
         Me.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
-        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft}
+        ' Mono fills no unset colour of these styles from the defaults, so the colours are given.
+        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft, .ForeColor = SystemColors.ControlText}
         Me.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.RowHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
         Me.BorderStyle = BorderStyle.Fixed3D
         Me.RowTemplate.Height = 23
         Me.GridColor = SystemColors.Control
-        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText}
         Me.RowHeadersDefaultCellStyle.Padding = New System.Windows.Forms.Padding(10, 0, 0, 0)
-        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText, .BackColor = SystemColors.Window, .SelectionForeColor = SystemColors.HighlightText, .SelectionBackColor = SystemColors.Highlight}
         ' The index and format arrays start empty so the Length checks never meet Nothing.
         att_IsNumberIntegerFormatIndex = {}
         att_IsNumberDoubleFormatIndex = {}
@@ -209,8 +210,8 @@ Public Class CustomDataGridView : Inherits DataGridView
         ElseIf e.KeyCode = Keys.Tab Then
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
-                ' one cell right.
-                Dim LastColInSelectedCells As Integer = Me.Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None).Index
+                ' one cell right. (Mono's GetLastColumn finds no column by the Visible state.)
+                Dim LastColInSelectedCells As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Last.Index
                 If Me.CurrentCell.ColumnIndex = LastColInSelectedCells Then
                     ProcessTabKey(e.KeyData) : Return True
                 Else

@@ -420,3 +420,105 @@ BEGIN
   SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
 END$$
 DELIMITER ;
+-- ============================================================================================
+-- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
+-- picker SYS_GEN (AP-PO, AR-SO and AR-IN orders), MyTree's favorites and the menu they come from.
+-- ============================================================================================
+CREATE TABLE ame_mt_ven (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_cus LIKE ame_mt_ven;
+INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
+INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
+INSERT INTO ame_mt_ite (var_id, var_name) VALUES ('I001', 'A4 Paper Box'), ('I002', 'Office Chair'), ('I003', 'Desk Lamp');
+INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
+  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
+INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_MT_VEN', 'Vendor Id;Vendor Name', ''), ('AME_PRO_DIALOG_MT_CUS', 'Customer Id;Customer Name', ''),
+  ('AME_PRO_DIALOG_MT_ITE', 'Item Id;Item Name', ''), ('AME_PRO_DIALOG_MT_EMP', 'Employee Id;Employee Name', '');
+
+-- purchase and sales orders (statuses as SYS_GEN lists them)
+CREATE TABLE ame_ap_po (var_id VARCHAR(30) PRIMARY KEY, dat_date DATETIME, var_ven_cus VARCHAR(30), dou_amt DOUBLE DEFAULT 0,
+  var_status VARCHAR(30) DEFAULT 'Open');
+CREATE TABLE ame_ar_so LIKE ame_ap_po;
+INSERT INTO ame_ap_po VALUES ('PO-0001', CURDATE() - INTERVAL 20 DAY, 'V001', 450, 'Open'),
+  ('PO-0002', CURDATE() - INTERVAL 5 DAY, 'V001', 1200.5, 'Open'), ('PO-0003', CURDATE() - INTERVAL 40 DAY, 'V001', 300, 'Fully Received'),
+  ('PO-0004', CURDATE(), 'V002', 2500, 'Open');
+INSERT INTO ame_ar_so VALUES ('SO-0001', CURDATE() - INTERVAL 3 DAY, 'C001', 980, 'Open'), ('SO-0002', CURDATE(), 'C002', 150, 'Close - Won');
+
+DELIMITER $$
+-- P2 TRUE: active ones only
+CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Vendor Id`, var_name AS `Vendor Name`
+    FROM ame_mt_ven
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Vendor Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Customer Id`, var_name AS `Customer Name`
+    FROM ame_mt_cus
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Customer Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Item Id`, var_name AS `Item Name`, dou_qoh AS `On Hand`
+    FROM ame_mt_ite
+   WHERE tin_count = 1 OR IF(var_column = 'Item Name', var_name, var_id) LIKE CONCAT('%', P1, '%');
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Employee Id`, var_name AS `Employee Name`
+    FROM ame_mt_emp
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Employee Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- SYS_GEN: orders of module P1 for vendor/customer P2 with status P3 (All: any), inside dat_df..dat_dt
+-- unless var_range is All; the first column is the tick box.
+CREATE PROCEDURE AME_PRO_DIALOG_ORDER(IN var_column VARCHAR(50), IN var_range VARCHAR(50), IN dat_df DATETIME, IN dat_dt DATETIME,
+  IN P1 VARCHAR(10), IN P2 VARCHAR(30), IN P3 VARCHAR(30), IN P4 VARCHAR(30))
+BEGIN
+  SELECT 0 AS tin_pick, var_id AS `Order No`, dat_date AS `Date`, var_status AS `Status`, dou_amt AS `Amount`
+    FROM (SELECT 'AP-PO' AS var_mod, var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ap_po
+          UNION ALL SELECT 'AR-SO', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_so
+          UNION ALL SELECT 'AR-IN', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_in) o
+   WHERE var_mod = P1 AND var_ven_cus = P2 AND (P3 = 'All' OR var_status = P3)
+     AND (var_range = 'All' OR DATE(dat_date) BETWEEN DATE(dat_df) AND DATE(dat_dt))
+   ORDER BY dat_date, var_id;
+END$$
+DELIMITER ;
+
+-- the screens of the menu, and each user's favorites among them (int_sort: place in its group)
+CREATE TABLE ame_sys_menu (var_cat VARCHAR(20), var_name VARCHAR(50), var_text VARCHAR(100), var_tag VARCHAR(50),
+  var_status VARCHAR(30), int_sort INT, PRIMARY KEY (var_name, var_tag));
+INSERT INTO ame_sys_menu VALUES ('GL', 'GL_JE', 'Make Journal Entry', 'GL_JE', 'Transactions', 1),
+  ('GL', 'POST', 'Post Transactions', 'POST', 'Transactions', 2), ('GL', 'MT_ACC', 'Chart of Accounts', 'MT_ACC', 'Maintain', 3),
+  ('GL', 'MT_CLA', 'Classes', 'MT_CLA', 'Maintain', 4), ('GL', 'GL_SET', 'GL Settings', 'GL_SET', 'Setting', 5),
+  ('AP', 'AP_IN', 'Vendor Invoice', 'AP_IN', 'Transactions', 6), ('AP', 'AP_PY', 'Vendor Payment', 'AP_PY', 'Transactions', 7),
+  ('AP', 'MT_VEN', 'Vendors', 'MT_VEN', 'Maintain', 8);
+CREATE TABLE ame_sys_menu_fev (var_name VARCHAR(50), var_uid VARCHAR(50), var_text VARCHAR(100), int_sort INT, var_tag VARCHAR(50),
+  var_status VARCHAR(30), PRIMARY KEY (var_uid, var_name, var_tag));
+INSERT INTO ame_sys_adapter VALUES ('SYS_FEV', 'ame_sys_menu_fev', 1);
+
+DELIMITER $$
+-- screen P1 (tag P2) at the end of user P3's favorites of its group
+CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3 VARCHAR(50))
+BEGIN
+  INSERT IGNORE INTO ame_sys_menu_fev (var_name, var_uid, var_text, int_sort, var_tag, var_status)
+  SELECT var_name, P3, var_text, (SELECT COUNT(0) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status),
+         var_tag, var_status
+    FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2;
+END$$
+DELIMITER ;
