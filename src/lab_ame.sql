@@ -227,7 +227,8 @@ INSERT INTO ame_sys_grid (var_modid, var_type, var_id, var_desc, var_deckey, int
 CREATE TABLE ame_sys_dialog (var_id VARCHAR(64) PRIMARY KEY, var_column VARCHAR(255), var_range VARCHAR(10) DEFAULT '');
 INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_GL_JE', 'Entry No;Reference;Description;Status', 'Y'),
   ('AME_PRO_DIALOG_GL_JE_1', 'Source Entry No;Source;Entry No', ''),
-  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', '');
+  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', ''),
+  ('AME_PRO_DIALOG_AP_IN', 'Document No;Vendor', '');
 
 DELIMITER $$
 -- P1 currency ('' = home) in module P2 on date P3: decimals, rate (home per unit) and whether it is the home currency
@@ -353,6 +354,18 @@ BEGIN
     FROM ame_mt_acc
    WHERE tin_inactive = 0 AND (tin_count = 1 OR CASE var_column WHEN 'Account Name' THEN var_name
           WHEN 'Currency' THEN var_cur ELSE var_id END LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- purchases (ame_ap_in) for Copy From
+CREATE PROCEDURE AME_PRO_DIALOG_AP_IN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Document No`, dat_date AS `Date`,
+         var_ven_cus AS `Vendor`, var_cur AS `Currency`, dou_amt AS `Amount`, var_status AS `Status`
+    FROM ame_ap_in
+   WHERE tin_count = 1 OR IF(var_column = 'Vendor', var_ven_cus, var_id) LIKE CONCAT('%', P1, '%');
   CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
 
