@@ -203,9 +203,10 @@ Public Class CustomDataGridView : Inherits DataGridView
 
     Protected Overrides Function ProcessDataGridViewKey(ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
         If e.KeyCode = Keys.Enter Then
-            ' Enter is swallowed and sent on as F12. ProcessDialogKey does the same, so both the
-            ' grid path and the editing-control path map it.
-            SendKeys.Send("{F12}") : Return True
+            ' Enter is swallowed and raised on the grid as an F12 key-down (under Mono SendKeys
+            ' reaches no grid). ProcessDialogKey does the same, so both the grid path and the
+            ' editing-control path map it.
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf e.KeyCode = Keys.Tab Then
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
@@ -237,7 +238,7 @@ Public Class CustomDataGridView : Inherits DataGridView
     End Function
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         If keyData = Keys.Enter Then
-            SendKeys.Send("{F12}") : Return True
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf keyData = Keys.Tab Then
         End If
         Return MyBase.ProcessDialogKey(keyData)
@@ -407,10 +408,11 @@ Public Class CustomDataGridView : Inherits DataGridView
     Public WithEvents att_Button As CustomButton
     Protected Overrides Sub OnCellPainting(ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs)
         ' Not binds looser than the comparison, so this block runs only for column header cells
-        ' (row -1, real column). The in-cell button is hidden on every header paint and shown
-        ' again by ResetButton during row painting.
+        ' (row -1, real column). The in-cell button is hidden on a header paint when the current
+        ' cell is out of view; ResetButton shows it again during row painting. (Hiding it on every
+        ' paint makes X11 repaint the grid beneath it, and so on without end.)
         If Not e.ColumnIndex = -1 And e.RowIndex = -1 Then
-            att_Button.Visible = False
+            If IsNothing(CurrentCell) OrElse GetCellDisplayRectangle(CurrentCell.ColumnIndex, CurrentCell.RowIndex, False).IsEmpty Then att_Button.Visible = False
             ' Only columns with an empty Name get a header checkbox.
             If Me.Columns(e.ColumnIndex).Name = "" Then
                 ResetCheckBox(e.ColumnIndex, e.RowIndex)

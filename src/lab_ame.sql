@@ -56,8 +56,8 @@ CREATE TABLE ame_sys_lock (var_id VARCHAR(50), int_year INT, int_month INT, tin_
 -- grid layout: var_id is the column's position in int_sortor order
 CREATE TABLE ame_sys_grid (var_modid VARCHAR(50), var_type VARCHAR(50), var_id INT, var_desc VARCHAR(100),
   var_columntype VARCHAR(20) DEFAULT 'textbox', var_deckey VARCHAR(20) DEFAULT '-1', int_width INT DEFAULT 10,
-  int_displayindex INT DEFAULT -1, tin_visible TINYINT DEFAULT 1, tin_readonly TINYINT DEFAULT 0,
-  tin_showbutton TINYINT DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
+  int_displayindex INT DEFAULT -1, tin_visible TINYINT(1) DEFAULT 1, tin_readonly TINYINT(1) DEFAULT 0,
+  tin_showbutton TINYINT(1) DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
   PRIMARY KEY (var_modid, var_type, var_id));
 
 -- lists of the combo boxes (LoadSysType: group, item)
@@ -188,13 +188,13 @@ DELIMITER ;
 -- tin_def marks the home currency (TINYINT(1) reads as a Boolean)
 CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_name VARCHAR(100), int_dec_amt INT DEFAULT 2,
   int_dec_rate INT DEFAULT 6, tin_def TINYINT(1) DEFAULT 0);
-INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0);
+INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0), ('GBP', 'Pound', 2, 6, 0);
 -- dou_rate: home currency for one unit of var_cur, in module var_mod (AP, AR, CB, GL), from dat_date on
 CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE, dou_rate DOUBLE,
   PRIMARY KEY (var_cur, var_mod, dat_date));
-INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1);
+INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1), ('GBP', 'GL', '2000-01-01', 1.3);
 CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
+INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'), ('1200', 'Bank GBP', 'GBP'),
   ('4000', 'Sales', 'USD'), ('6000', 'Expenses', 'USD'), ('7900', 'Rounding Difference', 'USD');
 CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
 INSERT INTO ame_mt_cla (var_id, var_name) VALUES ('HQ', 'Head Office');
@@ -227,7 +227,8 @@ INSERT INTO ame_sys_grid (var_modid, var_type, var_id, var_desc, var_deckey, int
 CREATE TABLE ame_sys_dialog (var_id VARCHAR(64) PRIMARY KEY, var_column VARCHAR(255), var_range VARCHAR(10) DEFAULT '');
 INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_GL_JE', 'Entry No;Reference;Description;Status', 'Y'),
   ('AME_PRO_DIALOG_GL_JE_1', 'Source Entry No;Source;Entry No', ''),
-  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', '');
+  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', ''),
+  ('AME_PRO_DIALOG_AP_IN', 'Document No;Vendor', '');
 
 DELIMITER $$
 -- P1 currency ('' = home) in module P2 on date P3: decimals, rate (home per unit) and whether it is the home currency
@@ -353,6 +354,18 @@ BEGIN
     FROM ame_mt_acc
    WHERE tin_inactive = 0 AND (tin_count = 1 OR CASE var_column WHEN 'Account Name' THEN var_name
           WHEN 'Currency' THEN var_cur ELSE var_id END LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- purchases (ame_ap_in) for Copy From
+CREATE PROCEDURE AME_PRO_DIALOG_AP_IN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Document No`, dat_date AS `Date`,
+         var_ven_cus AS `Vendor`, var_cur AS `Currency`, dou_amt AS `Amount`, var_status AS `Status`
+    FROM ame_ap_in
+   WHERE tin_count = 1 OR IF(var_column = 'Vendor', var_ven_cus, var_id) LIKE CONCAT('%', P1, '%');
   CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
 
