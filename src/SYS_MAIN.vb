@@ -61,7 +61,7 @@ Namespace Global.SYSMAIN
 
         ''' <summary>Opens a screen once, as an MDI child listed under OW.</summary>
         Public Function OpenScreen(Name As String) As Form
-            Dim frm As Form = CustomClass.CustomModule.GetChild(Name, "")
+            Dim frm As Form = CustomClass.CustomModule.GetChild(Name, Name)
             If IsNothing(frm) Then
                 frm = Activator.CreateInstance(ScreenType(Name))
                 frm.MdiParent = Me
@@ -74,10 +74,11 @@ Namespace Global.SYSMAIN
         End Function
 
         ''' <summary>
-        ''' Lists the newest MDI child with this name and tag under OW; closing it removes the item.
+        ''' Lists the newest MDI child with this name and tag (an empty tag matches any) under OW;
+        ''' closing it removes the item.
         ''' </summary>
         Public Sub AddToOpenWindows(Name As String, Text As String, Tag As String)
-            Dim frm As Form = MdiChildren.Where(Function(x) x.Name = Name And x.Tag & "" = Tag).LastOrDefault
+            Dim frm As Form = MdiChildren.Where(Function(x) x.Name = Name And (Tag = "" OrElse x.Tag & "" = Tag)).LastOrDefault
             If IsNothing(frm) Then Exit Sub
             Dim key As String = Name & "#" & frm.GetHashCode
             Tree.AddItem("OW", Name, If(Text = "", frm.Text, Text), "", "", "", "", False, key)

@@ -8,14 +8,14 @@ Public Class StartTests
         Try
             Assert.Equal("Test Co - " & AppMsg, F.Text)
             Assert.True(F.IsMdiContainer)
-            Dim frm As New Form With {.Name = "W1", .Text = "Window One", .MdiParent = F}
-            frm.Show()
-            F.AddToOpenWindows("W1", "", "")
-            Dim item = F.Tree.GetItem("W1")
-            Assert.Equal("OW", item.ParentItem.Name)
-            Assert.Equal("Window One", item.TextMiddle)
+            Assert.Equal("Make Journal Entry", F.Tree.GetItem("GL_JE", "GL_JE").TextMiddle)
+            Assert.Equal("Post Transactions", F.Tree.GetItem("POST", "POST").TextMiddle)
+            Dim frm = F.OpenScreen("GL_JE")
+            Assert.Same(frm, F.OpenScreen("GL_JE"))
+            Dim item = F.Tree.ItemList.Single(Function(x) x.ParentItem IsNot Nothing AndAlso x.ParentItem.Name = "OW")
+            Assert.Equal("GL_JE", item.Name)
             frm.Close()
-            Assert.Null(F.Tree.GetItem("W1"))
+            Assert.DoesNotContain(F.Tree.ItemList, Function(x) x.ParentItem IsNot Nothing AndAlso x.ParentItem.Name = "OW")
         Finally
             F.Close()
         End Try
