@@ -429,7 +429,7 @@ Public Class DIALOG
     Function GetImage(path As String) As Image
         ' The pixels are copied into a new Bitmap so the file is released when the Using block
         ' ends. The thumbnail can then be replaced on disk while the grid still shows it.
-        Using bmpTemp As Image = System.Drawing.Image.FromFile(path)
+        Using bmpTemp As Image = System.Drawing.Image.FromFile(path.Replace("\", "/"))
             Return New Bitmap(bmpTemp)
         End Using
     End Function

@@ -211,7 +211,7 @@ Public Class SHOW
     Function GetImage(ByVal path As String) As Image
         ' Copying into a new Bitmap lets the source file be released when the original is
         ' disposed, so thumbnails can be rewritten later.
-        Using bmpTemp = Image.FromFile(path)
+        Using bmpTemp = Image.FromFile(path.Replace("\", "/"))
             Return New Bitmap(bmpTemp)
         End Using
     End Function
