@@ -19,18 +19,18 @@ Partial Public Module CustomModule
     ''' its lower right corner when that file exists.
     ''' </summary>
     Public Sub ResizeImage(ByVal Source As String, ByVal Dest As String, ByVal Size As Integer, ByVal WaterMark As String)
-        Using src As New Bitmap(Source)
+        Using src As New Bitmap(Source.Replace("\", "/"))
             Dim h As Integer = Math.Max(1, CInt(src.Height * Size / src.Width))
             Using thumb As New Bitmap(Size, h), g = Graphics.FromImage(thumb)
                 g.InterpolationMode = InterpolationMode.HighQualityBicubic
                 g.DrawImage(src, 0, 0, Size, h)
                 If FileExists(WaterMark) Then
-                    Using w As New Bitmap(WaterMark)
+                    Using w As New Bitmap(WaterMark.Replace("\", "/"))
                         Dim ww As Integer = Math.Min(w.Width, Size \ 3), wh As Integer = Math.Max(1, CInt(w.Height * ww / w.Width))
                         g.DrawImage(w, Size - ww, h - wh, ww, wh)
                     End Using
                 End If
-                thumb.Save(Dest, src.RawFormat)
+                thumb.Save(Dest.Replace("\", "/"), src.RawFormat)
             End Using
         End Using
     End Sub
