@@ -22,6 +22,7 @@ Namespace Global.SYSMAIN
             Tree.Normalcolor = Color.FromArgb(34, 43, 53)
             Tree.OnHovercolor = Color.FromArgb(222, 37, 37)
             Tree.OnHoverTextColor = Color.White
+            Tree.Activecolor = Color.FromArgb(222, 37, 37)
             Tree.ItemHeight = 36
             Tree.SubMenuSpace = 16
             Tree.TextFont = New Font("Arial", 10)
