@@ -74,15 +74,16 @@ Public Class CustomDataGridView : Inherits DataGridView
         Me.ShowEditingIcon = False
         Me.BackgroundColor = Color.White
         Me.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
-        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft}
+        ' Mono fills no unset colour of these styles from the defaults, so the colours are given.
+        Me.ColumnHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .Alignment = DataGridViewContentAlignment.MiddleLeft, .ForeColor = SystemColors.ControlText}
         Me.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
         Me.RowHeadersBorderStyle = DataGridViewHeaderBorderStyle.None
         Me.BorderStyle = BorderStyle.Fixed3D
         Me.RowTemplate.Height = 23
         Me.GridColor = SystemColors.Control
-        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.RowHeadersDefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText}
         Me.RowHeadersDefaultCellStyle.Padding = New System.Windows.Forms.Padding(10, 0, 0, 0)
-        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular)}
+        Me.DefaultCellStyle = New System.Windows.Forms.DataGridViewCellStyle() With {.Font = New System.Drawing.Font("Segoe UI", 8.25!, System.Drawing.FontStyle.Regular), .ForeColor = SystemColors.ControlText, .BackColor = SystemColors.Window, .SelectionForeColor = SystemColors.HighlightText, .SelectionBackColor = SystemColors.Highlight}
         ' The index and format arrays start empty so the Length checks never meet Nothing.
         att_IsNumberIntegerFormatIndex = {}
         att_IsNumberDoubleFormatIndex = {}
@@ -202,14 +203,15 @@ Public Class CustomDataGridView : Inherits DataGridView
 
     Protected Overrides Function ProcessDataGridViewKey(ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
         If e.KeyCode = Keys.Enter Then
-            ' Enter is swallowed and sent on as F12. ProcessDialogKey does the same, so both the
-            ' grid path and the editing-control path map it.
-            SendKeys.Send("{F12}") : Return True
+            ' Enter is swallowed and raised on the grid as an F12 key-down (under Mono SendKeys
+            ' reaches no grid). ProcessDialogKey does the same, so both the grid path and the
+            ' editing-control path map it.
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf e.KeyCode = Keys.Tab Then
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
-                ' one cell right.
-                Dim LastColInSelectedCells As Integer = Me.Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None).Index
+                ' one cell right. (Mono's GetLastColumn finds no column by the Visible state.)
+                Dim LastColInSelectedCells As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Last.Index
                 If Me.CurrentCell.ColumnIndex = LastColInSelectedCells Then
                     ProcessTabKey(e.KeyData) : Return True
                 Else
@@ -236,7 +238,7 @@ Public Class CustomDataGridView : Inherits DataGridView
     End Function
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         If keyData = Keys.Enter Then
-            SendKeys.Send("{F12}") : Return True
+            OnKeyDown(New KeyEventArgs(Keys.F12)) : Return True
         ElseIf keyData = Keys.Tab Then
         End If
         Return MyBase.ProcessDialogKey(keyData)
@@ -333,9 +335,9 @@ Public Class CustomDataGridView : Inherits DataGridView
         If att_IsRowNumber Then
             Using B As New SolidBrush(Color.Black)
                 ' The number is RowIndex + 1, drawn 12 px in and centred on the measured text
-                ' height.
-                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), e.InheritedRowStyle.Font).Height) / 2)
-                e.Graphics.DrawString((e.RowIndex + 1), e.InheritedRowStyle.Font, B, P)
+                ' height. Mono hands shared rows a style without a font: the grid's font is used then.
+                Dim P As New PointF(e.RowBounds.Location.X + 12, e.RowBounds.Location.Y + (e.RowBounds.Height - e.Graphics.MeasureString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font)).Height) / 2)
+                e.Graphics.DrawString((e.RowIndex + 1), If(e.InheritedRowStyle.Font, DefaultCellStyle.Font), B, P)
             End Using
         End If
         Using BCurrent As New SolidBrush(Color.Black)
@@ -406,10 +408,11 @@ Public Class CustomDataGridView : Inherits DataGridView
     Public WithEvents att_Button As CustomButton
     Protected Overrides Sub OnCellPainting(ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs)
         ' Not binds looser than the comparison, so this block runs only for column header cells
-        ' (row -1, real column). The in-cell button is hidden on every header paint and shown
-        ' again by ResetButton during row painting.
+        ' (row -1, real column). The in-cell button is hidden on a header paint when the current
+        ' cell is out of view; ResetButton shows it again during row painting. (Hiding it on every
+        ' paint makes X11 repaint the grid beneath it, and so on without end.)
         If Not e.ColumnIndex = -1 And e.RowIndex = -1 Then
-            att_Button.Visible = False
+            If IsNothing(CurrentCell) OrElse GetCellDisplayRectangle(CurrentCell.ColumnIndex, CurrentCell.RowIndex, False).IsEmpty Then att_Button.Visible = False
             ' Only columns with an empty Name get a header checkbox.
             If Me.Columns(e.ColumnIndex).Name = "" Then
                 ResetCheckBox(e.ColumnIndex, e.RowIndex)

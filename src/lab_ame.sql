@@ -56,8 +56,8 @@ CREATE TABLE ame_sys_lock (var_id VARCHAR(50), int_year INT, int_month INT, tin_
 -- grid layout: var_id is the column's position in int_sortor order
 CREATE TABLE ame_sys_grid (var_modid VARCHAR(50), var_type VARCHAR(50), var_id INT, var_desc VARCHAR(100),
   var_columntype VARCHAR(20) DEFAULT 'textbox', var_deckey VARCHAR(20) DEFAULT '-1', int_width INT DEFAULT 10,
-  int_displayindex INT DEFAULT -1, tin_visible TINYINT DEFAULT 1, tin_readonly TINYINT DEFAULT 0,
-  tin_showbutton TINYINT DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
+  int_displayindex INT DEFAULT -1, tin_visible TINYINT(1) DEFAULT 1, tin_readonly TINYINT(1) DEFAULT 0,
+  tin_showbutton TINYINT(1) DEFAULT 0, var_sys_module VARCHAR(50), int_currentcell INT, int_sortor INT,
   PRIMARY KEY (var_modid, var_type, var_id));
 
 -- lists of the combo boxes (LoadSysType: group, item)
@@ -95,14 +95,14 @@ BEGIN
   SELECT var_group, var_name FROM ame_sys_type WHERE var_key = P1 ORDER BY var_group, int_order;
 END$$
 
--- the number of rows of table P1 whose primary key sorts before P2
+-- the number of rows of table P1 whose primary key sorts before P2 (of refund side P3 in ame_refund)
 CREATE PROCEDURE AME_PRO_ROW_NUM(IN P1 VARCHAR(64), IN P2 VARCHAR(100), IN P3 VARCHAR(64))
 BEGIN
   DECLARE col VARCHAR(64);
   SELECT COLUMN_NAME INTO col FROM information_schema.KEY_COLUMN_USAGE
    WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = P1 AND CONSTRAINT_NAME = 'PRIMARY' ORDER BY ORDINAL_POSITION LIMIT 1;
   SET @row_id = P2;
-  SET @row_sql = CONCAT('SELECT COUNT(0) FROM `', P1, '` WHERE `', COALESCE(NULLIF(P3, ''), col), '` < ?');
+  SET @row_sql = CONCAT('SELECT COUNT(0) FROM `', P1, '` WHERE `', COALESCE(col, 'var_id'), '` < ?', IF(P3 = '', '', CONCAT(' AND tin_type = ', P3 + 0)));
   PREPARE s FROM @row_sql;
   EXECUTE s USING @row_id;
   DEALLOCATE PREPARE s;
@@ -188,13 +188,13 @@ DELIMITER ;
 -- tin_def marks the home currency (TINYINT(1) reads as a Boolean)
 CREATE TABLE ame_mt_cur (var_id VARCHAR(10) PRIMARY KEY, var_name VARCHAR(100), int_dec_amt INT DEFAULT 2,
   int_dec_rate INT DEFAULT 6, tin_def TINYINT(1) DEFAULT 0);
-INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0);
+INSERT INTO ame_mt_cur VALUES ('USD', 'US Dollar', 2, 6, 1), ('EUR', 'Euro', 2, 6, 0), ('GBP', 'Pound', 2, 6, 0);
 -- dou_rate: home currency for one unit of var_cur, in module var_mod (AP, AR, CB, GL), from dat_date on
 CREATE TABLE ame_mt_exc_rat (var_cur VARCHAR(10), var_mod VARCHAR(10), dat_date DATE, dou_rate DOUBLE,
   PRIMARY KEY (var_cur, var_mod, dat_date));
-INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1);
+INSERT INTO ame_mt_exc_rat VALUES ('EUR', 'GL', '2000-01-01', 1.1), ('GBP', 'GL', '2000-01-01', 1.3);
 CREATE TABLE ame_mt_acc (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_cur VARCHAR(10), tin_inactive TINYINT DEFAULT 0);
-INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'),
+INSERT INTO ame_mt_acc (var_id, var_name, var_cur) VALUES ('1000', 'Cash', 'USD'), ('1100', 'Bank EUR', 'EUR'), ('1200', 'Bank GBP', 'GBP'),
   ('4000', 'Sales', 'USD'), ('6000', 'Expenses', 'USD'), ('7900', 'Rounding Difference', 'USD');
 CREATE TABLE ame_mt_cla (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_inactive TINYINT DEFAULT 0);
 INSERT INTO ame_mt_cla (var_id, var_name) VALUES ('HQ', 'Head Office');
@@ -227,7 +227,8 @@ INSERT INTO ame_sys_grid (var_modid, var_type, var_id, var_desc, var_deckey, int
 CREATE TABLE ame_sys_dialog (var_id VARCHAR(64) PRIMARY KEY, var_column VARCHAR(255), var_range VARCHAR(10) DEFAULT '');
 INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_GL_JE', 'Entry No;Reference;Description;Status', 'Y'),
   ('AME_PRO_DIALOG_GL_JE_1', 'Source Entry No;Source;Entry No', ''),
-  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', '');
+  ('AME_PRO_DIALOG_MT_ACC', 'Account Id;Account Name;Currency', ''), ('AME_PRO_DIALOG_MT_CLA', 'Class Id;Class Name', ''),
+  ('AME_PRO_DIALOG_AP_IN', 'Document No;Vendor', '');
 
 DELIMITER $$
 -- P1 currency ('' = home) in module P2 on date P3: decimals, rate (home per unit) and whether it is the home currency
@@ -356,6 +357,18 @@ BEGIN
   CALL ame_dialog_page(int_offset, tin_count, P1);
 END$$
 
+-- purchases (ame_ap_in) for Copy From
+CREATE PROCEDURE AME_PRO_DIALOG_AP_IN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Document No`, dat_date AS `Date`,
+         var_ven_cus AS `Vendor`, var_cur AS `Currency`, dou_amt AS `Amount`, var_status AS `Status`
+    FROM ame_ap_in
+   WHERE tin_count = 1 OR IF(var_column = 'Vendor', var_ven_cus, var_id) LIKE CONCAT('%', P1, '%');
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
 CREATE PROCEDURE AME_PRO_DIALOG_MT_CLA(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100))
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
@@ -411,5 +424,298 @@ DELIMITER $$
 CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
 BEGIN
   SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+END$$
+DELIMITER ;
+
+-- == batch posting (POST): list, post, repost and delete posted of every type in POST_TT ==
+-- payment status of the invoices (AME_PRO_UPDATE_PMT_STATUS) and the balance of the POS cards
+ALTER TABLE ame_ap_in ADD var_pmt VARCHAR(10) DEFAULT 'Unpaid';
+ALTER TABLE ame_ar_in ADD var_pmt VARCHAR(10) DEFAULT 'Unpaid';
+CREATE TABLE pos_card (var_id VARCHAR(30) PRIMARY KEY, dou_bal DOUBLE DEFAULT 0);
+
+-- sample documents to post: invoices with item lines, a payment applied to PI-0001, a usage, a POS sale, a card top-up
+INSERT INTO ame_mt_ite VALUES ('ITEM-A', 'Widget', 5), ('ITEM-B', 'Bolt', 0);
+INSERT INTO ame_ap_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('PI-0001', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 100, 'Widgets'),
+  ('PI-0002', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 40, 'Bolts');
+INSERT INTO ame_ap_py (var_id, dat_date, var_type, var_ven_cus, var_ref, var_cur, dou_amt, var_remark) VALUES
+  ('PY-0001', CURDATE(), 'Payment', 'V001', 'PI-0001', 'USD', 50, 'Part payment');
+INSERT INTO ame_ar_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('SI-0001', CURDATE(), 'General Item Sale', 'C001', 'USD', 30, '3 widgets'),
+  ('SI-0002', CURDATE(), 'General Item Sale', 'C001', 'USD', 50, '10 bolts');
+INSERT INTO ame_ic_iu (var_id, dat_date, var_type, var_remark) VALUES ('IU-0001', CURDATE(), 'Internal Usage', 'Workshop');
+INSERT INTO pos_ar_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('PS-0001', CURDATE(), 'POS Sale', 'C001', 'USD', 10, 'Counter sale');
+INSERT INTO pos_card_tran (var_id, datt_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
+  ('CT-0001', NOW(), 'Top Up', 'CARD-01', 'USD', 20, 'Card top-up');
+INSERT INTO ame_doc_det VALUES ('AP-IN', 'PI-0001', 1, 'ITEM-A', 10), ('AP-IN', 'PI-0002', 1, 'ITEM-B', 4),
+  ('AR-IN', 'SI-0001', 1, 'ITEM-A', -3), ('AR-IN', 'SI-0002', 1, 'ITEM-B', -10),
+  ('IC-IU', 'IU-0001', 1, 'ITEM-A', -2), ('POS-AR-IN', 'PS-0001', 1, 'ITEM-A', -1);
+
+DELIMITER $$
+-- the table of POST type P1 (AP-IN -> ame_ap_in, POS-AR-IN -> pos_ar_in); NULL for a type not in POST_TT
+CREATE FUNCTION AME_FUN_POST_TABLE(P1 VARCHAR(20)) RETURNS VARCHAR(64)
+READS SQL DATA
+BEGIN
+  IF NOT EXISTS (SELECT 0 FROM ame_sys_type WHERE var_key = 'POST' AND var_group = 'POST_TT' AND var_name = P1) THEN RETURN NULL; END IF;
+  RETURN LOWER(REPLACE(IF(P1 = 'GL-JE' OR P1 LIKE 'POS-%', P1, CONCAT('ame-', P1)), '-', '_'));
+END$$
+
+-- the rows POST lists for type P1 (without the tick column)
+CREATE FUNCTION AME_FUN_POST_SQL(P1 VARCHAR(20)) RETURNS VARCHAR(1000)
+READS SQL DATA
+BEGIN
+  IF P1 = 'GL-JE' THEN
+    RETURN 'SELECT int_jid AS `Entry No`, DATE(dat_date) AS `Date`, var_status AS `Status`, var_desc AS `Description`,
+      var_doctype AS `Source`, var_cur AS `Currency`, dou_tamt AS `Amount`, var_ref AS `Remark` FROM ame_gl_je';
+  END IF;
+  RETURN CONCAT('SELECT var_id AS `Entry No`, DATE(', IF(P1 = 'POS-CARD-TRAN', 'datt_date', 'dat_date'), ') AS `Date`,
+    var_status AS `Status`, var_ven_cus AS `Vendor / Customer`, var_type AS `Type`, var_ref AS `Reference`,
+    var_cur AS `Currency`, dou_amt AS `Amount`, var_remark AS `Remark` FROM ', AME_FUN_POST_TABLE(P1));
+END$$
+
+-- rows of type P1 in status P2, column P3 ('All': any) holding P4, dated P6..P7 unless range P5 is 'All'
+CREATE PROCEDURE AME_PRO_LOAD_POST(IN P1 VARCHAR(20), IN P2 VARCHAR(20), IN P3 VARCHAR(64), IN P4 VARCHAR(100),
+  IN P5 VARCHAR(20), IN P6 DATE, IN P7 DATE)
+BEGIN
+  SET @post_st = P2, @post_val = CONCAT('%', P4, '%'), @post_f = P6, @post_t = P7;
+  SET @post_sql = CONCAT('SELECT 0 AS `Tick`, T.* FROM (', AME_FUN_POST_SQL(P1), ') T WHERE `Status` = ?',
+    IF(P3 IN ('', 'All') OR P4 = '', ' AND ? <> ''''', CONCAT(' AND `', REPLACE(P3, '`', ''), '` LIKE ?')),
+    IF(P5 = 'All', ' AND ? IS NOT NULL AND ? IS NOT NULL', ' AND `Date` BETWEEN ? AND ?'), ' ORDER BY `Entry No`');
+  PREPARE s FROM @post_sql;
+  EXECUTE s USING @post_st, @post_val, @post_f, @post_t;
+  DEALLOCATE PREPARE s;
+END$$
+
+-- the search columns of type P1: 'All', then the listed columns
+CREATE PROCEDURE AME_PRO_LOAD_POST_SEARCH(IN P1 VARCHAR(20))
+BEGIN
+  SET @post_sql = CONCAT('SELECT NULL AS `All`, T.* FROM (', AME_FUN_POST_SQL(P1), ') T LIMIT 0');
+  PREPARE s FROM @post_sql;
+  EXECUTE s;
+  DEALLOCATE PREPARE s;
+END$$
+
+-- the posting of document P1 of type M by user P2: P3 = 2 posts (Open -> Posted), 1 reposts (stays
+-- Posted), 0 deletes the posting (Posted -> Open); posting adds the item lines to the stock on hand,
+-- deleting it takes them off again
+CREATE PROCEDURE AME_PRO_POST_DOC(IN M VARCHAR(20), IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT)
+BEGIN
+  DECLARE n INT;
+  SET @doc_new = IF(P3 = 0, 'Open', 'Posted'), @doc_old = IF(P3 = 2, 'Open', 'Posted'), @doc_uid = P2, @doc_id = P1;
+  SET @doc_sql = CONCAT('UPDATE ', AME_FUN_POST_TABLE(M), ' SET var_status = ?, var_post = ?, dat_post = NOW() WHERE var_id = ? AND var_status = ?');
+  PREPARE s FROM @doc_sql;
+  EXECUTE s USING @doc_new, @doc_uid, @doc_id, @doc_old;
+  SET n = ROW_COUNT();
+  DEALLOCATE PREPARE s;
+  IF n > 0 AND P3 <> 1 THEN
+    UPDATE ame_mt_ite I JOIN (SELECT var_item, SUM(dou_qty) AS q FROM ame_doc_det WHERE var_mod = M AND var_id = P1 GROUP BY var_item) D
+        ON D.var_item = I.var_id
+       SET I.dou_qoh = I.dou_qoh + IF(P3 = 2, D.q, -D.q);
+  END IF;
+END$$
+
+CREATE PROCEDURE AME_PRO_POST_AP_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-IN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-IN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_RET_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-RET', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_RET_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-RET', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_DN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AP-DN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_DN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-DN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AP_PY_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT) CALL AME_PRO_POST_DOC('AP-PY', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AP_PY_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AP-PY', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('AR-IN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-IN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_RET_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AR-RET', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_RET_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-RET', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_CN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT, IN P7 INT) CALL AME_PRO_POST_DOC('AR-CN', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_CN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-CN', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_AR_PY_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT) CALL AME_PRO_POST_DOC('AR-PY', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_AR_PY_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('AR-PY', P1, P2, P3)$$
+-- refunds: P5 / P4 tell the supplier (0, AP-RF) from the customer (1, AR-RF) side of ame_refund
+CREATE PROCEDURE AME_PRO_POST_REFUND_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC(IF(P5 = 1, 'AR-RF', 'AP-RF'), P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_REFUND_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 VARCHAR(20)) CALL AME_PRO_POST_DOC(P4, P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_TF_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC('IC-TF', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_TF_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-TF', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IU_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT) CALL AME_PRO_POST_DOC('IC-IU', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IU_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IU', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_ICUOM_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-ICUOM', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_ICUOM_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-ICUOM', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IP_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-IP', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IP_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IP', P1, P2, P3)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IA_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('IC-IA', P1, P2, 2)$$
+CREATE PROCEDURE AME_PRO_POST_IC_IA_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('IC-IA', P1, P2, P3)$$
+CREATE PROCEDURE POS_PRO_POST_AR_IN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT) CALL AME_PRO_POST_DOC('POS-AR-IN', P1, P2, 2)$$
+CREATE PROCEDURE POS_PRO_POST_AR_IN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('POS-AR-IN', P1, P2, P3)$$
+CREATE PROCEDURE POS_PRO_POST_CARD_TRAN_2(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT) CALL AME_PRO_POST_DOC('POS-CARD-TRAN', P1, P2, P3)$$
+
+-- posting a card transaction adds its amount to the card's balance
+CREATE PROCEDURE POS_PRO_POST_CARD_TRAN_1(IN P1 VARCHAR(30), IN P2 VARCHAR(50), IN P3 INT, IN P4 INT, IN P5 INT, IN P6 INT)
+BEGIN
+  IF EXISTS (SELECT 0 FROM pos_card_tran WHERE var_id = P1 AND var_status = 'Open') THEN
+    CALL AME_PRO_POST_DOC('POS-CARD-TRAN', P1, P2, 2);
+    INSERT INTO pos_card (var_id, dou_bal) SELECT var_ven_cus, dou_amt FROM pos_card_tran WHERE var_id = P1
+      ON DUPLICATE KEY UPDATE dou_bal = pos_card.dou_bal + VALUES(dou_bal);
+  END IF;
+END$$
+
+-- P2 = 0 takes card transaction P1 off its card's balance (1 puts it back)
+CREATE PROCEDURE POS_PRO_CARD_TRAN_REVERSE(IN P1 VARCHAR(30), IN P2 INT)
+BEGIN
+  UPDATE pos_card C JOIN pos_card_tran T ON T.var_ven_cus = C.var_id
+     SET C.dou_bal = C.dou_bal + IF(P2 = 1, T.dou_amt, -T.dou_amt) WHERE T.var_id = P1;
+END$$
+
+-- the payment status of the invoice: P2 itself (AP-IN, AR-IN) or the invoice the return P2 applies to;
+-- Paid / Partial / Unpaid by the posted payments, returns and notes in currency P3 applied to it
+CREATE PROCEDURE AME_PRO_UPDATE_PMT_STATUS(IN P1 VARCHAR(20), IN P2 VARCHAR(30), IN P3 VARCHAR(10))
+BEGIN
+  DECLARE inv VARCHAR(30);
+  DECLARE paid DOUBLE;
+  IF P1 LIKE 'AP-%' THEN
+    SET inv = IF(P1 = 'AP-IN', P2, (SELECT var_ref FROM ame_ap_ret WHERE var_id = P2));
+    SELECT COALESCE(SUM(dou_amt), 0) INTO paid FROM (SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_py
+      UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_ret UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ap_dn) D
+     WHERE var_ref = inv AND var_status = 'Posted' AND var_cur = P3;
+    UPDATE ame_ap_in SET var_pmt = IF(var_status <> 'Posted' OR paid = 0, 'Unpaid', IF(paid >= dou_amt, 'Paid', 'Partial')) WHERE var_id = inv;
+  ELSE
+    SET inv = IF(P1 = 'AR-IN', P2, (SELECT var_ref FROM ame_ar_ret WHERE var_id = P2));
+    SELECT COALESCE(SUM(dou_amt), 0) INTO paid FROM (SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_py
+      UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_ret UNION ALL SELECT var_ref, var_status, var_cur, dou_amt FROM ame_ar_cn) D
+     WHERE var_ref = inv AND var_status = 'Posted' AND var_cur = P3;
+    UPDATE ame_ar_in SET var_pmt = IF(var_status <> 'Posted' OR paid = 0, 'Unpaid', IF(paid >= dou_amt, 'Paid', 'Partial')) WHERE var_id = inv;
+  END IF;
+END$$
+
+-- the documents (not Deleted) that apply to document P2, one a line; '' when none
+CREATE FUNCTION AME_FUN_EDIT_VEN_CUS(P1 VARCHAR(20), P2 VARCHAR(30), P3 VARCHAR(30), P4 INT) RETURNS VARCHAR(2000)
+READS SQL DATA
+BEGIN
+  RETURN COALESCE((SELECT GROUP_CONCAT(CONCAT(M, ' ', var_id) SEPARATOR '\r\n') FROM (
+      SELECT 'AP-RET' AS M, var_id, var_ref, var_status FROM ame_ap_ret UNION ALL SELECT 'AP-DN', var_id, var_ref, var_status FROM ame_ap_dn
+      UNION ALL SELECT 'AP-PY', var_id, var_ref, var_status FROM ame_ap_py UNION ALL SELECT 'AR-RET', var_id, var_ref, var_status FROM ame_ar_ret
+      UNION ALL SELECT 'AR-CN', var_id, var_ref, var_status FROM ame_ar_cn UNION ALL SELECT 'AR-PY', var_id, var_ref, var_status FROM ame_ar_py
+      UNION ALL SELECT IF(tin_type = 1, 'AR-RF', 'AP-RF'), var_id, var_ref, var_status FROM ame_refund) D
+    WHERE var_ref = P2 AND var_status <> 'Deleted'), '');
+END$$
+
+-- the items that posting (P3 POST, *_SAVE_POST) or deleting the posting (DELETEPOST) of document P2 of
+-- type P1 takes below zero: '' when none, or when STOCK_NEGATIVE allows it; P3 *_SAVE_POST answers
+-- "message;flag" (flag 0 refuses, 1 asks) and also when negative stock is allowed
+CREATE FUNCTION AME_FUN_ITEM_NEG(P1 VARCHAR(20), P2 VARCHAR(30), P3 VARCHAR(30)) RETURNS VARCHAR(2000)
+READS SQL DATA
+BEGIN
+  DECLARE msg VARCHAR(2000);
+  DECLARE allow INT DEFAULT NOT EXISTS (SELECT 0 FROM ame_sys_config WHERE var_id = 'STOCK_NEGATIVE' AND var_name = 'FALSE');
+  SELECT GROUP_CONCAT(CONCAT(I.var_id, ' ', I.var_name, ': on hand ', I.dou_qoh, ', after ', I.dou_qoh + IF(P3 = 'DELETEPOST', -D.q, D.q)) SEPARATOR '\r\n')
+    INTO msg FROM ame_mt_ite I JOIN (SELECT var_item, SUM(dou_qty) AS q FROM ame_doc_det WHERE var_mod = P1 AND var_id = P2 GROUP BY var_item) D
+      ON D.var_item = I.var_id
+   WHERE I.dou_qoh + IF(P3 = 'DELETEPOST', -D.q, D.q) < 0;
+  IF msg IS NULL THEN RETURN ''; END IF;
+  SET msg = CONCAT('These items would go below zero:\r\n', msg, '\r\n');
+  IF P3 LIKE '%_SAVE_POST' THEN RETURN CONCAT(msg, ';', allow); END IF;
+  RETURN IF(allow, '', msg);
+END$$
+DELIMITER ;
+
+-- ============================================================================================
+-- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
+-- picker SYS_GEN (AP-PO, AR-SO and AR-IN orders), MyTree's favorites and the menu they come from.
+-- ============================================================================================
+CREATE TABLE ame_mt_ven (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_cus LIKE ame_mt_ven;
+INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
+INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
+INSERT INTO ame_mt_ite (var_id, var_name) VALUES ('I001', 'A4 Paper Box'), ('I002', 'Office Chair'), ('I003', 'Desk Lamp');
+INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
+  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
+INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_MT_VEN', 'Vendor Id;Vendor Name', ''), ('AME_PRO_DIALOG_MT_CUS', 'Customer Id;Customer Name', ''),
+  ('AME_PRO_DIALOG_MT_ITE', 'Item Id;Item Name', ''), ('AME_PRO_DIALOG_MT_EMP', 'Employee Id;Employee Name', '');
+
+-- purchase and sales orders (statuses as SYS_GEN lists them)
+CREATE TABLE ame_ap_po (var_id VARCHAR(30) PRIMARY KEY, dat_date DATETIME, var_ven_cus VARCHAR(30), dou_amt DOUBLE DEFAULT 0,
+  var_status VARCHAR(30) DEFAULT 'Open');
+CREATE TABLE ame_ar_so LIKE ame_ap_po;
+INSERT INTO ame_ap_po VALUES ('PO-0001', CURDATE() - INTERVAL 20 DAY, 'V001', 450, 'Open'),
+  ('PO-0002', CURDATE() - INTERVAL 5 DAY, 'V001', 1200.5, 'Open'), ('PO-0003', CURDATE() - INTERVAL 40 DAY, 'V001', 300, 'Fully Received'),
+  ('PO-0004', CURDATE(), 'V002', 2500, 'Open');
+INSERT INTO ame_ar_so VALUES ('SO-0001', CURDATE() - INTERVAL 3 DAY, 'C001', 980, 'Open'), ('SO-0002', CURDATE(), 'C002', 150, 'Close - Won');
+
+DELIMITER $$
+-- P2 TRUE: active ones only
+CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Vendor Id`, var_name AS `Vendor Name`
+    FROM ame_mt_ven
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Vendor Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Customer Id`, var_name AS `Customer Name`
+    FROM ame_mt_cus
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Customer Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Item Id`, var_name AS `Item Name`, dou_qoh AS `On Hand`
+    FROM ame_mt_ite
+   WHERE tin_count = 1 OR IF(var_column = 'Item Name', var_name, var_id) LIKE CONCAT('%', P1, '%');
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count INT, IN var_column VARCHAR(50), IN P1 VARCHAR(100), IN P2 VARCHAR(10), IN P3 VARCHAR(10))
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS t_dialog;
+  CREATE TEMPORARY TABLE t_dialog AS
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Employee Id`, var_name AS `Employee Name`
+    FROM ame_mt_emp
+   WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Employee Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
+  CALL ame_dialog_page(int_offset, tin_count, P1);
+END$$
+
+-- SYS_GEN: orders of module P1 for vendor/customer P2 with status P3 (All: any), inside dat_df..dat_dt
+-- unless var_range is All; the first column is the tick box.
+CREATE PROCEDURE AME_PRO_DIALOG_ORDER(IN var_column VARCHAR(50), IN var_range VARCHAR(50), IN dat_df DATETIME, IN dat_dt DATETIME,
+  IN P1 VARCHAR(10), IN P2 VARCHAR(30), IN P3 VARCHAR(30), IN P4 VARCHAR(30))
+BEGIN
+  SELECT 0 AS tin_pick, var_id AS `Order No`, dat_date AS `Date`, var_status AS `Status`, dou_amt AS `Amount`
+    FROM (SELECT 'AP-PO' AS var_mod, var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ap_po
+          UNION ALL SELECT 'AR-SO', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_so
+          UNION ALL SELECT 'AR-IN', var_id, dat_date, var_ven_cus, var_status, dou_amt FROM ame_ar_in) o
+   WHERE var_mod = P1 AND var_ven_cus = P2 AND (P3 = 'All' OR var_status = P3)
+     AND (var_range = 'All' OR DATE(dat_date) BETWEEN DATE(dat_df) AND DATE(dat_dt))
+   ORDER BY dat_date, var_id;
+END$$
+DELIMITER ;
+
+-- the screens of the menu, and each user's favorites among them (int_sort: place in its group)
+CREATE TABLE ame_sys_menu (var_cat VARCHAR(20), var_name VARCHAR(50), var_text VARCHAR(100), var_tag VARCHAR(50),
+  var_status VARCHAR(30), int_sort INT, PRIMARY KEY (var_name, var_tag));
+INSERT INTO ame_sys_menu VALUES ('GL', 'GL_JE', 'Make Journal Entry', 'GL_JE', 'Transactions', 1),
+  ('GL', 'POST', 'Post Transactions', 'POST', 'Transactions', 2), ('GL', 'MT_ACC', 'Chart of Accounts', 'MT_ACC', 'Maintain', 3),
+  ('GL', 'MT_CLA', 'Classes', 'MT_CLA', 'Maintain', 4), ('GL', 'GL_SET', 'GL Settings', 'GL_SET', 'Setting', 5),
+  ('AP', 'AP_IN', 'Vendor Invoice', 'AP_IN', 'Transactions', 6), ('AP', 'AP_PY', 'Vendor Payment', 'AP_PY', 'Transactions', 7),
+  ('AP', 'MT_VEN', 'Vendors', 'MT_VEN', 'Maintain', 8);
+CREATE TABLE ame_sys_menu_fev (var_name VARCHAR(50), var_uid VARCHAR(50), var_text VARCHAR(100), int_sort INT, var_tag VARCHAR(50),
+  var_status VARCHAR(30), PRIMARY KEY (var_uid, var_name, var_tag));
+INSERT INTO ame_sys_adapter VALUES ('SYS_FEV', 'ame_sys_menu_fev', 1);
+
+DELIMITER $$
+-- screen P1 (tag P2) at the end of user P3's favorites of its group
+CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3 VARCHAR(50))
+BEGIN
+  INSERT IGNORE INTO ame_sys_menu_fev (var_name, var_uid, var_text, int_sort, var_tag, var_status)
+  SELECT var_name, P3, var_text, (SELECT COUNT(0) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status),
+         var_tag, var_status
+    FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2;
 END$$
 DELIMITER ;
