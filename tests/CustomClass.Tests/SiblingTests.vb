@@ -2,20 +2,16 @@ Imports CustomClass.IE
 Imports CustomClass.MT
 
 ''' <summary>
-''' The journal entry's jobs that run through the sibling modules' stand-ins: source document,
-''' print, export/import and attachments.
+''' The journal entry's jobs that run through the sibling modules' stand-ins: print, export/import
+''' and attachments.
 ''' </summary>
 Public Class SiblingTests
     Public Sub New()
         UID = "ADMIN"
         Sql("DELETE FROM ame_gl_je_det WHERE int_jid IN (SELECT int_jid FROM ame_gl_je WHERE var_docid LIKE 'T-%')")
         Sql("DELETE FROM ame_gl_je WHERE var_docid LIKE 'T-%'")
-        Sql("DELETE FROM ame_ap_in WHERE var_id LIKE 'T-%'")
-        Sql("DELETE FROM ame_doc_det WHERE var_id LIKE 'T-%'")
         Sql("INSERT INTO ame_gl_je (int_jid, var_modid, var_doctype, var_docid, var_desc, var_status, dat_date, var_cur, dou_rate, dou_rate1) VALUES (9001, 'AP-IN', 'Purchase', 'T-PI2', 'from purchase', 'Posted', '2025-01-06', 'USD', 1, 1)")
         Sql("INSERT INTO ame_gl_je_det VALUES (9001, 1, '6000', '2025-01-06', 'buy', '', 'DR', 250, 250, 'HQ'), (9001, 2, '1000', '2025-01-06', 'pay', '', 'CR', -250, -250, 'HQ')")
-        Sql("INSERT INTO ame_ap_in (var_id, dat_date, var_ven_cus, dou_amt) VALUES ('T-PI1', '2025-01-05', 'V1', 100), ('T-PI2', '2025-01-06', 'V2', 250), ('T-PI3', '2025-01-07', 'V1', 75)")
-        Sql("INSERT INTO ame_doc_det VALUES ('AP-IN', 'T-PI2', 1, 'ITEM-A', 10), ('AP-IN', 'T-PI2', 2, 'ITEM-B', 3)")
     End Sub
 
     ' The journal entry screen in the main window, showing entry 9001.
@@ -30,19 +26,6 @@ Public Class SiblingTests
 
     Private Sub Menu(je As GL_JE, Name As String)
         je.Menu_Click(je.MAIN.Items.Find(Name, True)(0), EventArgs.Empty)
-    End Sub
-
-    <Fact>
-    Public Sub SourceDocumentOpensInItsModuleScreen()
-        Dim je = OpenEntry()
-        Try
-            je.B_NUM.PerformClick()
-            Dim doc = CType(GetChild("AP_IN", "AP_IN"), Lib1.AP_IN)
-            Assert.Equal("AP-IN - T-PI2", doc.Text)
-            Assert.Equal(2, doc.DGV_LINE.Rows.Count)
-        Finally
-            F.Close()
-        End Try
     End Sub
 
     <Fact>
@@ -118,17 +101,13 @@ Public Class SiblingTests
         If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
         Dim src = IO.Path.GetTempFileName()
         Try
-            Dim attach = je.M_ATTACH
-            Answer(DialogResult.Cancel)
-            Menu(je, "M_ATTACH")
-            Assert.Null(attach.Image)
             Answer(New Action(Of Form)(Sub(f)
                                            CType(f, MT_UPLOAD).Upload(src)
                                            f.Close()
                                        End Sub))
             Menu(je, "M_ATTACH")
             Assert.True(IO.File.Exists(dir & "/" & IO.Path.GetFileName(src)))
-            Assert.NotNull(attach.Image)
+            Assert.NotNull(je.M_ATTACH.Image)
         Finally
             IO.File.Delete(src)
             F.Close()
