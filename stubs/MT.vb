@@ -14,7 +14,7 @@ Namespace Global.CustomClass.MT
 
         Sub New(pTable As String, pText As String, pField() As String, pHeader() As String)
             TBL = pTable : FLD = pField : HDR = pHeader : Text = pText
-            Size = New Size(520, 360)
+            Size = New Size(640, 360)
             Dim P As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 56}
             T = FLD.Select(Function(x) New TextBox With {.Name = x, .Width = 100}).ToArray
             For i As Integer = 0 To T.Length - 1
@@ -78,6 +78,8 @@ Namespace Global.CustomClass.MT
             Dim P As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown}
             P.Controls.AddRange({D_DATE, C_LIST, T_RATE, B_SAVE})
             Controls.Add(P)
+            AcceptButton = B_SAVE
+            AddHandler Load, Sub() Text &= " - " & Param(0)
         End Sub
 
         Private Sub B_SAVE_Click(sender As Object, e As EventArgs) Handles B_SAVE.Click
