@@ -419,11 +419,30 @@ CREATE TABLE ame_doc_det (var_mod VARCHAR(20), var_id VARCHAR(30), int_line INT,
 CREATE TABLE ame_mt_ite (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), dou_qoh DOUBLE DEFAULT 0);
 
 -- == alert server: reminders ==
--- what waits for user P1: the Open documents POST lists (the alert server's REM count)
+-- what waits for user P1: the Open documents of every type POST lists (the alert server's REM count)
 DELIMITER $$
 CREATE PROCEDURE AME_PRO_ALERT_REM(P1 VARCHAR(50))
 BEGIN
-  SELECT COUNT(0) FROM ame_gl_je WHERE var_status = 'Open';
+  SELECT SUM(n) FROM (SELECT COUNT(0) AS n FROM ame_gl_je WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ap_in WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ap_ret WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ap_dn WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ap_py WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_refund WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ar_in WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ar_ret WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ar_cn WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ar_py WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ic_tf WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ic_iu WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ic_icuom WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ic_ip WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_ic_ia WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_cb_car WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM ame_cb_cac WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM pos_ar_in WHERE var_status = 'Open'
+    UNION ALL SELECT COUNT(0) FROM pos_card_tran WHERE var_status = 'Open'
+  ) T;
 END$$
 DELIMITER ;
 
