@@ -32,7 +32,7 @@ Namespace Global.SYSMAIN
             CustomClass.MyLabelReminder = Tree.GetItem("REM").L_NUM
             CustomClass.MyLabelReminder.Text = ""
             For i As Integer = Screens.GetLength(0) - 1 To 0 Step -1
-                If Not IsNothing(ScreenType(Screens(i, 0))) Then Tree.AddItem("", Screens(i, 0), Screens(i, 1), "", "", "", "", True, Screens(i, 0))
+                Tree.AddItem("", Screens(i, 0), Screens(i, 1), "", "", "", "", True, Screens(i, 0))
             Next
         End Sub
 
@@ -56,15 +56,11 @@ Namespace Global.SYSMAIN
             CustomClass.MyLabelReminder.BeginInvoke(Sub() CustomClass.MyLabelReminder.Text = CType(sender, CustomClass.SocketResult).amt)
         End Sub
 
-        Private Function ScreenType(Name As String) As Type
-            Return GetType(CustomClass.ctrCustomTree).Assembly.GetType("CustomClass." & Name)
-        End Function
-
         ''' <summary>Opens a screen once, as an MDI child listed under OW.</summary>
         Public Function OpenScreen(Name As String) As Form
             Dim frm As Form = CustomClass.CustomModule.GetChild(Name, Name)
             If IsNothing(frm) Then
-                frm = Activator.CreateInstance(ScreenType(Name))
+                frm = Activator.CreateInstance(GetType(CustomClass.GL_JE).Assembly.GetType("CustomClass." & Name))
                 frm.MdiParent = Me
                 frm.Show()
                 AddToOpenWindows(frm.Name, "", "")
