@@ -23,6 +23,10 @@ Module Program
                 ComName = Con.SET_P2
             End If
         End If
+        If Not CheckConnection(ConString) Then
+            MsgBox("The database can't be reached.", MsgBoxStyle.Critical, AppMsg)
+            Return
+        End If
         UID = If(args.Length > 0, args(0), "ADMIN")
         MdiForm(If(args.Length > 1, args(1), ""), If(args.Length > 2, args(2), ""), ComName)
         Application.Run(F)

@@ -340,11 +340,11 @@ Partial Public Module CustomModule
         End If
         Numeric = CDec(Math.Pow(10, If(Dec < 0, -Dec, Dec)))
         If Dec < 0 Then
-            Return Math.Ceiling(Num / Numeric) * Numeric
+            Return Math.Ceiling(CDec(Num) / Numeric) * Numeric
         Else
             ' Ceiling goes toward positive infinity: 1.231 gives 1.24, and -1.239 gives -1.23.
             ' With Dec = -1, 1231 gives 1240.
-            Return Math.Ceiling(Num * Numeric) / Numeric
+            Return Math.Ceiling(CDec(Num) * Numeric) / Numeric
         End If
     End Function
 
@@ -358,10 +358,10 @@ Partial Public Module CustomModule
         End If
         Numeric = CDec(Math.Pow(10, If(Dec < 0, -Dec, Dec)))
         If Dec < 0 Then
-            Return Math.Floor(Num / Numeric) * Numeric
+            Return Math.Floor(CDec(Num) / Numeric) * Numeric
         Else
             ' Floor goes toward negative infinity: 1.239 gives 1.23, and -1.231 gives -1.24.
-            Return Math.Floor(Num * Numeric) / Numeric
+            Return Math.Floor(CDec(Num) * Numeric) / Numeric
         End If
     End Function
 

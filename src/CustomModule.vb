@@ -384,8 +384,8 @@ Partial Public Module CustomModule
     End Function
 
     Public Function InvalidLineNumber(Dgv As CustomDataGridView, Operators As MyOperator) As Boolean
-        ' Only visible rows are counted.
-        Dim RowCount As Integer = Dgv.Rows.Cast(Of DataGridViewRow).Where(Function(c) c.Visible = True).Count
+        ' Only visible rows are counted, not the new-row placeholder.
+        Dim RowCount As Integer = Dgv.Rows.Cast(Of DataGridViewRow).Where(Function(c) c.Visible = True And Not c.IsNewRow).Count
         ' EqualZero fails on zero rows, and BigThanOne fails unless there is exactly one row. Any
         ' other operator always passes. True means the check failed.
         Select Case Operators

@@ -253,7 +253,8 @@ Partial Public Class GL_JE
         End With
     End Sub
     Sub Click_Copy_From()
-        ' The id is kept because B_N.PerformClick below loads the chosen purchase into the form.
+        ' The id is kept because B_N.PerformClick below loads the chosen purchase's journal entry
+        ' into the form.
         Dim str As String = T_ID.Text.Trim
         Dim frm As New DIALOG
         With frm
@@ -262,9 +263,11 @@ Partial Public Class GL_JE
             ' 1 is DialogResult.OK.
             If .ShowDialog = 1 Then
                 Dim r As DataGridViewRow = .dgv.SelectedRows(0)
-                ARR_INDEX(7) = INDEX_NUM("ame_ap_in", r.Cells(0).Value, "")
+                Dim dt As DataTable = GetTable("ame_gl_je", "int_jid", Nothing, {"var_modid", "=", "AP-IN", "AND", "var_docid", "=", r.Cells(0).Value}, Nothing, Nothing)
+                If dt.Rows.Count = 0 Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU) : Exit Sub
+                ARR_INDEX(31) = INDEX_NUM("ame_gl_je", dt(0)(0), "")
                 B_N.PerformClick()
-                If Exist("ame_ap_in", "var_id", {"var_id", "=", str}, {"purchase", str}, False) = True Then
+                If Exist("ame_gl_je", "int_jid", {"int_jid", "=", str}, {"journal entry", str}, False) = True Then
                     M_SAVE.Tag = "Save"
                     T_ID.Text = str
                 Else

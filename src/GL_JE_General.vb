@@ -38,7 +38,7 @@ Partial Public Class GL_JE
 
                     If Permission_Save() Then Exit Sub
 
-                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS, {"journal entry", T_ID.Text.Trim}) Then
+                    If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS, {"journal entry", T_ID.Text.Trim}) Then
 
                         ' Call procedure
                         ExecuteProcedue("AME_PRO_POST_GL_JE_1", {"P1", T_ID.Text.Trim, "P2", UID})
@@ -69,7 +69,7 @@ Partial Public Class GL_JE
 
                 If Exist("ame_gl_je", "var_status", {"var_status", "=", "Posted", "AND", "int_jid", "=", T_ID.Text.Trim}, New String() {}, False) Then
 
-                    If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS_REV, {"journal entry", T_ID.Text.Trim}) Then
+                    If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_REV, {"journal entry", T_ID.Text.Trim}) Then
 
                         ' A blank, zero or negative rate is stored as 1. For example, "0" gives an
                         ' exchange rate of 1.
@@ -115,7 +115,7 @@ Partial Public Class GL_JE
 
             If Exist("ame_gl_je", "var_status", {"var_status", "=", "Posted", "AND", "int_jid", "=", T_ID.Text.Trim}, New String() {}, False) Then
 
-                If Loading_Message(MSG_TYPE.INF, MSG_KEY.QUE_POS_DEL, {"journal entry", T_ID.Text.Trim}) Then
+                If Loading_Message(MSG_TYPE.QUE, MSG_KEY.QUE_POS_DEL, {"journal entry", T_ID.Text.Trim}) Then
 
                     ExecuteProcedue("AME_PRO_POST_GL_JE_2", {"P1", T_ID.Text.Trim, "P2", UID, "P3", 0})
 

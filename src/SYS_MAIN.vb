@@ -56,8 +56,12 @@ Namespace Global.SYSMAIN
             CustomClass.MyLabelReminder.BeginInvoke(Sub() CustomClass.MyLabelReminder.Text = CType(sender, CustomClass.SocketResult).amt)
         End Sub
 
-        ''' <summary>Opens a screen once, as an MDI child listed under OW.</summary>
+        ''' <summary>
+        ''' Opens a screen once, as an MDI child listed under OW. A user without VIEW on it gets the
+        ''' permission message and Nothing.
+        ''' </summary>
         Public Function OpenScreen(Name As String) As Form
+            If CustomClass.CustomModule.MyPermission(CustomClass.CustomModule.FrmRep.FRM, CustomClass.CustomModule.Permission.VIEW, Name) Then Return Nothing
             Dim frm As Form = CustomClass.CustomModule.GetChild(Name, Name)
             If IsNothing(frm) Then
                 frm = Activator.CreateInstance(GetType(CustomClass.GL_JE).Assembly.GetType("CustomClass." & Name))

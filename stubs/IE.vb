@@ -1,7 +1,8 @@
 ' Stands in for the import/export screen of the IE module that GL_JE opens (SYS_IE): export
 ' writes the journal entries with their lines to a CSV file the user names (one line per entry
 ' line, header columns first, line columns prefixed "det."); import reads such a file back as new
-' Open entries and refuses the whole file when a line names an account not in ame_mt_acc.
+' Open entries, each with the next document number, and refuses the whole file when a line names
+' an account not in ame_mt_acc.
 Namespace Global.CustomClass.IE
     Public Class SYS_IE
         Inherits Form
@@ -88,8 +89,9 @@ Namespace Global.CustomClass.IE
             Return True
         End Function
 
-        ' Name/value pairs of the columns under pPrefix: the new id, status Open, and no stamps of
-        ' the exported entry's creation, change or posting.
+        ' Name/value pairs of the columns under pPrefix: the new id, status Open, the next document
+        ' number of a GL-JE entry (as Save takes it), and no stamps of the exported entry's creation,
+        ' change or posting.
         Private Function Fields(Head() As String, R() As String, pPrefix As String, Id As Integer) As List(Of Object)
             Dim F As New List(Of Object)
             For i As Integer = 0 To Head.Length - 1
@@ -100,6 +102,7 @@ Namespace Global.CustomClass.IE
                     Case "var_create", "dat_create", "var_modify", "dat_modify", "var_post", "dat_post"
                     Case "int_jid" : F.AddRange({N, Id})
                     Case "var_status" : F.AddRange({N, "Open"})
+                    Case "var_docid" : F.AddRange({N, If(R(Array.IndexOf(Head, "var_modid")) = "GL-JE", GetFunction("AME_FUN_PREFIX_CUSTOM", "P1", R(Array.IndexOf(Head, "var_prefix")), "P2", "GL-JE", "P3", 1), R(i))})
                     Case Else : F.AddRange({N, If(R(i) = "", DBNull.Value, R(i))})
                 End Select
             Next

@@ -1,8 +1,8 @@
 ' Stands in for the master-file screens of the MT module that GL_JE opens: the account and class
-' masters (MT_ACC, MT_CLA: save a new record to ame_mt_acc / ame_mt_cla, list it in DGV and return
-' Yes), the exchange-rate screen (MT_EXC_RAT: save a rate for the currency Param(0) on D_DATE for the
-' modules ticked in C_LIST) and the attachment upload (MT_UPLOAD: copy chosen files into
-' IMG_PATH\<Param(0)>\<Param(1)>).
+' masters (MT_ACC, whole-number ids only, and MT_CLA: save a new record to ame_mt_acc /
+' ame_mt_cla, list it in DGV and return Yes), the exchange-rate screen (MT_EXC_RAT: save a rate
+' for the currency Param(0) on D_DATE for the modules ticked in C_LIST) and the attachment upload
+' (MT_UPLOAD: copy chosen files into IMG_PATH\<Param(0)>\<Param(1)>).
 Namespace Global.CustomClass.MT
     Public Class MT_MASTER
         Inherits Form
@@ -39,6 +39,8 @@ Namespace Global.CustomClass.MT
             Try
                 Dim Id As String = T(0).Text.Trim
                 If Id = "" Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_BLANK, HDR(0)) : Exit Sub
+                ' GL_JE reads account ids as whole numbers.
+                If TypeOf Me Is MT_ACC AndAlso Not Integer.TryParse(Id, New Integer) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, HDR(0)) : Exit Sub
                 If Exist(TBL, "var_id", {"var_id", "=", Id}, {HDR(0), Id}) Then Exit Sub
                 InsertTable(TBL, FLD.SelectMany(Function(x, i) New Object() {x, T(i).Text.Trim}).Concat({"tin_inactive", 0}).ToArray)
                 LoadList(Id)

@@ -148,6 +148,8 @@ Public Class CustomModuleTests
         Assert.Equal(1.24, ToDoubleRoundUp(1.231))
         Assert.Equal(1240.0, ToDoubleRoundUp(1231, -1))
         Assert.Equal(-1.24, ToDoubleRoundDown(-1.231))
+        ' A value already at the decimals comes back unchanged.
+        Assert.Equal({1.1, 1.15, 4.35}, {ToDoubleRoundUp(1.1), ToDoubleRoundDown(1.15), ToDoubleRoundDown(4.35)})
         Assert.Equal("1,234.50", ToDoubleFormat(1234.5))
         Assert.Equal("0", ToDoubleFormat("x", -2))
         Assert.Equal(2, ToInteger(2.5))

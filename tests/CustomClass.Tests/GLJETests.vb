@@ -75,7 +75,10 @@ Public Class GLJETests
                           Return J.Permission_Save() AndAlso Seen(0).Contains(Msg)
                       End Function
         J.Click_New()
+        Assert.True(Refused("Line Number cannot be blank"))
+        Line("1000", 0, 0)
         Assert.True(Refused("amount cannot be zero"))
+        J.Click_New()
         Line("9999", 50, 0) : Line("4000", 0, 40)
         Assert.True(Refused("Invalid Account"))
         G(0, 0).Value = "1000"
@@ -135,21 +138,34 @@ Public Class GLJETests
         ARR_INDEX(OFFSET.GL_JE) = -1
         J.B_N.PerformClick()
         Assert.Equal("Post", Menu("M_ACTION_1").Text)
-        Answer(DialogResult.OK, DialogResult.OK)
+        ' No leaves the entry as it was.
+        Answer(DialogResult.No)
+        J.Click_Post()
+        Assert.Equal("Open", Value("var_status"))
+        Answer(DialogResult.Yes, DialogResult.OK)
         J.Click_Post()
         Assert.Equal({"Posted", "ADMIN", "Repost"}, {Value("var_status"), Value("var_post"), Menu("M_ACTION_1").Text})
         Assert.False(Menu("M_SAVE").Enabled)
-        Answer(DialogResult.OK, DialogResult.OK)
+        Answer(DialogResult.Yes, DialogResult.OK)
         J.Click_Post()
         Assert.Contains("Repost completed", Seen(1))
         Assert.Equal("Posted", Value("var_status"))
-        Answer(DialogResult.OK, DialogResult.OK)
+        Answer(DialogResult.Yes, DialogResult.OK)
         J.Click_Post_Delete()
         Assert.Equal({"Open", "Post"}, {Value("var_status"), Menu("M_ACTION_1").Text})
         Answer(DialogResult.Yes, DialogResult.OK)
         J.Click_Delete()
         Assert.Equal({"Deleted", "Deleted"}, {Value("var_status"), C(Of Label)("L_STATUS").Text})
     End Sub
+
+    ' Answers a DIALOG by picking a row.
+    Private Function Pick(Row As Integer) As Action(Of Form)
+        Return Sub(f)
+                   Dim d As DataGridView = f.Controls.Find("dgv", True)(0)
+                   d.CurrentCell = d(0, Row)
+                   f.DialogResult = DialogResult.OK
+               End Sub
+    End Function
 
     <Fact>
     Public Sub EntriesAreFoundByIdByDialogAndByMoving()
@@ -168,17 +184,28 @@ Public Class GLJETests
         Next
         Assert.Equal("2", Id())
 
-        Dim Pick = Function(Row As Integer) New Action(Of Form)(Sub(f)
-                                                                     Dim d As DataGridView = f.Controls.Find("dgv", True)(0)
-                                                                     d.CurrentCell = d(0, Row)
-                                                                     f.DialogResult = DialogResult.OK
-                                                                 End Sub)
         Answer(Pick(2))
         C(Of Button)("B_ID").PerformClick()
         Assert.Equal("3", Id())
         Answer(Pick(0))
         C(Of Button)("B_GL_JE").PerformClick()
         Assert.Equal("2", Id())
+    End Sub
+
+    <Fact>
+    Public Sub CopyFromLoadsThePurchasesJournalEntryIntoTheEditedOne()
+        Sql("DELETE FROM ame_ap_in") : Sql("INSERT INTO ame_ap_in (var_id) VALUES ('PI-1'), ('PI-2')")
+        Entry(1, "GL-JE", "JE1", 10) : Entry(2, "AP-IN", "PI-2", 20)
+        C(Of TextBox)("T_ID").Text = "1"
+        J.T_ID_KeyPress(Nothing, New KeyPressEventArgs(ChrW(13)))
+        ' PI-1 has no journal entry: nothing changes.
+        Answer(Pick(0), DialogResult.OK)
+        J.Click_Copy_From()
+        Assert.Contains("No matching record", Seen(1))
+        Assert.Equal({"1", "JE1"}, {C(Of TextBox)("T_ID").Text, C(Of TextBox)("T_NUM").Text})
+        Answer(Pick(1))
+        J.Click_Copy_From()
+        Assert.Equal({"1", "PI-2", "20.00", "Save"}, {C(Of TextBox)("T_ID").Text, C(Of TextBox)("T_NUM").Text, C(Of CustomTextBox)("T_DR").T_1.Text, Menu("M_SAVE").Tag})
     End Sub
 
     <Fact>
@@ -225,6 +252,12 @@ Public Class GLJETests
         Assert.Equal({"4000", "Sales"}, {G(0, 0).Value, G(1, 0).Value})
 
         G.CurrentCell = G(0, 1)
+        ' The account master takes whole-number ids only.
+        Dim Acc As New MT.MT_ACC
+        Acc.T(0).Text = "EXP-A"
+        Answer(DialogResult.OK)
+        Acc.M_SAVE.PerformClick()
+        Assert.Contains("Invalid Account Id", Seen(0))
         Answer(DialogResult.Yes, AddNew({"1300", "Petty Cash", "USD"}))
         J.BTN_GRID_Click(Nothing, Nothing)
         Assert.Equal({"1300", "Petty Cash"}, {G(0, 1).Value, G(1, 1).Value})

@@ -12,6 +12,8 @@ Public Class SiblingTests
         Sql("DELETE FROM ame_gl_je WHERE var_docid LIKE 'T-%'")
         Sql("INSERT INTO ame_gl_je (int_jid, var_modid, var_doctype, var_docid, var_desc, var_status, dat_date, var_cur, dou_rate, dou_rate1) VALUES (9001, 'AP-IN', 'Purchase', 'T-PI2', 'from purchase', 'Posted', '2025-01-06', 'USD', 1, 1)")
         Sql("INSERT INTO ame_gl_je_det VALUES (9001, 1, '6000', '2025-01-06', 'buy', '', 'DR', 250, 250, 'HQ'), (9001, 2, '1000', '2025-01-06', 'pay', '', 'CR', -250, -250, 'HQ')")
+        Sql("INSERT INTO ame_gl_je (int_jid, var_modid, var_docid, var_status, dat_date, var_prefix, var_cur, dou_rate, dou_rate1) VALUES (9002, 'GL-JE', 'T-JE', 'Open', '2025-01-07', 'GL-JE', 'USD', 1, 1)")
+        Sql("INSERT INTO ame_gl_je_det VALUES (9002, 1, '6000', '2025-01-07', 'fee', '', 'DR', 5, 5, 'HQ'), (9002, 2, '1000', '2025-01-07', 'pay', '', 'CR', -5, -5, 'HQ')")
     End Sub
 
     ' The journal entry screen in the main window, showing entry 9001.
@@ -70,11 +72,14 @@ Public Class SiblingTests
             Answer(Run(csv, False), DialogResult.OK)
             Menu(je, "M_EXP")
             Last = GetTable("ame_gl_je", "MAX(int_jid)")(0)(0)
-            IO.File.WriteAllLines(csv, IO.File.ReadAllLines(csv).Where(Function(l, i) i = 0 Or l.Contains("""T-PI2""")))
+            IO.File.WriteAllLines(csv, IO.File.ReadAllLines(csv).Where(Function(l, i) i = 0 Or l.Contains("""T-PI2""") Or l.Contains("""T-JE""")))
+            Dim NextNum As String = GetFunction("AME_FUN_PREFIX_CUSTOM", "P1", "GL-JE", "P2", "GL-JE", "P3", 0)
             Answer(Run(csv, False), DialogResult.OK)
             Menu(je, "M_IMP")
             Dim dt = GetTable("ame_gl_je J JOIN ame_gl_je_det D ON D.int_jid = J.int_jid", "J.var_status, D.var_accid, D.dou_amt", "D.int_line", {"J.var_docid", "=", "T-PI2", "AND", "J.int_jid", "<>", 9001})
             Assert.Equal({"Open|6000|250", "Open|1000|-250"}, dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray)
+            ' A journal entry of its own takes the next document number, as Save does.
+            Assert.Equal({"T-JE", NextNum}, GetTable("ame_gl_je", "var_docid", "int_jid", {"var_modid", "=", "GL-JE", "AND", "int_jid", ">=", 9002}).Rows.Cast(Of DataRow).Select(Function(r) r(0)).ToArray)
         Finally
             Sql("DELETE FROM ame_gl_je_det WHERE int_jid > @p0", Last)
             Sql("DELETE FROM ame_gl_je WHERE int_jid > @p0", Last)

@@ -16,8 +16,29 @@ Public Class StartTests
             Assert.Equal("GL_JE", item.Name)
             frm.Close()
             Assert.DoesNotContain(F.Tree.ItemList, Function(x) x.ParentItem IsNot Nothing AndAlso x.ParentItem.Name = "OW")
+            ' A user without VIEW gets the permission message and no window.
+            UID = "CLERK"
+            Answer(DialogResult.OK)
+            Assert.Null(F.OpenScreen("POST"))
+            Assert.Contains("permission to 'VIEW'", Seen(0))
         Finally
+            UID = "ADMIN"
             F.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartEndsWhenTheDatabaseCannotBeReached()
+        Dim Main = Reflection.Assembly.Load("SYSMAIN").GetType("SYSMAIN.Program").GetMethod("Main")
+        Dim Con As String = ConString, Bin = IO.Path.Combine(Application.StartupPath, "AMEConnection.bin")
+        Try
+            Main.Invoke(Nothing, {New String() {"/connection", "Co", "127.0.0.1", "3306", "root", "", "no_such_db"}})
+            Answer(DialogResult.OK)
+            Main.Invoke(Nothing, {New String() {}})
+            Assert.Contains("database can't be reached", Seen(0))
+        Finally
+            ConString = Con
+            IO.File.Delete(Bin)
         End Try
     End Sub
 End Class
