@@ -506,7 +506,7 @@ Partial Public Class POST
                                     ' Only credit notes of type "General Item Sale" get the stock
                                     ' check on reversal.
                                     If EntryPeriod(0)("var_type") = "General Item Sale" Then
-                                        If SysNegativeMsg("AR-CN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Exit Sub : End If
+                                        If SysNegativeMsg("AR-CN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
                                     End If
                                     ' Credit notes get no payment-status update after reversal.
                                     ExecuteProcedue("AME_PRO_POST_AR_CN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)

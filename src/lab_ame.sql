@@ -438,8 +438,6 @@ BEGIN
     UNION ALL SELECT COUNT(0) FROM ame_ic_icuom WHERE var_status = 'Open'
     UNION ALL SELECT COUNT(0) FROM ame_ic_ip WHERE var_status = 'Open'
     UNION ALL SELECT COUNT(0) FROM ame_ic_ia WHERE var_status = 'Open'
-    UNION ALL SELECT COUNT(0) FROM ame_cb_car WHERE var_status = 'Open'
-    UNION ALL SELECT COUNT(0) FROM ame_cb_cac WHERE var_status = 'Open'
     UNION ALL SELECT COUNT(0) FROM pos_ar_in WHERE var_status = 'Open'
     UNION ALL SELECT COUNT(0) FROM pos_card_tran WHERE var_status = 'Open'
   ) T;
@@ -733,7 +731,7 @@ DELIMITER $$
 CREATE PROCEDURE AME_PRO_SYS_ADD_FEV(IN P1 VARCHAR(50), IN P2 VARCHAR(50), IN P3 VARCHAR(50))
 BEGIN
   INSERT IGNORE INTO ame_sys_menu_fev (var_name, var_uid, var_text, int_sort, var_tag, var_status)
-  SELECT var_name, P3, var_text, (SELECT COUNT(0) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status),
+  SELECT var_name, P3, var_text, (SELECT COALESCE(MAX(f.int_sort), 0) + 1 FROM ame_sys_menu_fev f WHERE f.var_uid = P3 AND f.var_status = m.var_status),
          var_tag, var_status
     FROM ame_sys_menu m WHERE var_name = P1 AND var_tag = P2;
 END$$

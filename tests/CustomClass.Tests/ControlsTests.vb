@@ -186,8 +186,11 @@ Public Class ControlsTests
             Assert.Equal("GL_JE1,POST2", Favorites())
             GetType(MyTree).GetMethod("LBL_DRAG_DROP", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, {je, New DragEventArgs(New DataObject(post), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
             Assert.Equal("POST1,GL_JE2", Favorites())
-            RightClick(je) : je.ContextMenuStrip.Items(1).PerformClick()
-            Assert.Equal("POST1", Favorites())
+            RightClick(post) : post.ContextMenuStrip.Items(1).PerformClick()
+            Assert.Equal("GL_JE2", Favorites())
+            ' a new favorite comes after the highest one
+            RightClick(post) : post.ContextMenuStrip.Items(0).PerformClick()
+            Assert.Equal("GL_JE2,POST3", Favorites())
         End Using
     End Sub
 

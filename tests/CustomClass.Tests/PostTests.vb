@@ -3,7 +3,7 @@ Public Class PostTests
 
     Public Sub New()
         UID = "ADMIN"
-        For Each t In {"ame_ap_in", "ame_ap_py", "ame_ar_in", "ame_ic_ia", "pos_card_tran"}
+        For Each t In {"ame_ap_in", "ame_ap_py", "ame_ar_in", "ame_ar_cn", "ame_cb_car", "ame_ic_ia", "pos_card_tran"}
             Sql("DELETE FROM " & t & " WHERE var_id LIKE 'T-%'")
         Next
         Sql("DELETE FROM ame_gl_je WHERE int_jid >= 900") : Sql("DELETE FROM ame_gl_je_det WHERE int_jid >= 900")
@@ -52,6 +52,11 @@ Public Class PostTests
         Assert.Contains("T-1", ids)
         Assert.DoesNotContain("T-2", ids)
         Assert.Equal(GetType(Boolean), frm.DGV.Columns(0).ValueType)
+        ' the Reminders count takes the Open documents of the listed types only
+        Dim Reminders = Function() GetProcedure("AME_PRO_ALERT_REM", "P1", UID).Tables(0)(0)(0)
+        Dim Before = Reminders()
+        Doc("ame_cb_car", "T-3")
+        Assert.Equal(Before, Reminders())
         frm.LoadSysPostSearch("AP-IN")
         Assert.Equal({"All", "Entry No", "Date", "Status"}, frm.C_SEARCH.Items.Cast(Of String).Take(4).ToArray)
         frm.C_SEARCH.SelectedItem = "Entry No"
@@ -113,6 +118,17 @@ Public Class PostTests
         Screen("AP-IN", "Posted", "T-1").Click_Action(POST.Action.DELETE)
         Assert.Contains("AP-PY T-5", Seen(1))
         Assert.Equal("Posted", Status("ame_ap_in", "T-1"))
+
+        ' a credit note whose reversal would take stock below zero: the one before it is reversed and the list reloads
+        Doc("ame_ar_cn", "T-6", "Posted") : Doc("ame_ar_cn", "T-7", "Posted")
+        Sql("UPDATE ame_ar_cn SET var_type = 'General Item Sale' WHERE var_id LIKE 'T-%'")
+        Sql("INSERT INTO ame_doc_det VALUES ('AR-CN', 'T-6', 1, 'T-ITEM', 1), ('AR-CN', 'T-7', 1, 'T-ITEM', 5)")
+        frm = Screen("AR-CN", "Posted", "T-6", "T-7")
+        frm.DGV.Sort(frm.DGV.Columns("Entry No"), System.ComponentModel.ListSortDirection.Ascending)
+        Answer(DialogResult.Yes, DialogResult.OK)
+        frm.Click_Action(POST.Action.DELETE)
+        Assert.Equal({"Open", "Posted"}, {Status("ame_ar_cn", "T-6"), Status("ame_ar_cn", "T-7")})
+        Assert.Equal({"T-7"}, frm.DGV.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Entry No").Value).Where(Function(x) x Like "T-*").ToArray)
     End Sub
 
     <Fact>
