@@ -306,9 +306,9 @@ Partial Public Class GL_JE
             ' is non-zero.
             If DGV.RowCount > 1 And T_RND1.Text.Trim <> 0 Then
 
-                ' The rounding line takes the date and description of the last grid row and the
-                ' next line number.
-                Dim LineRow As DataGridViewRow = DGV.Rows(DGV.RowCount - 1)
+                ' The rounding line takes the date and description of the last line and the next
+                ' line number.
+                Dim LineRow As DataGridViewRow = ListEach.Last
                 Dim LineAccount As String = ""
 
                 ' Calculate the rounding account
@@ -324,7 +324,7 @@ Partial Public Class GL_JE
 
                     ' Credit account
                     Ds.Tables(0).Rows.Add(Num,
-                                          LineRow.Index + 1,
+                                          LineRow.Index + 2,
                                           LineAccount,
                                           ToDateTime(LineRow.Cells(C_DAT.Name).Value),
                                           LineRow.Cells(C_DESC.Name).Value,
@@ -337,7 +337,7 @@ Partial Public Class GL_JE
 
                     ' Debit account
                     Ds.Tables(0).Rows.Add(Num,
-                                          LineRow.Index + 1,
+                                          LineRow.Index + 2,
                                           LineAccount,
                                           ToDateTime(LineRow.Cells(C_DAT.Name).Value),
                                           LineRow.Cells(C_DESC.Name).Value,
@@ -379,7 +379,7 @@ Partial Public Class GL_JE
             ' This branch uses T_RND2 instead of T_RND1.
             If DGV.RowCount > 1 And T_RND1.Text.Trim <> 0 Then
 
-                Dim LineRow As DataGridViewRow = DGV.Rows(DGV.RowCount - 1)
+                Dim LineRow As DataGridViewRow = ListEach.Last
                 Dim LineAccount As String = ""
 
                 ' Calculate the rounding account
@@ -393,7 +393,7 @@ Partial Public Class GL_JE
 
                     ' Credit account
                     Ds.Tables(0).Rows.Add(Num,
-                                          LineRow.Index + 1,
+                                          LineRow.Index + 2,
                                           LineAccount,
                                           ToDateTime(LineRow.Cells(C_DAT.Name).Value),
                                           LineRow.Cells(C_DESC.Name).Value,
@@ -406,7 +406,7 @@ Partial Public Class GL_JE
 
                     ' Debit account
                     Ds.Tables(0).Rows.Add(Num,
-                                          LineRow.Index + 1,
+                                          LineRow.Index + 2,
                                           LineAccount,
                                           ToDateTime(LineRow.Cells(C_DAT.Name).Value),
                                           LineRow.Cells(C_DESC.Name).Value,

@@ -6,7 +6,7 @@ Namespace Global.SYSMAIN
     Public Class SYS_MAIN
         Inherits Form
 
-        Public WithEvents Tree As New CustomClass.ctrCustomTree With {.Dock = DockStyle.Left, .Width = 240}
+        Public WithEvents Tree As New CustomClass.ctrCustomTree With {.Dock = DockStyle.Left, .Width = 240, .ShowCheckBox = False}
         Public ReadOnly IP As String, Port As String
         ''' <summary>The screens of the sidebar: form class name and caption.</summary>
         Private ReadOnly Screens As String(,) = {{"GL_JE", "Make Journal Entry"}, {"POST", "Post Transactions"}}

@@ -37,7 +37,7 @@ INSERT INTO ame_sys_msg VALUES
   ('ZERO_AMT', 'The amount cannot be zero.'),
   ('WAR_BLANK_OPT', 'The field param1 is required.');
 
-CREATE TABLE ame_mt_emp (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_rep TINYINT DEFAULT 0, tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_emp (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), tin_rep TINYINT DEFAULT 0, tin_inactive TINYINT DEFAULT 0, var_img VARCHAR(100));
 CREATE TABLE ame_user (var_id VARCHAR(50) PRIMARY KEY, var_name VARCHAR(255), var_empid VARCHAR(50));
 INSERT INTO ame_user VALUES ('ADMIN', 'Administrator', NULL);
 CREATE TABLE ame_sys_role (int_id INT PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0);
@@ -416,7 +416,7 @@ CREATE VIEW ame_ar_rf AS SELECT * FROM ame_refund WHERE tin_type = 1;
 -- dou_qty is the stock change the posting makes: + in, - out. dou_qoh is the quantity on hand.
 CREATE TABLE ame_doc_det (var_mod VARCHAR(20), var_id VARCHAR(30), int_line INT, var_item VARCHAR(30),
   dou_qty DOUBLE DEFAULT 0, PRIMARY KEY (var_mod, var_id, int_line));
-CREATE TABLE ame_mt_ite (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), dou_qoh DOUBLE DEFAULT 0);
+CREATE TABLE ame_mt_ite (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), dou_qoh DOUBLE DEFAULT 0, var_img VARCHAR(100));
 
 -- == alert server: reminders ==
 -- what waits for user P1: the Open documents of every type POST lists (the alert server's REM count)
@@ -451,7 +451,7 @@ ALTER TABLE ame_ar_in ADD var_pmt VARCHAR(10) DEFAULT 'Unpaid';
 CREATE TABLE pos_card (var_id VARCHAR(30) PRIMARY KEY, dou_bal DOUBLE DEFAULT 0);
 
 -- sample documents to post: invoices with item lines, a payment applied to PI-0001, a usage, a POS sale, a card top-up
-INSERT INTO ame_mt_ite VALUES ('ITEM-A', 'Widget', 5), ('ITEM-B', 'Bolt', 0);
+INSERT INTO ame_mt_ite (var_id, var_name, dou_qoh) VALUES ('ITEM-A', 'Widget', 5), ('ITEM-B', 'Bolt', 0);
 INSERT INTO ame_ap_in (var_id, dat_date, var_type, var_ven_cus, var_cur, dou_amt, var_remark) VALUES
   ('PI-0001', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 100, 'Widgets'),
   ('PI-0002', CURDATE(), 'Purchase Inventory', 'V001', 'USD', 40, 'Bolts');
@@ -638,10 +638,10 @@ DELIMITER ;
 -- Controls and library dialogs: vendor/customer/item/employee finders (DIALOG, SHOW), the order
 -- picker SYS_GEN (AP-PO, AR-SO and AR-IN orders), MyTree's favorites and the menu they come from.
 -- ============================================================================================
-CREATE TABLE ame_mt_ven (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0);
+CREATE TABLE ame_mt_ven (var_id VARCHAR(30) PRIMARY KEY, var_name VARCHAR(100), tin_inactive TINYINT DEFAULT 0, var_img VARCHAR(100));
 CREATE TABLE ame_mt_cus LIKE ame_mt_ven;
-INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Mekong Office Furniture', 0), ('V003', 'Old Print House', 1);
-INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
+INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0, 'V001.png'), ('V002', 'Mekong Office Furniture', 0, NULL), ('V003', 'Old Print House', 1, NULL);
+INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0, NULL), ('C002', 'Golden Bakery', 0, NULL);
 INSERT INTO ame_mt_ite (var_id, var_name) VALUES ('I001', 'A4 Paper Box'), ('I002', 'Office Chair'), ('I003', 'Desk Lamp');
 INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
   ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
@@ -663,7 +663,7 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_VEN(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Vendor Id`, var_name AS `Vendor Name`
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Vendor Id`, var_name AS `Vendor Name`, var_img AS `Image Name`
     FROM ame_mt_ven
    WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Vendor Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
   CALL ame_dialog_page(int_offset, tin_count, P1);
@@ -673,7 +673,7 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_CUS(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Customer Id`, var_name AS `Customer Name`
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Customer Id`, var_name AS `Customer Name`, var_img AS `Image Name`
     FROM ame_mt_cus
    WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Customer Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
   CALL ame_dialog_page(int_offset, tin_count, P1);
@@ -683,7 +683,7 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_ITE(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Item Id`, var_name AS `Item Name`, dou_qoh AS `On Hand`
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Item Id`, var_name AS `Item Name`, dou_qoh AS `On Hand`, var_img AS `Image Name`
     FROM ame_mt_ite
    WHERE tin_count = 1 OR IF(var_column = 'Item Name', var_name, var_id) LIKE CONCAT('%', P1, '%');
   CALL ame_dialog_page(int_offset, tin_count, P1);
@@ -693,7 +693,7 @@ CREATE PROCEDURE AME_PRO_DIALOG_MT_EMP(IN int_offset INT, IN tin_count INT, IN v
 BEGIN
   DROP TEMPORARY TABLE IF EXISTS t_dialog;
   CREATE TEMPORARY TABLE t_dialog AS
-  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Employee Id`, var_name AS `Employee Name`
+  SELECT ROW_NUMBER() OVER (ORDER BY var_id) AS n, var_id AS k, var_id AS `Employee Id`, var_name AS `Employee Name`, var_img AS `Image Name`
     FROM ame_mt_emp
    WHERE (P2 <> 'TRUE' OR tin_inactive = 0) AND (tin_count = 1 OR IF(var_column = 'Employee Name', var_name, var_id) LIKE CONCAT('%', P1, '%'));
   CALL ame_dialog_page(int_offset, tin_count, P1);

@@ -117,6 +117,10 @@ Public Class GLJETests
         Assert.Equal({"1100", "DR", 10.0, 11.1}, dt(0).ItemArray)
         Assert.Equal({"6000", "CR", -3.34, -3.71}, dt(3).ItemArray)
         Assert.Equal({"7900", "Dr", 0.0, 0.01}, dt(4).ItemArray)
+        ' It takes the last line's date and the next line number.
+        Dim d = GetTable("ame_gl_je_det", "int_line, dat_date", "int_line", {"int_jid", "=", 7})
+        Assert.Equal({5, d(3)(1)}, d(4).ItemArray)
+        Assert.NotEqual(1, CDate(d(4)(1)).Year)
 
         J.Click_New()
         Line("1000", 5, 0) : Line("4000", 0, 5)
@@ -228,6 +232,19 @@ Public Class GLJETests
             d.Controls.Find("T_SV", True)(0).Text = "T1"
             d.txtSearch_KeyPress(Nothing, New KeyPressEventArgs(ChrW(13)))
             Assert.Equal(10, dgv.RowCount)
+        End Using
+
+        ' With the image preference stored, a vendor's picture from IMG_PATH\MT_VEN shows in its row.
+        Dim Folder = GetTable("ame_sys_config", "var_name", Nothing, {"var_id", "=", "IMG_PATH"})(0)(0) & "/MT_VEN/"
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+        IO.Directory.CreateDirectory(Folder)
+        Using b As New Bitmap(40, 40) : b.Save(Folder & "V001.png") : End Using
+        Sql("REPLACE INTO ame_user_img VALUES ('ADMIN', 'MT_VEN')")
+        Using d As New DIALOG With {.Pro_ProcedureName = "AME_PRO_DIALOG_MT_VEN"}
+            d.Pro_Param.Add("") : d.Pro_Param.Add("TRUE")
+            d.Show() : Pump(100)
+            Dim dgv As DataGridView = d.Controls.Find("dgv", True)(0)
+            Assert.IsAssignableFrom(Of Image)(dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("Vendor Id").Value = "V001").Cells("Image").Value)
         End Using
     End Sub
 

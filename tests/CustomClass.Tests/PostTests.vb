@@ -8,7 +8,7 @@ Public Class PostTests
         Next
         Sql("DELETE FROM ame_gl_je WHERE int_jid >= 900") : Sql("DELETE FROM ame_gl_je_det WHERE int_jid >= 900")
         Sql("DELETE FROM ame_doc_det WHERE var_id LIKE 'T-%'") : Sql("DELETE FROM ame_sys_lock WHERE int_year = 2025")
-        Sql("REPLACE INTO ame_mt_ite VALUES ('T-ITEM', 'Test item', 2)")
+        Sql("REPLACE INTO ame_mt_ite (var_id, var_name, dou_qoh) VALUES ('T-ITEM', 'Test item', 2)")
         MdiForm("", "", "Post Test")
     End Sub
 

@@ -10,6 +10,7 @@ Public Class StartTests
             Assert.True(F.IsMdiContainer)
             Assert.Equal("Make Journal Entry", F.Tree.GetItem("GL_JE", "GL_JE").TextMiddle)
             Assert.Equal("Post Transactions", F.Tree.GetItem("POST", "POST").TextMiddle)
+            Assert.DoesNotContain(F.Tree.ItemList, Function(x) x.ShowCheckBox)
             Dim frm = F.OpenScreen("GL_JE")
             Assert.Same(frm, F.OpenScreen("GL_JE"))
             Dim item = F.Tree.ItemList.Single(Function(x) x.ParentItem IsNot Nothing AndAlso x.ParentItem.Name = "OW")
