@@ -245,6 +245,9 @@ Public Class GLJETests
             d.Show() : Pump(100)
             Dim dgv As DataGridView = d.Controls.Find("dgv", True)(0)
             Assert.IsAssignableFrom(Of Image)(dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells("Vendor Id").Value = "V001").Cells("Image").Value)
+            Sql("DELETE FROM ame_user_img")
+            d.LoadImage()
+            Assert.Equal("", String.Join(",", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Name = "Image").Select(Function(c) c.Name & c.Index)))
         End Using
     End Sub
 
