@@ -28,7 +28,6 @@ Public Class CalendarCell
     End Sub
 
     Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         Dim ctl As CalendarEditingControl = DataGridView.EditingControl
         ctl.Value = If(IsDate(Me.Value), CDate(Me.Value), Now.Date)
     End Sub

@@ -92,6 +92,19 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub CalendarCellIsEditedWithThePicker()
+        Dim g As New CustomDataGridView With {.AllowUserToAddRows = False}
+        GridHeader(g, {"Date"}, {12}, {"Date"}, {ColumnType.DateTimePicker})
+        g.Rows.Add(Today)
+        Using f = Shown(g)
+            g.CurrentCell = g(0, 0) : g.BeginEdit(True)
+            CType(g.EditingControl, DateTimePicker).Value = New Date(2026, 3, 14)
+            g.EndEdit()
+            Assert.Equal("14-Mar-2026", g(0, 0).FormattedValue)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GroupCheckBoxMirrorsTicksInListChecked()
         Dim dt As New DataTable : dt.Columns.Add("value") : dt.Columns.Add("text")
         dt.Rows.Add("A", "Apple") : dt.Rows.Add("B", "Banana") : dt.Rows.Add("A", "Apple")
