@@ -23,8 +23,9 @@ Public Class SHOW
 
     Sub Grid_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles DGV.LostFocus, B_ADD.LostFocus
         ' Closes the popup only when none of its direct child controls has focus, so moving focus
-        ' between the grid and the Add New button keeps it open.
-        If IsNothing(Me.Controls.Cast(Of Control).Where(Function(c As Control) c.Focused).FirstOrDefault) Then
+        ' between the grid and the Add New button keeps it open; not while it is being closed, when
+        ' the grid loses focus as it goes.
+        If Not Disposing AndAlso IsNothing(Me.Controls.Cast(Of Control).Where(Function(c As Control) c.Focused).FirstOrDefault) Then
             Me.Close() : Exit Sub
         End If
     End Sub

@@ -105,6 +105,24 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub ListFieldPickFillsValueAndNameAndClosesThePopup()
+        Sql("DELETE FROM ame_mt_of WHERE var_modid = 'MT_CUS'")
+        Sql("INSERT INTO ame_mt_of (var_modid, var_name, var_type) VALUES ('MT_CUS', 'Zone', 'PARENT LIST')")
+        Sql("INSERT INTO ame_mt_of_list (int_ofid, var_value, var_name) SELECT int_id, 'N', 'North' FROM ame_mt_of WHERE var_modid = 'MT_CUS'")
+        Dim tab As New TabControl With {.Dock = DockStyle.Fill}, TP As New TabPage
+        tab.TabPages.Add(TP) : LoadOptionField(TP, FIELD_FORM.MT_CUS)
+        Using f = Shown(tab)
+            Dim TBL As TableLayoutPanel = TP.Controls("FP").Controls(0).Controls("TBL")
+            CType(TBL.GetControlFromPosition(2, 0), Button).PerformClick()
+            Dim pop As SHOW = TP.Controls("SHOW")
+            pop.DGV.CurrentCell = pop.DGV(0, 0)
+            GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pop.DGV, {New DataGridViewCellEventArgs(0, 0)})
+            Assert.Equal("N North", TBL.GetControlFromPosition(1, 0).Text & " " & TBL.GetControlFromPosition(4, 0).Text)
+            Assert.True(pop.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GroupCheckBoxMirrorsTicksInListChecked()
         Dim dt As New DataTable : dt.Columns.Add("value") : dt.Columns.Add("text")
         dt.Rows.Add("A", "Apple") : dt.Rows.Add("B", "Banana") : dt.Rows.Add("A", "Apple")
