@@ -97,9 +97,11 @@ Module Example
         Next
         AddHandler D.CellValueChanged, Sub(s, e) If e.RowIndex >= 0 Then Say("CustomDataGridView row " & e.RowIndex + 1 & " " & D.Columns(e.ColumnIndex).HeaderText & " = " & D(e.ColumnIndex, e.RowIndex).FormattedValue)
 
-        ' Optional fields of vendor V001 on a tab page.
-        Dim TC As New TabControl With {.Size = New Size(640, 200)}
-        Dim TP As New TabPage("Optional fields of vendor V001") : TC.TabPages.Add(TP)
+        ' Optional fields of vendor V001 on a page of their own, with room for their rows and the
+        ' choices shown under a list field; the other controls on the first page.
+        Dim TC As New TabControl With {.Dock = DockStyle.Fill}
+        Dim TP As New TabPage("Optional fields of vendor V001") With {.Width = 1150}
+        TC.TabPages.AddRange({New TabPage("Controls") With {.BackColor = Color.White}, TP})
         LoadOptionField(TP, FIELD_FORM.MT_VEN) : LoadOptionFieldValue(TP, FIELD_FORM.MT_VEN, "V001")
 
         Dim Buttons As New FlowLayoutPanel With {.Size = New Size(640, 36)}
@@ -109,8 +111,9 @@ Module Example
             Buttons.Controls.Add(BB)
         Next
 
-        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, TB, Buttons, D, TC})
-        W.Controls.AddRange({Side, Middle, CT, Tree, Status})
+        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, TB, Buttons, D})
+        TC.TabPages(0).Controls.AddRange({Side, Middle})
+        W.Controls.AddRange({TC, CT, Tree, Status})
         Application.Run(W)
     End Sub
 

@@ -646,7 +646,10 @@ INSERT INTO ame_mt_ven VALUES ('V001', 'Angkor Paper Supply', 0), ('V002', 'Meko
 INSERT INTO ame_mt_cus VALUES ('C001', 'Riverside Hotel', 0), ('C002', 'Golden Bakery', 0);
 INSERT INTO ame_mt_ite (var_id, var_name) VALUES ('I001', 'A4 Paper Box'), ('I002', 'Office Chair'), ('I003', 'Desk Lamp');
 INSERT INTO ame_mt_of (var_modid, var_name, var_type, tin_req, int_order) VALUES ('MT_VEN', 'Contact Person', 'TEXT', 1, 1),
-  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3);
+  ('MT_VEN', 'Credit Limit', 'NUMBER', 0, 2), ('MT_VEN', 'Vendor Since', 'DATE', 0, 3),
+  ('MT_VEN', 'Payment Method', 'LIST', 0, 4), ('MT_VEN', 'Region', 'PARENT LIST', 0, 5);
+INSERT INTO ame_mt_of_list (int_ofid, var_value, var_name) VALUES (4, 'CASH', 'Cash'), (4, 'CHQ', 'Cheque'),
+  (4, 'TT', 'Bank Transfer'), (5, 'PP', 'Phnom Penh'), (5, 'SR', 'Siem Reap'), (5, 'BB', 'Battambang');
 INSERT INTO ame_sys_dialog VALUES ('AME_PRO_DIALOG_MT_VEN', 'Vendor Id;Vendor Name', ''), ('AME_PRO_DIALOG_MT_CUS', 'Customer Id;Customer Name', ''),
   ('AME_PRO_DIALOG_MT_ITE', 'Item Id;Item Name', ''), ('AME_PRO_DIALOG_MT_EMP', 'Employee Id;Employee Name', '');
 
