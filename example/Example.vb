@@ -88,7 +88,7 @@ Module Example
         AddHandler TB.MyKeyUp, Sub(s, e) Say("CustomTextBox: " & s.Text)
 
         ' CustomDataGridView: tick column with a header check box, a CalendarColumn, number columns.
-        Dim D As New CustomDataGridView With {.Size = New Size(640, 190), .IsDisplayRowNumber = True, .Anchor = AnchorStyles.None}
+        Dim D As New CustomDataGridView With {.Size = New Size(640, 190), .IsDisplayRowNumber = True, .Anchor = AnchorStyles.None, .AllowUserToAddRows = False}
         GridHeader(D, {"", "Date", "Item", "Qty", "Amount"}, {4, 12, 20, 8, 12}, {"", "Date"}, {ColumnType.CheckBox, ColumnType.DateTimePicker})
         D.IsNumberIntegerIndex = {3} : D.IsNumberIntegerFormatIndex = {"N0"}
         D.IsNumberDoubleIndex = {4} : D.IsNumberDoubleFormatIndex = {"N2"}
