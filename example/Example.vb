@@ -87,6 +87,33 @@ Module Example
         TB.T_2.Text = "USD"
         AddHandler TB.MyKeyUp, Sub(s, e) Say("CustomTextBox: " & s.Text)
 
+        ' OW_ITEM: open-window items, each at index 1 of its panel under a close mark, one with a
+        ' reminder count; MyRow: + and - change the quantity, x removes the row. Each list is a
+        ' MyFlowLayoutPanel, which keeps its rows as wide as itself.
+        Dim OL As New MyFlowLayoutPanel, RL As New MyFlowLayoutPanel With {.AutoScroll = True, .BorderStyle = BorderStyle.FixedSingle}
+        For Each N In {"Journal Entry", "Reminders"}
+            Dim OW As New OW_ITEM With {.Text = N, .Dock = DockStyle.Fill, .BackColor = Color.White, .BOTTOM_BORDER = True, .Image = SystemIcons.Application.ToBitmap, .IMG_SIZE = New Size(22, 22), .IMG_LOCATION = New Point(6, 4), .TEXT_LOCATION = New Point(42, 7), .ForeColor_Seleted = Color.White, .Selected_BackColor = Color.SteelBlue, .REM_COUNT = If(N = "Reminders", 4, 0)}
+            AddHandler OW.MouseClick, Sub(s, e) Say("OW_ITEM click: " & s.Text & " (" & s.REM_COUNT & " reminders), selected: " & String.Join(", ", OL.Controls.Cast(Of Panel).Select(Function(p) CType(p.Controls(1), OW_ITEM)).Where(Function(o) o.IsSelected).Select(Function(o) o.Text)))
+            Dim OP As New Panel With {.Height = 30, .Margin = New Padding}, X As New Label With {.Text = "x", .Dock = DockStyle.Right, .Width = 18, .BackColor = Color.White, .TextAlign = ContentAlignment.MiddleCenter}
+            AddHandler X.Click, Sub(s, e) OL.Controls.Remove(OP)
+            OP.Controls.AddRange({X, OW}) : OL.Controls.Add(OP)
+        Next
+        For Each r As DataRow In GetTable("ame_mt_ite", "var_name", "var_id").Rows
+            Dim Row As New MyRow(r) With {.Height = 40, .No = 1}, Txt As New Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleLeft, .Text = r(0) & " x 1"}
+            For Each P In {Row.B_MIN, Row.B_PLUS, Row.B_DEL}
+                P.Image = Glyph(P.Name.Substring(2)) : P.Location = New Point(80 + 30 * Row.Controls.IndexOf(P), 0) : P.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+            Next
+            Dim Qty As EventHandler = Sub(s, e)
+                                          Row.No = Math.Max(Row.No + If(s Is Row.B_PLUS, 1, -1), 1) : Txt.Text = r(0) & " x " & Row.No
+                                          Say("MyRow " & s.Name & ": " & Txt.Text)
+                                      End Sub
+            AddHandler Row.B_PLUS.Click, Qty : AddHandler Row.B_MIN.Click, Qty
+            Row.Controls.Add(Txt) : RL.Controls.Add(Row)
+        Next
+        AddHandler OL.ControlRemoved, Sub(s, e) Say("OW_ITEM closed: " & e.Control.Controls(1).Text & ", " & OL.Controls.Count & " open")
+        AddHandler RL.ControlRemoved, Sub(s, e) Say("MyRow removed: " & e.Control.Controls(3).Text & ", " & RL.Controls.Count & " rows left")
+        OL.Size = New Size(240, 62) : RL.Size = New Size(320, RL.Controls.Count * 40 + 2)
+
         ' CustomDataGridView: tick column with a header check box, a CalendarColumn, number columns.
         Dim D As New CustomDataGridView With {.Size = New Size(640, 190), .IsDisplayRowNumber = True, .Anchor = AnchorStyles.None, .AllowUserToAddRows = False}
         GridHeader(D, {"", "Date", "Item", "Qty", "Amount"}, {4, 12, 20, 8, 12}, {"", "Date"}, {ColumnType.CheckBox, ColumnType.DateTimePicker})
@@ -111,11 +138,16 @@ Module Example
             Buttons.Controls.Add(BB)
         Next
 
-        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, TB, Buttons, D})
+        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, OL, TB, RL, Buttons, D})
         TC.TabPages(0).Controls.AddRange({Side, Middle})
         W.Controls.AddRange({TC, CT, Tree, Status})
         Application.Run(W)
     End Sub
+
+    Function Glyph(C As String) As Bitmap
+        Glyph = New Bitmap(30, 40)
+        Using G = Graphics.FromImage(Glyph) : G.DrawString(If(C = "DEL", "x", If(C = "MIN", "-", "+")), New Font("DejaVu Sans", 16, FontStyle.Bold), Brushes.SteelBlue, 4, 6) : End Using
+    End Function
 
     Sub ShowFavorites(Tree As MyTree, i As Integer)
         Dim Groups = {Tree.FP_ST(i), Tree.FP_MT(i), Tree.FP_TRA(i)}
