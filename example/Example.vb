@@ -86,6 +86,9 @@ Module Example
         Dim TB As New CustomTextBox With {.CustomTextBoxInputNumber = True}
         TB.T_2.Text = "USD"
         AddHandler TB.MyKeyUp, Sub(s, e) Say("CustomTextBox: " & s.Text)
+        Dim TI As New CustomTextBox With {.CustomTextBoxInputNumberInteger = True}
+        TI.T_2.Text = "PCS"
+        AddHandler TI.MyKeyUp, Sub(s, e) Say("CustomTextBox integer: " & s.Text)
 
         ' OW_ITEM: open-window items, each at index 1 of its panel under a close mark, one with a
         ' reminder count; MyRow: + and - change the quantity, x removes the row. Each list is a
@@ -138,7 +141,7 @@ Module Example
             Buttons.Controls.Add(BB)
         Next
 
-        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, OL, TB, RL, Buttons, D})
+        Side.Controls.AddRange({MP, G, B, BT, Tabs, LP, PB, OL, TB, TI, RL, Buttons, D})
         TC.TabPages(0).Controls.AddRange({Side, Middle})
         W.Controls.AddRange({TC, CT, Tree, Status})
         Application.Run(W)
