@@ -179,9 +179,9 @@ Public Class CustomDataGridView : Inherits DataGridView
             ' The clicked checkbox cell must be committed first, or the count below still sees its
             ' old value.
             EndEdit()
-            ' The header box ends up ticked only when the number of ticked rows, new row excluded,
-            ' equals RowCount; any other count unticks it.
-            If Me.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And r.Cells(e.ColumnIndex).Value = True).Count = Me.RowCount Then
+            ' The header box ends up ticked only when the number of ticked rows equals the number
+            ' of rows, the new row left out of both; any other count unticks it.
+            If Me.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And r.Cells(e.ColumnIndex).Value = True).Count = Me.RowCount - If(Me.NewRowIndex = -1, 0, 1) Then
                 TryCast(Me.Controls(e.ColumnIndex.ToString), CheckBox).Checked = True
             Else
                 TryCast(Me.Controls(e.ColumnIndex.ToString), CheckBox).Checked = False
@@ -192,7 +192,7 @@ Public Class CustomDataGridView : Inherits DataGridView
         MyBase.OnCellContentDoubleClick(e)
         If Not IsNothing(TryCast(Me.Controls(e.ColumnIndex.ToString), CheckBox)) Then
             EndEdit()
-            If Me.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And r.Cells(e.ColumnIndex).Value = True).Count = Me.RowCount Then
+            If Me.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow And r.Cells(e.ColumnIndex).Value = True).Count = Me.RowCount - If(Me.NewRowIndex = -1, 0, 1) Then
                 TryCast(Me.Controls(e.ColumnIndex.ToString), CheckBox).Checked = True
             Else
                 TryCast(Me.Controls(e.ColumnIndex.ToString), CheckBox).Checked = False
@@ -222,11 +222,10 @@ Public Class CustomDataGridView : Inherits DataGridView
         Return MyBase.ProcessDataGridViewKey(e)
     End Function
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        ' Shift+Space is always consumed. In a text cell it starts editing and appends a space
+        ' Shift+Space is always consumed. In a text cell where editing starts it appends a space
         ' with the caret at the end.
         If keyData = (Keys.Space Or Keys.Shift) Then
-            If Me.CurrentCell.EditType = GetType(DataGridViewTextBoxEditingControl) Then
-                Me.BeginEdit(False)
+            If Me.CurrentCell IsNot Nothing AndAlso Me.CurrentCell.EditType = GetType(DataGridViewTextBoxEditingControl) AndAlso Me.BeginEdit(False) Then
                 With TryCast(Me.EditingControl, TextBox)
                     .Text = .Text & " "
                     .Select(.TextLength, .TextLength)
@@ -348,7 +347,9 @@ Public Class CustomDataGridView : Inherits DataGridView
                         ' The icon file must exist under the startup path, or building the Icon
                         ' throws while painting. The top is centred for a 16 px icon: a 23 px row
                         ' gives an offset of 3.5.
-                        e.Graphics.DrawIcon(New System.Drawing.Icon(Application.StartupPath & "\File\IMG\MN.ico"), CInt(e.RowBounds.Location.X), CInt(e.RowBounds.Location.Y + (e.RowBounds.Height - 16) / 2))
+                        Using I As New System.Drawing.Icon(Application.StartupPath & "\File\IMG\MN.ico")
+                            e.Graphics.DrawIcon(I, CInt(e.RowBounds.Location.X), CInt(e.RowBounds.Location.Y + (e.RowBounds.Height - 16) / 2))
+                        End Using
                     End If
                 End If
             End If

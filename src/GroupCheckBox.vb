@@ -124,6 +124,11 @@ Public Class GroupCheckBox
         End Set
     End Property
     Public Sub LoadingAll()
+        ' The old boxes and their fonts are released before the panel is rebuilt.
+        For Each ctl As Control In FlowLayoutPanel1.Controls.Cast(Of Control)().ToList()
+            Dim f As Font = ctl.Font
+            ctl.Dispose() : f.Dispose()
+        Next ctl
         FlowLayoutPanel1.Controls.Clear()
         ' Rows are grouped by value, so each distinct value is passed once, taking its display
         ' text from the first row of its group.
@@ -173,7 +178,9 @@ Public Class GroupCheckBox
     Public Sub Add(value As String, display As String)
         Dim r As DataRow = _list.NewRow()
         r(ValueIndex) = value
-        r(DisplayIndex) = value
+        r(DisplayIndex) = display
+        ' LoadingAll passes values already in the list, so only a new value adds its row.
+        If Not _list.Rows.Cast(Of DataRow)().Any(Function(x) x(ValueIndex).ToString() = value) Then _list.Rows.Add(r)
         Dim new_check As New CheckBox
         ' AddChecked and RemoveCheck find boxes by Name, so the value is stored there.
         new_check.Name = value
@@ -209,7 +216,7 @@ Public Class GroupCheckBox
 
     Public Sub RemoveCheck(value As String)
         Dim data = _listChecked.Rows.Cast(Of DataRow)().Where(Function(r) r("value").ToString() = value).ToList()
-        _listChecked.Rows.Remove(data.FirstOrDefault)
+        If data.Count > 0 Then _listChecked.Rows.Remove(data(0))
         For Each ctl As CheckBox In Me.FlowLayoutPanel1.Controls
             If ctl.Name = value Then
                 ctl.Checked = False

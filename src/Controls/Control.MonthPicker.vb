@@ -233,8 +233,10 @@ Namespace Controls
         ''' point sits inside rect.
         ''' </summary>
         Public Function GetPen(rect As Rectangle, Optional width As Integer = 1, Optional linearGradientMode As LinearGradientMode = LinearGradientMode.Vertical) As Pen
-            Dim brush As LinearGradientBrush = Me.GetBrush(rect, linearGradientMode)
-            Return New Pen(brush, width)
+            ' The pen keeps its own copy of the brush, so the brush is released here.
+            Using brush As LinearGradientBrush = Me.GetBrush(rect, linearGradientMode)
+                Return New Pen(brush, width)
+            End Using
         End Function
 
         ''' <summary>
@@ -419,11 +421,11 @@ Namespace Controls
             ''' Centres text both horizontally and vertically in rect, using the picker's Font.
             ''' </summary>
             Public Sub DrawCenteredString(g As Graphics, text As String, brush As Brush, rect As Rectangle)
-                Dim sf As StringFormat = StringFormat.GenericDefault
-                sf.LineAlignment = StringAlignment.Center
-                sf.Alignment = StringAlignment.Center
-                g.DrawString(text, _Renderer.MonthPicker.Font, brush, rect, sf)
-
+                Using sf As StringFormat = StringFormat.GenericDefault
+                    sf.LineAlignment = StringAlignment.Center
+                    sf.Alignment = StringAlignment.Center
+                    g.DrawString(text, _Renderer.MonthPicker.Font, brush, rect, sf)
+                End Using
             End Sub
 
             ''' <summary>

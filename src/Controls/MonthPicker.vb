@@ -219,8 +219,7 @@ Public Class MonthPicker
 
     Private Sub FillYearComboBox()
         yearComboBox.SuspendLayout()
-        ' Clearing also drops the combo's selection. The year is selected again on the next
-        ' SelectedDate assignment.
+        ' Clearing also drops the combo's selection; the selected year is selected again below.
         yearComboBox.Items.Clear()
 
         ' The items are boxed Integers in ascending order, so index + 1 is the next year and
@@ -228,14 +227,17 @@ Public Class MonthPicker
         For year As Integer = Me.MinimumYear To Me.MaximumYear
             Me.yearComboBox.Items.Add(year)
         Next year
+        yearComboBox.SelectedItem = SelectedYear
 
         yearComboBox.ResumeLayout()
     End Sub
 
     Private Sub yearComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles yearComboBox.SelectedIndexChanged
-        ' This sets SelectedDate, whose change handler writes the same year back to the combo. The
-        ' index does not change, so the handlers do not loop.
-        SelectedYear = CInt(yearComboBox.SelectedItem)
+        ' A pick of another year sets SelectedDate, whose change handler writes the same year back
+        ' to the combo. The index does not change, so the handlers do not loop. When the combo only
+        ' follows SelectedDate (or loses its selection for a year not in the list), the date keeps
+        ' its day and time.
+        If yearComboBox.SelectedItem IsNot Nothing AndAlso CInt(yearComboBox.SelectedItem) <> SelectedYear Then SelectedYear = CInt(yearComboBox.SelectedItem)
         ' After a pick the header draws the year label in place of the combo.
         yearComboBox.Visible = False
         headerPanel.Invalidate()
@@ -314,6 +316,8 @@ Public Class MonthPicker
     End Sub
 
     Private Sub nextYearPanel_MouseMove(sender As Object, e As MouseEventArgs) Handles nextYearPanel.MouseMove, previousYearPanel.MouseMove
+        mouseOverNextYearButton = sender Is nextYearPanel
+        mouseOverPreviousYearButton = sender Is previousYearPanel
         headerPanel.Invalidate()
     End Sub
 
@@ -323,15 +327,15 @@ Public Class MonthPicker
     End Sub
 
     Private Sub headerPanel_MouseMove(sender As Object, e As MouseEventArgs) Handles headerPanel.MouseMove
-        If previousYearPanel.ClientRectangle.Contains(e.Location) Then
+        If previousYearPanel.Bounds.Contains(e.Location) Then
             mouseOverNextYearButton = False
             mouseOverPreviousYearButton = True
             mouseOverYearLabel = False
-        ElseIf nextYearPanel.ClientRectangle.Contains(e.Location) Then
+        ElseIf nextYearPanel.Bounds.Contains(e.Location) Then
             mouseOverNextYearButton = True
             mouseOverPreviousYearButton = False
             mouseOverYearLabel = False
-        ElseIf yearLabelPanel.ClientRectangle.Contains(e.Location) Then
+        ElseIf yearLabelPanel.Bounds.Contains(e.Location) Then
             mouseOverNextYearButton = False
             mouseOverPreviousYearButton = False
             mouseOverYearLabel = True
@@ -343,7 +347,7 @@ Public Class MonthPicker
     ''' <summary>
     ''' Clears every hover flag so nothing stays highlighted after the mouse leaves.
     ''' </summary>
-    Private Sub headerPanel_MouseLeave(sender As Object, e As EventArgs) Handles headerPanel.MouseLeave
+    Private Sub headerPanel_MouseLeave(sender As Object, e As EventArgs) Handles headerPanel.MouseLeave, nextYearPanel.MouseLeave, previousYearPanel.MouseLeave
         mouseOverNextYearButton = False
         mouseOverPreviousYearButton = False
         mouseOverYearLabel = False

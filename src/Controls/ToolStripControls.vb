@@ -52,7 +52,7 @@ Namespace Controls
             End Set
         End Property
 
-        Private _HoveringMonth As Integer
+        Private _HoveringMonth As Integer = -1
         Public Property Columns() As Integer
             Get
                 Return Me._Columns

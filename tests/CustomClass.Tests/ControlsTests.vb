@@ -6,6 +6,9 @@ Public Class ControlsTests
         Sub ContentClick(c As Integer, r As Integer)
             OnCellContentClick(New DataGridViewCellEventArgs(c, r))
         End Sub
+        Function Key(k As Keys) As Boolean
+            Return ProcessCmdKey(New Message, k)
+        End Function
     End Class
 
     Private Class Months : Inherits MonthsPanel
@@ -88,6 +91,9 @@ Public Class ControlsTests
             ' Unticking the only data of a row drops the row.
             g(0, 1).Value = False
             Assert.Equal(1, g.RowCount)
+            ' The new row is no row to tick.
+            g.AllowUserToAddRows = True : g.ContentClick(0, 0)
+            Assert.True(box.Checked)
         End Using
     End Sub
 
@@ -101,6 +107,22 @@ Public Class ControlsTests
             CType(g.EditingControl, DateTimePicker).Value = New Date(2026, 3, 14)
             g.EndEdit()
             Assert.Equal("14-Mar-2026", g(0, 0).FormattedValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridShiftSpaceAppendsOnlyInAnEditableTextCell()
+        Dim g As New Grid With {.AllowUserToAddRows = False}
+        g.Columns.Add("A", "A") : g.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "B", .ReadOnly = True})
+        Using f = Shown(g)
+            Assert.True(g.Key(Keys.Space Or Keys.Shift))
+            g.Rows.Add("x", "y")
+            g.CurrentCell = g(1, 0)
+            Assert.True(g.Key(Keys.Space Or Keys.Shift))
+            Assert.Equal("y", g(1, 0).Value)
+            g.CurrentCell = g(0, 0)
+            g.Key(Keys.Space Or Keys.Shift)
+            Assert.Equal("x ", g.EditingControl.Text)
         End Using
     End Sub
 
@@ -136,6 +158,11 @@ Public Class ControlsTests
         Assert.False(boxes(1).Checked)
         boxes(0).Checked = False
         Assert.Equal("", Ticked())
+        g.RemoveCheck("A")
+        ' An added item joins the list and keeps its text when the boxes are built again.
+        g.Add("C", "Cherry") : g.RemoveList("B")
+        Assert.Equal({"Apple", "Cherry"}, g.Controls(0).Controls.Cast(Of CheckBox).Select(Function(b) b.Text).ToArray)
+        Assert.Equal(3, dt.Rows.Count)
     End Sub
 
     <Fact>
@@ -164,6 +191,25 @@ Public Class ControlsTests
         Assert.Equal(1, mp.MinimumYear)
         Assert.Equal(9998, mp.MaximumYear)
         Assert.Throws(Of ArgumentOutOfRangeException)(Sub() mp.SelectedYear = 9999)
+    End Sub
+
+    <Fact>
+    Public Sub MonthPickerKeepsTheDateAndStepsYears()
+        Dim mp As New MonthPicker, n As Integer
+        Assert.Equal(Today, mp.SelectedDate.Date)
+        AddHandler mp.SelectedMonthChanged, Sub() n += 1
+        mp.SelectedDate = New Date(2020, 5, 17, 10, 30, 0)
+        Assert.Equal(New Date(2020, 5, 17, 10, 30, 0), mp.SelectedDate)
+        Assert.Equal(1, n)
+        mp.MinimumYear = 2000
+        Click(mp.Controls.Find("nextYearPanel", True)(0))
+        Assert.Equal(2021, mp.SelectedYear)
+        mp.MaximumYear = 2030
+        Click(mp.Controls.Find("previousYearPanel", True)(0))
+        Assert.Equal(2020, mp.SelectedYear)
+        ' A year past the list is kept as given.
+        mp.SelectedDate = New Date(2031, 2, 3)
+        Assert.Equal(New Date(2031, 2, 3), mp.SelectedDate)
     End Sub
 
     <Fact>
