@@ -229,7 +229,7 @@ Public Class GroupCheckBox
     ''' </summary>
     Public Sub RemoveList(value As String)
         Dim data = _list.Rows.Cast(Of DataRow)().Where(Function(r) r("value").ToString() = value).ToList()
-        _list.Rows.Remove(data.FirstOrDefault)
+        If data.Count > 0 Then _list.Rows.Remove(data(0))
         LoadingAll()
     End Sub
     Public Event ItemCheckChange(ByVal sender As Object, ByVal e As System.EventArgs)
