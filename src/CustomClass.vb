@@ -44,7 +44,9 @@ Public Class MyLabel
     End Sub
     Protected Overrides Sub OnPaint(pe As PaintEventArgs)
         If IsEnter Or IsSelected Then
-            pe.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(222, 37, 37)), 20, 8, Me.Width - 20, 30)
+            Using br As New SolidBrush(Color.FromArgb(222, 37, 37))
+                pe.Graphics.FillRectangle(br, 20, 8, Me.Width - 20, 30)
+            End Using
         End If
 
         Dim _StringFormat = New StringFormat()
@@ -52,11 +54,16 @@ Public Class MyLabel
         _StringFormat.LineAlignment = StringAlignment.Center
         ' Text starts at 70 to clear the 30px icon drawn at 20.
         Dim R As New Rectangle(70, 0, Me.Width - 70, Me.Height)
-        pe.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(If(IsEnter Or IsSelected, Color.White, POS_COLOR2)), R, _StringFormat)
+        Using br As New SolidBrush(If(IsEnter Or IsSelected, Color.White, POS_COLOR2))
+            pe.Graphics.DrawString(Me.Text, Me.Font, br, R, _StringFormat)
+        End Using
+        _StringFormat.Dispose()
 
         Dim _IMG = If(IsEnter Or IsSelected, IMG2, IMG1)
         If Not IsNothing(_IMG) Then
-            pe.Graphics.DrawImage(GET_IMG(_IMG), 20, 8)
+            Using scaled = GET_IMG(_IMG)
+                pe.Graphics.DrawImage(scaled, 20, 8)
+            End Using
         End If
         Dim pen = New Pen(Color.FromArgb(180, 222, 222, 222), 2)
         ' Only the first sibling draws a top line, so neighbouring entries share a single divider.
@@ -65,13 +72,17 @@ Public Class MyLabel
             pe.Graphics.DrawLine(pen, 0, 1, Me.Width, 1)
         End If
         pe.Graphics.DrawLine(pen, 0, Me.Height - 2, Me.Width, Me.Height - 2)
+        pen.Dispose()
         ' Zero or negative counts hide the badge. N0 adds group separators, so 1234 shows as
         ' "1,234" in an English culture.
         If _REM_COUNT > 0 Then
             Dim _StringFormat2 = New StringFormat()
             _StringFormat2.Alignment = StringAlignment.Far
             _StringFormat2.LineAlignment = StringAlignment.Center
-            pe.Graphics.DrawString(_REM_COUNT.ToString("N0"), New Font(Me.Font.FontFamily, Me.Font.Size + 2, FontStyle.Bold), New SolidBrush(If(IsEnter Or IsSelected, Color.White, Color.FromArgb(222, 37, 37))), R, _StringFormat2)
+            Using f As New Font(Me.Font.FontFamily, Me.Font.Size + 2, FontStyle.Bold), br As New SolidBrush(If(IsEnter Or IsSelected, Color.White, Color.FromArgb(222, 37, 37)))
+                pe.Graphics.DrawString(_REM_COUNT.ToString("N0"), f, br, R, _StringFormat2)
+            End Using
+            _StringFormat2.Dispose()
         End If
 
     End Sub
@@ -80,6 +91,7 @@ Public Class MyLabel
         Dim scale As New Bitmap(30, 30)
         Dim graph As Graphics = Graphics.FromImage(scale)
         graph.DrawImage(img, 0, 0, scale.Width + 1, scale.Height + 1)
+        graph.Dispose() : img.Dispose()
         Return scale
     End Function
     Protected Overrides Sub OnMouseEnter(e As EventArgs)
@@ -187,7 +199,10 @@ Public Class MyPictureBox
         Dim pn As New Pen(_FrameColor)
         pn.Width = IMG_FrameSize
         g.DrawEllipse(pn, IMG_FrameSize, IMG_FrameSize, SourceImg.Width - (IMG_FrameSize * 2), SourceImg.Height - (IMG_FrameSize * 2))
-        Return New Bitmap(NewImg)
+        g.Dispose() : tb.Dispose() : p.Dispose() : pn.Dispose() : SourceImg.Dispose()
+        Using NewImg
+            Return New Bitmap(NewImg)
+        End Using
     End Function
     Private Function ResizeIMG_TO_Squar(IMG As Image) As Image
         Dim p1 As New Bitmap(IMG)
@@ -195,6 +210,7 @@ Public Class MyPictureBox
         Dim g As Graphics = Graphics.FromImage(p2)
         ' Stretches to IMG_Size without keeping aspect ratio, so a non-square size gives an oval.
         g.DrawImage(p1, 0, 0, p2.Width, p2.Height)
+        g.Dispose() : p1.Dispose()
         Return p2
     End Function
     Public Sub New()
@@ -244,7 +260,8 @@ Public Class MyRow
         MyBase.OnPaint(pe)
     End Sub
     Private Sub DELETE_CLICK(sender As Object, e As EventArgs)
-        ' The row is removed from its parent but not disposed.
+        ' The row is removed from its parent and disposed with its picture boxes.
         Me.Parent.Controls.Remove(Me)
+        Me.Dispose()
     End Sub
 End Class

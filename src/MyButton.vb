@@ -71,10 +71,12 @@ Imports System.ComponentModel
     ''' </summary>
     Private Sub pb_MouseDown(sender As Object, e As MouseEventArgs) Handles pb.MouseDown
         Me.MyPanel11.BackColor = _BackColor_Selected
+        If Not IsNothing(_IMG_Selected) Then pb.Image = _IMG_Selected
     End Sub
 
     Private Sub pb_MouseUp(sender As Object, e As MouseEventArgs) Handles pb.MouseUp
         ' Mouse capture sends the release back to the picture even when the pointer has left it.
         Me.MyPanel11.BackColor = Me._BackColor
+        If Not IsNothing(_IMG_Selected) Then pb.Image = _IMG
     End Sub
 End Class

@@ -78,11 +78,16 @@ Public Class MyHome
         Dim stringFormat As New StringFormat()
         stringFormat.Alignment = StringAlignment.Center
         stringFormat.LineAlignment = StringAlignment.Near
-        pe.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(If(IsEnter = True, POS.POS_MODULE.POS_COLOR1, POS.POS_MODULE.POS_COLOR2)), _Rectangle, stringFormat)
+        Using b As New SolidBrush(If(IsEnter = True, POS.POS_MODULE.POS_COLOR1, POS.POS_MODULE.POS_COLOR2))
+            pe.Graphics.DrawString(Me.Text, Me.Font, b, _Rectangle, stringFormat)
+        End Using
+        stringFormat.Dispose()
         If Not IsNothing(_IMG) Then
             ' Width 100 gives X 15.
             Dim X As Integer = (Me.Width - H) / 2
             pe.Graphics.DrawImage(_IMG, X, 0)
+            ' The 70x70 copy made above is dropped after each paint.
+            _IMG.Dispose()
         End If
     End Sub
 
@@ -91,6 +96,7 @@ Public Class MyHome
         Dim BB = New Bitmap(70, 70)
         Dim g As Graphics = Graphics.FromImage(BB)
         g.DrawImage(_B, 0, 0, BB.Width, BB.Height)
+        g.Dispose() : _B.Dispose()
 
         Return BB
     End Function

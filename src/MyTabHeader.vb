@@ -18,7 +18,9 @@ Public Class MyTabHeader
             ' The rectangle starts two pixels above the bottom edge and is Height tall, so only a
             ' 2-pixel underline shows inside the label.
             Dim RecFillMouse As Rectangle = New Rectangle(0, (Me.Height - 2), Me.Width, Me.Height)
-            pe.Graphics.FillRectangle(New SolidBrush(Color_Selected), RecFillMouse)
+            Using b As New SolidBrush(Color_Selected)
+                pe.Graphics.FillRectangle(b, RecFillMouse)
+            End Using
         End If
     End Sub
     Private Function GET_IMG() As Bitmap

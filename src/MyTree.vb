@@ -300,7 +300,8 @@ Public Class MyTree
         Dim DragLBL As MyHome = e.Data.GetData(GetType(MyHome))
         Dim DropLBL As MyHome = sender
 
-        If Not DragLBL Is DropLBL And DragLBL.Parent Is DropLBL.Parent Then
+        ' Data that is not a tile, such as a file, is refused.
+        If Not IsNothing(DragLBL) AndAlso (Not DragLBL Is DropLBL And DragLBL.Parent Is DropLBL.Parent) Then
             ' Must match the Copy effect allowed in LBL_MOUSE_MOVE, or the drop is refused.
             e.Effect = DragDropEffects.Copy
         Else

@@ -7,17 +7,23 @@ Public Class OW_ITEM
     Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
         Dim _s As New StringFormat()
         _s.Alignment = StringAlignment.Near
-        pe.Graphics.DrawString(Text, Font, New SolidBrush(If(IsEnter Or IsSelected, _ForeColor_Seleted, ForeColor)), _TEXT_LOCATION, _s)
+        Using b As New SolidBrush(If(IsEnter Or IsSelected, _ForeColor_Seleted, ForeColor))
+            pe.Graphics.DrawString(Text, Font, b, _TEXT_LOCATION, _s)
+        End Using
+        _s.Dispose()
         If Not IsNothing(Image) Then
             ' The strip is the image width plus the X offset on both sides. For example, a 24 px
             ' image at X = 8 gives a 40 px strip. It is drawn after the caption, so any text
             ' inside this width is covered.
-            pe.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(&HB0, &H2C, &H20)), 0, 0, _IMG_SIZE.Width + IMG_LOCATION.X * 2D, Height)
-            pe.Graphics.DrawImage(GET_IMG, _IMG_LOCATION)
+            Using b As New SolidBrush(Color.FromArgb(&HB0, &H2C, &H20)), img = GET_IMG()
+                pe.Graphics.FillRectangle(b, 0, 0, _IMG_SIZE.Width + IMG_LOCATION.X * 2D, Height)
+                pe.Graphics.DrawImage(img, _IMG_LOCATION)
+            End Using
         End If
         If _BOTTOM_BORDER = True Then
             Dim p As New Pen(Color.FromArgb(&HB4, &HDE, &HDE, &HDE), 2)
             pe.Graphics.DrawLine(p, 0, Height - 2, Width, Height - 2)
+            p.Dispose()
         End If
         ' Zero or negative counts draw nothing.
         If _REM_COUNT > 0 Then
@@ -25,7 +31,10 @@ Public Class OW_ITEM
             s.Alignment = StringAlignment.Far
             ' Right-aligned 20 px in from the right edge, and 2 px above the caption's top.
             Dim r As New Rectangle(0, _TEXT_LOCATION.Y - 2, Width - 20, Height)
-            pe.Graphics.DrawString(_REM_COUNT.ToString("N0"), New Font(Font.FontFamily, Font.Size + 2, FontStyle.Bold), New SolidBrush(Color.Red), r, s)
+            Using f As New Font(Font.FontFamily, Font.Size + 2, FontStyle.Bold)
+                pe.Graphics.DrawString(_REM_COUNT.ToString("N0"), f, Brushes.Red, r, s)
+            End Using
+            s.Dispose()
         End If
     End Sub
     Private _IMG_SIZE As Size
@@ -63,6 +72,7 @@ Public Class OW_ITEM
         Dim cp As New Bitmap(_IMG_SIZE.Width, _IMG_SIZE.Height)
         Dim p As Graphics = Graphics.FromImage(cp)
         p.DrawImage(bp, 0, 0, cp.Width + 1, cp.Height + 1)
+        p.Dispose() : bp.Dispose()
         Return cp
     End Function
     Protected Overrides Sub OnMouseEnter(e As EventArgs)

@@ -123,12 +123,14 @@ Public Class ctrCustomTree
             End If
             ' Only the item's own "pn" panel in the same container is removed with it.
             itemparent.Controls.Remove(ritem)
+            ritem.Dispose()
             Dim pParent = From p As Control In itemparent.Controls.Cast(Of Control)
                           Where p.Name = "pn" & ritem.Name
                           Select p
             pParent.ToList.ForEach(Sub(r As Control)
                                        itemparent.Controls.Remove(r)
                                        PNList.Remove(r)
+                                       r.Dispose()
                                    End Sub)
         End If
     End Sub
@@ -143,11 +145,11 @@ Public Class ctrCustomTree
     Public Sub RemoveFev()
         Dim fevp As Panel = PNList.Where(Function(p) p.Name = "pnFEV").FirstOrDefault
         If Not IsNothing(fevp) Then
-            fevp.Controls.Clear()
             Dim fevPnChild = PNList.Where(Function(p) p.Parent Is fevp).ToList
             fevPnChild.ForEach(Sub(r) PNList.Remove(r))
             Dim fevitemchild = ItemList.Where(Function(p) p.Parent Is fevp).ToList
             fevitemchild.ForEach(Sub(r) ItemList.Remove(r))
+            fevp.Controls.Clear()
         End If
     End Sub
 #End Region
@@ -181,7 +183,7 @@ Public Class ctrCustomTree
         PN_Parent.Clear()
         FindParent(PnSend)
         Dim PnAnother = From p As Panel In PNList
-                        Where p.Name <> "pn" & itemSend.Name And Not PN_Parent.Contains(p)
+                        Where p IsNot PnSend And Not PN_Parent.Contains(p)
                         Select p
         PnAnother.ToList.ForEach(Sub(r As Panel) r.Visible = False)
         If Not IsNothing(PnSend) Then

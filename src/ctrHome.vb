@@ -67,7 +67,8 @@ Public Class ctrHome
                 End With
 
                 ' The row index is the current child count, so each call to AddMenu appends its
-                ' groups after any already present.
+                ' groups after any already present. Each new row gets the menu height.
+                If tbl.RowStyles.Count <= tbl.Controls.Count Then tbl.RowStyles.Add(New RowStyle(SizeType.Absolute, _MenuHeight))
                 tbl.Controls.Add(Menu, 0, tbl.Controls.Count)
             End Sub)
 

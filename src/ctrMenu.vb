@@ -158,15 +158,20 @@ Public Class ctrMenu
         m.Name = MenuName
         m.TextMenu = MenuText
         m.IMGZoom = _IMGZoom
-        ' A missing image file leaves the picture as Nothing, and the tile is still added.
+        ' A missing image file leaves the picture as Nothing, and the tile is still added. The tile
+        ' keeps a copy, so the file is closed at once.
         If FileExists(IMG) Then
-            m.IMG = Bitmap.FromFile(IMG)
+            Using b = Bitmap.FromFile(IMG)
+                m.IMG = New Bitmap(b)
+            End Using
         Else
             m.IMG = Nothing
         End If
 
         If FileExists(OnhoverIMG) Then
-            m.OnHoverIMG = Bitmap.FromFile(OnhoverIMG)
+            Using b = Bitmap.FromFile(OnhoverIMG)
+                m.OnHoverIMG = New Bitmap(b)
+            End Using
         Else
             m.OnHoverIMG = Nothing
         End If
@@ -184,6 +189,12 @@ Public Class ctrMenu
     End Sub
 
     Public Sub ClearMenuDetails()
+        ' The tiles and the pictures AddMenuDetails loaded for them are released.
+        For Each m As ctrMenuDetail In plMenuDetail.Controls.Cast(Of ctrMenuDetail).ToList
+            m.Dispose()
+            If Not IsNothing(m.IMG) Then m.IMG.Dispose()
+            If Not IsNothing(m.OnHoverIMG) Then m.OnHoverIMG.Dispose()
+        Next
         plMenuDetail.Controls.Clear()
     End Sub
 

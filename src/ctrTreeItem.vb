@@ -256,7 +256,7 @@ Public Class ctrTreeItem
     ''' This is wired to every child because moving onto a child raises MouseLeave on the item. The
     ''' child's MouseEnter then reapplies the hover look.
     ''' </summary>
-    Private Sub ctrTreeItem_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave, plLeft.MouseLeave, plRight.MouseLeave, lblText.MouseLeave, pbLeft.MouseLeave, pbRight.MouseLeave, ch.MouseLeave, L_NUM.MouseLeave
+    Private Sub ctrTreeItem_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave, plLeft.MouseLeave, plMiddle.MouseLeave, plRight.MouseLeave, lblText.MouseLeave, pbLeft.MouseLeave, pbRight.MouseLeave, ch.MouseLeave, L_NUM.MouseLeave
         If Active = False Then
             Me.BackColor = _Normalcolor
             lblText.ForeColor = _Textcolor
@@ -274,7 +274,7 @@ Public Class ctrTreeItem
 
     End Sub
 
-    Private Sub ctrTreeItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter, plLeft.MouseEnter, plRight.MouseEnter, lblText.MouseEnter, pbLeft.MouseEnter, pbRight.MouseEnter, ch.MouseEnter, L_NUM.MouseEnter
+    Private Sub ctrTreeItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter, plLeft.MouseEnter, plMiddle.MouseEnter, plRight.MouseEnter, lblText.MouseEnter, pbLeft.MouseEnter, pbRight.MouseEnter, ch.MouseEnter, L_NUM.MouseEnter
         Me.BackColor = _OnHovercolor
         lblText.ForeColor = _OnHoverTextColor
 

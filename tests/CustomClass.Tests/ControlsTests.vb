@@ -180,6 +180,11 @@ Public Class ControlsTests
         t.RemoveItem("W1", "1")
         Assert.Null(t.GetItem("W1"))
         Assert.DoesNotContain(t.PNList, Function(p) p.Name = "pnW1")
+        t.AddItem("", "FEV", "Favorites", "", "", "", "", False, "")
+        t.AddItem("FEV", "F1", "Journal", "", "", "", "", True, "GL_JE")
+        t.RemoveFev()
+        Assert.Null(t.GetItem("F1"))
+        Assert.DoesNotContain(t.PNList, Function(p) p.Name = "pnF1")
 
         Dim clicked As New List(Of String)
         AddHandler t.Item_Clicked, Sub(s, e) clicked.Add(s.Name)
@@ -222,6 +227,21 @@ Public Class ControlsTests
             ' a new favorite comes after the highest one
             RightClick(post) : post.ContextMenuStrip.Items(0).PerformClick()
             Assert.Equal("GL_JE2,POST3", Favorites())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HomeGroupsTakeTheMenuHeightAndClearingReleasesTiles()
+        Dim H As New ctrHome With {.Dock = DockStyle.Fill, .MenuHeight = 300}
+        H.dtMenu = New DataTable : H.dtMenu.Columns.Add("sortkey", GetType(Integer)) : H.dtMenu.Columns.Add("Text")
+        H.dtMenu.Rows.Add(1, "Transactions") : H.dtMenu.Rows.Add(2, "Maintain")
+        H.dtMenuDetail = GetTable("ame_sys_menu", "var_name AS FrmSysName, var_text AS FrmName, var_status AS Status, int_sort AS SortKey", "int_sort")
+        H.AddMenu()
+        Using f = Shown(H)
+            Assert.Equal({300, 300}, CType(H.Controls(0), TableLayoutPanel).GetRowHeights())
+            Dim M As ctrMenu = H.Controls(0).Controls(0), tile = M.Controls.Find("GL_JE", True).Single
+            M.ClearMenuDetails()
+            Assert.True(tile.IsDisposed)
         End Using
     End Sub
 
