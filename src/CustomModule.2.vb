@@ -214,7 +214,7 @@ Partial Public Module CustomModule
                                 j += 1
                             Next
                         Else
-                            WStr += " " & Cond(i) & " IN ('')"
+                            WStr += " " & Cond(i) & " " & Cond(i + 1) & " ('')"
                         End If
                     Else
                         WStr += " " & Cond(i) & " " & Cond(i + 1) & " @Field" & j
@@ -241,9 +241,9 @@ Partial Public Module CustomModule
                                 j += 1
                             Next
                         Else
-                            ' When a later condition has an empty list, the operator is dropped
-                            ' and the field is rendered as LIKE '%%'.
-                            WStr += " " & Cond(i + count - 2) & " " & Cond(i - 1 + count) & " LIKE '%%'"
+                            ' A later condition with an empty list is written as the first one is,
+                            ' with its own operator and ('').
+                            WStr += " " & Cond(i + count - 2) & " " & Cond(i - 1 + count) & " " & Cond(i + count) & " ('')"
                         End If
                     Else
                         WStr += " " & Cond(i + count - 2) & " " & Cond(i - 1 + count) & " " & Cond(i + count) & " @Field" & j

@@ -71,8 +71,8 @@ Partial Public Module CustomModule
         Dim sSQL As String = Nothing
         Dim parma As New List(Of [Object])()
         Dim sf As New List(Of String)()
-        ' If Condition is Nothing, no WHERE is added and every row of the table is updated.
-        If Not IsNothing(Condition) Then
+        ' If Condition is Nothing or empty, no WHERE is added and every row of the table is updated.
+        If Not IsNothing(Condition) AndAlso Condition.Length > 0 Then
             If Condition.Count > 0 Then sSQL += " WHERE "
             Dim Q As Integer = 0
             ' Condition is laid out as column, operator, value for the first test, then connector,
@@ -125,7 +125,7 @@ Partial Public Module CustomModule
         Dim parma As New List(Of [Object])()
         Dim sf As New List(Of String)()
 
-        If Not IsNothing(Cond) Then
+        If Not IsNothing(Cond) AndAlso Cond.Length > 0 Then
             field += " WHERE "
             Dim Q As Integer = 0
             Dim Q1 As Integer = 0
@@ -156,9 +156,9 @@ Partial Public Module CustomModule
                                 Q1 += 1
                             Next
                         Else
-                            ' An empty list in the first condition is written as IN (''),
-                            ' whichever of IN or NOT IN was given.
-                            field += " " & Cond(n) & " IN ('')"
+                            ' An empty list in the first condition is written as IN ('') or
+                            ' NOT IN (''), as given.
+                            field += " " & Cond(n) & " " & Cond(n + 1) & " ('')"
                         End If
                     Else
                         field += " " & Cond(n) & " " & Cond(n + 1) & " @Field" & Q1
@@ -188,9 +188,8 @@ Partial Public Module CustomModule
                                 Q1 += 1
                             Next
                         Else
-                            ' An empty list in a later condition becomes LIKE '%%', which matches
-                            ' every non-NULL value of that column.
-                            field += " " & Cond(n + Q - 2) & " " & Cond(n - 1 + Q) & " LIKE '%%'"
+                            ' An empty list in a later condition is written as in the first one.
+                            field += " " & Cond(n + Q - 2) & " " & Cond(n - 1 + Q) & " " & Cond(n + Q) & " ('')"
                         End If
                     Else
                         field += " " & Cond(n + Q - 2) & " " & Cond(n - 1 + Q) & " " & Cond(n + Q) & " @Field" & Q1
@@ -200,9 +199,9 @@ Partial Public Module CustomModule
                 End If
             Next
         End If
-        ' Each uppercase "L" in TableName adds one alias. A name with one "L" produces "DELETE T1,
-        ' T2 FROM ...", so multi-table names must alias their tables T1, T2 and so on in order.
-        Dim tbl = TableName.Split("L"c).Length
+        ' Each JOIN in TableName adds one alias. A name with one JOIN produces "DELETE T1, T2 FROM
+        ' ...", so multi-table names must alias their tables T1, T2 and so on in order.
+        Dim tbl = UCase(TableName).Split({" JOIN "}, StringSplitOptions.None).Length
         Dim mytbl As String = ""
         If tbl > 1 Then
             For q3 As Integer = 1 To tbl

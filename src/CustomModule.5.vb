@@ -308,20 +308,24 @@ Partial Public Module CustomModule
             Ds_OPT.Tables(0).Rows.Clear()
             dt.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf ofPanel.SaveOptionField)
             ' Saving replaces the values rather than merging them. All stored values for this form
-            ' and document number are deleted, and the rows built above are written back.
-            DeleteTable("ame_mt_of_value", _
-                        "var_modid", "=", ofPanel.var_modid.ToString, _
-                        "AND", _
-                        "var_num", "=", ofPanel.var_num)
+            ' and document number are deleted, and the rows built above are written back, in one
+            ' transaction, so a failed write keeps the stored values.
+            Using Ts As New Transactions.TransactionScope
+                DeleteTable("ame_mt_of_value", _
+                            "var_modid", "=", ofPanel.var_modid.ToString, _
+                            "AND", _
+                            "var_num", "=", ofPanel.var_num)
 
-            Ds_OPT.Tables(0).AcceptChanges()
-            ' AcceptChanges has just marked every built row Unchanged, so Update writes only the
-            ' rows whose state is changed after this point.
-            Ds_OPT.Tables(0).Rows.Cast(Of DataRow).ToList.ForEach(AddressOf ForEachSaveTable)
-            ' The command builder must be attached to the adapter before Update so that the
-            ' adapter has the commands to write the rows.
-            cb = New MySqlCommandBuilder(Da_OPT(0))
-            Da_OPT(0).Update(Ds_OPT.Tables(0))
+                Ds_OPT.Tables(0).AcceptChanges()
+                ' AcceptChanges has just marked every built row Unchanged, so Update writes only the
+                ' rows whose state is changed after this point.
+                Ds_OPT.Tables(0).Rows.Cast(Of DataRow).ToList.ForEach(AddressOf ForEachSaveTable)
+                ' The command builder must be attached to the adapter before Update so that the
+                ' adapter has the commands to write the rows.
+                cb = New MySqlCommandBuilder(Da_OPT(0))
+                Da_OPT(0).Update(Ds_OPT.Tables(0))
+                Ts.Complete()
+            End Using
 
         Catch ex As Exception
             Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
@@ -357,9 +361,9 @@ Partial Public Module CustomModule
             If Not IsNothing(_PN) Then
                 Dim _TBL As MyTableLayoutPanel = _PN.Controls.Item("TBL")
                 Select Case var_type
-                    Case "DATE TIME" : Dim _DAT As DateTime = CType(_TBL.GetControlFromPosition(1, 0), DateTimePicker).Value : _result = _DAT.ToString("dd-MMM-yyyy hh:mm:ss")
+                    Case "DATE TIME" : Dim _DAT As DateTime = CType(_TBL.GetControlFromPosition(1, 0), DateTimePicker).Value : _result = _DAT.ToString("dd-MMM-yyyy HH:mm:ss")
                     Case "DATE" : Dim _DAT As DateTime = CType(_TBL.GetControlFromPosition(1, 0), DateTimePicker).Value : _result = _DAT.ToString("dd-MMM-yyyy")
-                    Case "TIME" : Dim _DAT As DateTime = CType(_TBL.GetControlFromPosition(1, 0), DateTimePicker).Value : _result = _DAT.ToString("hh:mm:ss")
+                    Case "TIME" : Dim _DAT As DateTime = CType(_TBL.GetControlFromPosition(1, 0), DateTimePicker).Value : _result = _DAT.ToString("HH:mm:ss")
                     ' Text is trimmed. An empty string is returned when the field is not found or
                     ' an error is reported.
                     Case Else : Dim _TXT As TextBox = CType(_TBL.GetControlFromPosition(1, 0), TextBox) : _result = _TXT.Text.Trim

@@ -17,7 +17,9 @@ Public Class CustomModuleTests
         Dim dt = GetTable("ame_test", "var_id", "var_id", {"dou_amt", ">", 0, "AND", "var_id", "IN", New Object() {"a", "c"}})
         Assert.Equal({"a", "c"}, dt.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToArray)
         Assert.Equal(0, GetTable("ame_test", "var_id", Nothing, {"var_id", "IN", New Object() {}}).Rows.Count)
-        Assert.Equal(3, GetTable("ame_test", "var_id", Nothing, {"dou_amt", ">", 0, "AND", "var_id", "IN", New Object() {}}).Rows.Count)
+        ' An empty IN list matches nothing and an empty NOT IN list everything, in any place.
+        Assert.Equal(0, GetTable("ame_test", "var_id", Nothing, {"dou_amt", ">", 0, "AND", "var_id", "IN", New Object() {}}).Rows.Count)
+        Assert.Equal(3, GetTable("ame_test", "var_id", Nothing, {"var_id", "NOT IN", New Object() {}}).Rows.Count)
 
         UpdateTable("ame_test", {"var_id", "=", "a"}, "var_name", "Apricot", "*dou_amt", 5)
         UpdateTable("ame_test", {"var_id", "=", "b", "AND", "var_name", "=", "Banana"}, "-dou_amt", 4)
@@ -28,6 +30,16 @@ Public Class CustomModuleTests
 
         DeleteTable("ame_test", "var_id", "IN", New Object() {"a", "b"})
         Assert.Equal(1, GetTable("ame_test", "var_id", Nothing, Nothing).Rows.Count)
+        DeleteTable("ame_test", "dou_amt", ">", 0, "AND", "var_id", "IN", New Object() {})
+        Assert.Equal(1, GetTable("ame_test", "var_id", Nothing, Nothing).Rows.Count)
+        ' With no conditions every row is updated or deleted; a table name may hold an uppercase L.
+        UpdateTable("ame_test", New Object() {}, "var_name", "All")
+        Assert.Equal("All", GetTable("ame_test", "var_name", Nothing, Nothing)(0)(0))
+        Sql("CREATE TABLE IF NOT EXISTS ame_test_L (var_id VARCHAR(10))") : Sql("INSERT INTO ame_test_L VALUES ('a'), ('b')")
+        DeleteTable("ame_test_L", "var_id", "=", "a")
+        Assert.Equal(1, GetTable("ame_test_L", "var_id", Nothing, Nothing).Rows.Count)
+        DeleteTable("ame_test_L")
+        Assert.Equal(0, GetTable("ame_test_L", "var_id", Nothing, Nothing).Rows.Count)
     End Sub
 
     <Fact>
@@ -128,6 +140,26 @@ Public Class CustomModuleTests
 
         DeleteOptionFieldValue(FIELD_FORM.MT_ITE, "ITEM1")
         Assert.Equal(0, GetTable("ame_mt_of_value", "int_id", Nothing, Nothing).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub OptionalFieldsKeepAfternoonTimesAndTheStoredValuesWhenASaveFails()
+        Sql("DELETE FROM ame_mt_of") : Sql("DELETE FROM ame_mt_of_value")
+        Sql("INSERT INTO ame_mt_of VALUES (1, 'MT_ITE', 'Note', 'TEXT', '', 0, 1), (2, 'MT_ITE', 'Seen', 'DATE TIME', '', 0, 2), (3, 'MT_ITE', 'At', 'TIME', '', 0, 3)")
+        Dim tab As New TabControl, TP As New TabPage
+        tab.TabPages.Add(TP)
+        LoadOptionField(TP, FIELD_FORM.MT_ITE)
+        FindOptionFieldControl(TP, 1).Text = "Short"
+        CType(FindOptionFieldControl(TP, 2), DateTimePicker).Value = New Date(2026, 2, 3, 14, 30, 0)
+        CType(FindOptionFieldControl(TP, 3), DateTimePicker).Value = New Date(2026, 2, 3, 14, 30, 0)
+        Assert.Equal("03-Feb-2026 14:30:00", FindOptionFieldValue(TP, 2, "DATE TIME"))
+        Assert.Equal("14:30:00", FindOptionFieldValue(TP, 3, "TIME"))
+        SaveOptionField(TP, FIELD_FORM.MT_ITE, "ITEM1")
+        ' A note longer than its column fails the write; the values saved before stay.
+        FindOptionFieldControl(TP, 1).Text = New String("x"c, 300)
+        Answer(DialogResult.OK)
+        SaveOptionField(TP, FIELD_FORM.MT_ITE, "ITEM1")
+        Assert.Equal(3, GetTable("ame_mt_of_value", "int_id", Nothing, {"var_num", "=", "ITEM1"}).Rows.Count)
     End Sub
 
     <Fact>
