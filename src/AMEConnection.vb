@@ -89,10 +89,13 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Dim ReadFromBinary As New FileStream(Application.StartupPath & "\AMEConnection.bin", FileMode.Open)
         Dim Formatter As New BinaryFormatter()
         Formatter.Binder = New AMEConnectionBinder()
-        Dim obj As Object = Formatter.Deserialize(ReadFromBinary)
+        Dim obj As Object
+        Try
+            obj = Formatter.Deserialize(ReadFromBinary)
+        Finally
+            ReadFromBinary.Close()
+        End Try
         Dim asmp As List(Of AMEConnection) = TryCast(obj, List(Of AMEConnection))
-
-        ReadFromBinary.Close()
 
         Dim AMEsec As New AMESecurity
         asmp.ForEach(Sub(C As AMEConnection)

@@ -39,12 +39,17 @@ Partial Public Module CustomModule
             MyBase.FlatAppearance.MouseOverBackColor = SystemColors.Control
             Me.BackColor = SystemColors.Control
             ' Any other Type leaves the button without an image. FromFile throws if the file is
-            ' missing and keeps it locked while the image lives.
+            ' missing and keeps it locked while the image lives, until the button is disposed.
             If Type = "Search" Then
                 MyBase.Image = Image.FromFile(Application.StartupPath & "/File/IMG/Search.png")
             ElseIf Type = "Add" Then
                 MyBase.Image = Image.FromFile(Application.StartupPath & "/File/IMG/ADD.ICO")
             End If
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            MyBase.Dispose(disposing)
+            If disposing AndAlso Not IsNothing(MyBase.Image) Then MyBase.Image.Dispose()
         End Sub
 
     End Class

@@ -420,6 +420,8 @@ Public Class ClientSocket
     Public Event RecieveData As EventHandler
     Public Event ConnectionFail As EventHandler
     Private syncObj As New Object
+    ' Keeps a byte of a character split between two reads for the next one.
+    Private decoder As Decoder = Encoding.Unicode.GetDecoder()
     Public Sub New(IP As String, port As Integer)
         Me.IP = IP
         Me.Port = port
@@ -429,9 +431,8 @@ Public Class ClientSocket
             Dim result As Boolean = IPAddress.TryParse(IP, ip2)
             If Not result Then
                 Dim hosts As IPHostEntry = Dns.GetHostEntry(IP)
-                ' Takes the first resolved address that is not an IPv6 link-local, multicast
-                ' or site-local address.
-                Dim hostAddress As IPAddress = (From ip1 As System.Net.IPAddress In hosts.AddressList Where ip1.IsIPv6LinkLocal = False AndAlso ip1.IsIPv6Multicast = False AndAlso ip1.IsIPv6SiteLocal = False).FirstOrDefault()
+                ' Takes the first resolved IPv4 address, which the socket can reach.
+                Dim hostAddress As IPAddress = (From ip1 As System.Net.IPAddress In hosts.AddressList Where ip1.IsIPv6LinkLocal = False AndAlso ip1.IsIPv6Multicast = False AndAlso ip1.IsIPv6SiteLocal = False AndAlso ip1.AddressFamily = AddressFamily.InterNetwork).FirstOrDefault()
                 IP = hostAddress.ToString().Trim()
             End If
         Catch ex As Exception
@@ -460,8 +461,10 @@ Public Class ClientSocket
     ''' Calling this a second time reaches a disposed socket and throws.
     ''' </summary>
     Public Sub StopSocket()
-        clientSocket.Shutdown(SocketShutdown.Both)
-        clientSocket.Disconnect(False)
+        If clientSocket.Connected Then
+            clientSocket.Shutdown(SocketShutdown.Both)
+            clientSocket.Disconnect(False)
+        End If
         clientSocket.Close()
         clientSocket.Dispose()
     End Sub
@@ -498,20 +501,36 @@ Public Class ClientSocket
             If errorCode = SocketError.Success And SocketConnected(so.workSocket) And bytesRead > 0 Then
                 ' Text is accumulated across reads because one JSON message may arrive in
                 ' several pieces.
-                so.sb.Append(Encoding.Unicode.GetString(so.buffer, 0, bytesRead))
+                Dim chars(decoder.GetCharCount(so.buffer, 0, bytesRead) - 1) As Char
+                so.sb.Append(chars, 0, decoder.GetChars(so.buffer, 0, bytesRead, chars, 0))
                 Array.Clear(so.buffer, 0, 6143)
-                Try
-                    ' A partial message fails to deserialize. The builder is then kept and the
-                    ' next read appends to it. It is cleared only after a successful parse.
-                    Dim returnSocket As SocketResult = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SocketResult)(so.sb.ToString)
-                    ' The parsed SocketResult is passed as the sender with no EventArgs. This
-                    ' runs on a socket callback thread, so handlers that touch controls must
-                    ' marshal to the UI thread.
-                    RaiseEvent RecieveData(returnSocket, Nothing)
-                    so.sb.Clear()
-                Catch ex As Exception
+                ' Each whole top-level object in the text is one message, raised in turn. A
+                ' partial one stays in the builder and the next read appends to it.
+                Dim text As String = so.sb.ToString, depth As Integer = 0, quoted As Boolean = False, start As Integer = 0
+                For i As Integer = 0 To text.Length - 1
+                    If quoted Then
+                        If text(i) = "\"c Then i += 1 Else quoted = (text(i) <> """"c)
+                    ElseIf text(i) = """"c Then
+                        quoted = True
+                    ElseIf text(i) = "{"c Then
+                        depth += 1
+                    ElseIf text(i) = "}"c AndAlso depth > 0 Then
+                        depth -= 1
+                        If depth > 0 Then Continue For
+                        Try
+                            ' A malformed message is dropped.
+                            Dim returnSocket As SocketResult = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SocketResult)(text.Substring(start, i + 1 - start))
+                            ' The parsed SocketResult is passed as the sender with no EventArgs. This
+                            ' runs on a socket callback thread, so handlers that touch controls must
+                            ' marshal to the UI thread.
+                            RaiseEvent RecieveData(returnSocket, Nothing)
+                        Catch ex As Exception
 
-                End Try
+                        End Try
+                        start = i + 1
+                    End If
+                Next
+                so.sb.Remove(0, start)
                 clientSocket.BeginReceive(so.buffer, 0, 6144, SocketFlags.None, New AsyncCallback(AddressOf OnRecieve), so)
             End If
         Catch ex As Exception

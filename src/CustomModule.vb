@@ -100,7 +100,9 @@ Partial Public Module CustomModule
     Public Sub MyAttachFile(pFolderName As String, pStatus As String, pAttach As ToolStripMenuItem)
         ' The image is cleared first so that a deleted record, a missing folder or an empty folder
         ' shows no badge.
+        Dim OldImage As Image = pAttach.Image
         pAttach.Image = Nothing
+        If Not IsNothing(OldImage) Then OldImage.Dispose()
         If pStatus.ToLower <> "deleted" Then
             ' The root folder is the first column of the IMG_PATH row in ame_sys_config.
             Dim DT As DataTable = GetTable("ame_sys_config", "var_name", Nothing, {"var_id", "=", "IMG_PATH"}, Nothing, Nothing)
@@ -119,6 +121,9 @@ Partial Public Module CustomModule
                         Dim Brs As Brush = New SolidBrush(Color.White)
                         G.DrawString(FileCount, Fnt, Brs, (Bm.Width - SizeText.Width) / 2 + 1, 0)
                         G.Save()
+                        G.Dispose()
+                        Brs.Dispose()
+                        Fnt.Dispose()
 
                         pAttach.Image = Bm
                         pAttach.ImageAlign = ContentAlignment.MiddleRight

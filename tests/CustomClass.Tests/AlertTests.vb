@@ -46,7 +46,7 @@ Public Class AlertTests
     End Sub
 
     <Fact>
-    Public Sub ClientSocket_SendsSocketDataAndRaisesEachSocketResult_AlsoOneSplitOverTwoReads()
+    Public Sub ClientSocket_SendsSocketDataAndRaisesEachSocketResult_AlsoSplitOrJoinedInReads()
         Dim got As String = Nothing
         Dim answer = Encoding.Unicode.GetBytes("{""modules"":""REM"",""amt"":7,""tranid"":""1"",""mac"":""M""}")
         Dim port = Server(Sub(s)
@@ -57,6 +57,13 @@ Public Class AlertTests
                               s.Send(answer, 0, 20, SocketFlags.None)
                               Thread.Sleep(300)
                               s.Send(answer, 20, answer.Length - 20, SocketFlags.None)
+                              ' A read that ends inside a character, then two answers in one read.
+                              Thread.Sleep(300)
+                              s.Send(answer, 0, 21, SocketFlags.None)
+                              Thread.Sleep(300)
+                              s.Send(answer, 21, answer.Length - 21, SocketFlags.None)
+                              Thread.Sleep(300)
+                              s.Send(answer.Concat(answer).ToArray())
                               Thread.Sleep(2000)
                               s.Close()
                           End Sub)
@@ -64,9 +71,9 @@ Public Class AlertTests
         Dim cs As New ClientSocket("127.0.0.1", port)
         AddHandler cs.RecieveData, Sub(r, e) results.Add(r)
         cs.Send(New SocketData With {.status = "Login", .dbName = "lab_ame", .uID = "ADMIN", .subData = New List(Of SocketSubData) From {New SocketSubData With {.modules = "REM", .sp = "SP"}}})
-        WaitFor(Function() results.Count = 2)
+        WaitFor(Function() results.Count = 5)
         Assert.Equal("SP", JObject.Parse(got)("Module")(0)("sp").ToString())
-        Assert.Equal({7, 7}, results.Select(Function(r) r.amt))
+        Assert.Equal({7, 7, 7, 7, 7}, results.Select(Function(r) r.amt))
     End Sub
 
     <Fact>
