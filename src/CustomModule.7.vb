@@ -458,7 +458,7 @@ Public Class ClientSocket
     End Sub
 
     ''' <summary>
-    ''' Calling this a second time reaches a disposed socket and throws.
+    ''' A socket that never connected, or one already stopped, is only closed.
     ''' </summary>
     Public Sub StopSocket()
         If clientSocket.Connected Then
