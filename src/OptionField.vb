@@ -34,7 +34,8 @@ Partial Public Module CustomModule
             Dim c As Control = TBL.GetControlFromPosition(1, 0)
             Dim v As String = NullOK(r("var_value"))
             If TypeOf c Is DateTimePicker Then
-                If IsDate(v) Then CType(c, DateTimePicker).Value = CDate(v)
+                ' A TIME value has no date: it is shown on today's date.
+                If IsDate(v) Then CType(c, DateTimePicker).Value = If(CDate(v).Year = 1, Today.Add(CDate(v).TimeOfDay), CDate(v))
             Else
                 c.Text = v
                 Dim n As Control = TBL.GetControlFromPosition(4, 0)

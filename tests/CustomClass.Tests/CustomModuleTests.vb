@@ -155,6 +155,10 @@ Public Class CustomModuleTests
         Assert.Equal("03-Feb-2026 14:30:00", FindOptionFieldValue(TP, 2, "DATE TIME"))
         Assert.Equal("14:30:00", FindOptionFieldValue(TP, 3, "TIME"))
         SaveOptionField(TP, FIELD_FORM.MT_ITE, "ITEM1")
+        ClearValueOptionalField(TP) : Answer(DialogResult.OK)
+        LoadOptionFieldValue(TP, FIELD_FORM.MT_ITE, "ITEM1")
+        Assert.Empty(Seen)
+        Assert.Equal("14:30:00", FindOptionFieldValue(TP, 3, "TIME"))
         ' A note longer than its column fails the write; the values saved before stay.
         FindOptionFieldControl(TP, 1).Text = New String("x"c, 300)
         Answer(DialogResult.OK)
