@@ -289,7 +289,7 @@ Partial Public Class GL_JE
 
         M_SAVE.Tag = ""
         ClearCtrl({L_STATUS}, True)
-        ARR_INDEX(7) = -1
+        ARR_INDEX(31) = -1
         Enable(True)
         EnableCtrl(False, M_DELETE, M_PRINT, M_COPY_1, M_ACTION)
     End Sub

@@ -474,7 +474,7 @@ Partial Public Class GL_JE
                     End With
 
                 ElseIf val = "CB-CAC" Then
-                    If MyPermission(FrmRep.FRM, Permission.VIEW, "CB_CAR") = True Then
+                    If MyPermission(FrmRep.FRM, Permission.VIEW, "CB_CAC") = True Then
                         Exit Sub
                     End If
 

@@ -218,9 +218,9 @@ Partial Public Class GL_JE
             .PrimaryKey = DatCol
         End With
         Cell = (From Ro As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)()
-                Where Ro.IsNewRow = False AndAlso DtAcc.Rows.Find(NullOK(Ro.Cells(C_ACC.Name).Value)) IsNot Nothing
+                Where Ro.IsNewRow = False AndAlso DtAcc.Rows.Find(NullOK(Ro.Cells(C_CLA.Name).Value)) Is Nothing AndAlso SysClass(NullOK(Ro.Cells(C_CLA.Name).Value))
                 Select Ro.Cells(C_CLA.Name)).FirstOrDefault
-        ' Only the first matching line's class is passed to SysClass.
+        ' The first line whose class is not an active class, and is typed or required, is refused.
         If Not IsNothing(Cell) Then
             If SysClass(NullOK(Cell.Value)) Then
                 Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_INVALID, {"Class"})
@@ -284,9 +284,8 @@ Partial Public Class GL_JE
             .Transaction = Tr
         End With
         Dim Custom As New MySqlCommandBuilder(Da(0))
-        ' Rows that fail to insert are skipped without an exception until the flag is reset after
-        ' Update.
-        Da(0).ContinueUpdateOnError = True
+        ' A row that fails to insert throws, so the caller reports the error instead of success.
+        Da(0).ContinueUpdateOnError = False
 
         ' For GL-JE the stored detail is deleted and rebuilt in full, so every save replaces all
         ' lines.
@@ -377,7 +376,7 @@ Partial Public Class GL_JE
             Ds.Tables(0).Rows.Cast(Of DataRow)().ToList.ForEach(Sub(Row) Row.SetModified())
 
             ' This branch uses T_RND2 instead of T_RND1.
-            If DGV.RowCount > 1 And T_RND1.Text.Trim <> 0 Then
+            If DGV.RowCount > 1 And T_RND2.Text.Trim <> 0 Then
 
                 Dim LineRow As DataGridViewRow = ListEach.Last
                 Dim LineAccount As String = ""

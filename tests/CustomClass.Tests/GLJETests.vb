@@ -66,6 +66,14 @@ Public Class GLJETests
         Assert.Equal("Exchange Rate : 1 EUR = 1.5 USD", C(Of Label)("L_RATE").Text)
         Assert.Equal({150.0, 150.0}, {G(9, 0).Value, G(10, 1).Value})
         Assert.Equal("150.00", C(Of CustomTextBox)("T_CR_FUN").T_1.Text)
+
+        ' A loaded line with no account is left out when another line's account is chosen.
+        Entry(1, "GL-JE", "JE1", 10) : Sql("INSERT INTO ame_gl_je_det (int_jid, int_line, dou_amt) VALUES (1, 3, 0)")
+        C(Of TextBox)("T_ID").Text = "1"
+        J.T_ID_KeyPress(Nothing, New KeyPressEventArgs(ChrW(13)))
+        G(0, 0).Value = "1100" : G.CurrentCell = G(0, 0)
+        J.DGV_KeyDown(G, New KeyEventArgs(Keys.F12))
+        Assert.Equal("Bank EUR", G(1, 0).Value)
     End Sub
 
     <Fact>
@@ -87,6 +95,9 @@ Public Class GLJETests
         G(0, 0).Value = "1200"
         Assert.True(Refused("Only one foreign currency"))
         G(0, 0).Value = "1000"
+        G(4, 1).Value = "NOPE"
+        Assert.True(Refused("Invalid Class"))
+        G(4, 1).Value = Nothing
         C(Of ComboBox)("C_PREFIX").SelectedIndex = -1
         Assert.True(Refused("Number Prefix"))
 
@@ -150,6 +161,14 @@ Public Class GLJETests
         J.Click_Post()
         Assert.Equal({"Posted", "ADMIN", "Repost"}, {Value("var_status"), Value("var_post"), Menu("M_ACTION_1").Text})
         Assert.False(Menu("M_SAVE").Enabled)
+        ' A line that the database refuses stops the repost with its error.
+        G(7, 0).Value = New String("x"c, 300)
+        Sql("UPDATE ame_gl_je SET var_post = 'X' WHERE int_jid = 1")
+        Answer(DialogResult.Yes, DialogResult.OK)
+        J.Click_Post()
+        Assert.DoesNotContain("Repost completed", Seen(1))
+        Assert.Equal("X", Value("var_post"))
+        G(7, 0).Value = "one"
         Answer(DialogResult.Yes, DialogResult.OK)
         J.Click_Post()
         Assert.Contains("Repost completed", Seen(1))
@@ -301,6 +320,14 @@ Public Class GLJETests
                 J.B_NUM.PerformClick()
                 Assert.Contains(F.MdiChildren, Function(x) x.Text = m & " - D2")
             Next
+            ' A clerk who may view the CB-CAC screen, and not CB-CAR, opens its documents.
+            Sql("REPLACE INTO ame_sys_role VALUES (9, 'Clerk', 0)") : Sql("REPLACE INTO ame_user_role VALUES (9, 'CLERK')")
+            Sql("REPLACE INTO ame_user_per_frm (int_id, var_modid, tin_per1) VALUES (9, 'CB_CAC', 1)")
+            UID = "CLERK"
+            C(Of TextBox)("T_MOD").Text = "CB-CAC" : C(Of TextBox)("T_NUM").Text = "D1"
+            Answer(DialogResult.OK)
+            J.B_NUM.PerformClick()
+            Assert.Contains(F.MdiChildren, Function(x) x.Text = "CB-CAC - D1")
         Finally
             F.Close()
         End Try
