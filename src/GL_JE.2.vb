@@ -66,7 +66,7 @@ Partial Public Class GL_JE
     Public Sub MyMaximumnCurrency(P1 As String, P2() As Object)
         ' Rows with no account or account id 0 are left out, so blank lines never affect the
         ' currency check.
-        Dim mArr As Object() = DGV.Rows.Cast(Of DataGridViewRow).Where(Function(s) s.Cells("Account Id").Value IsNot Nothing AndAlso Not IsDBNull(s.Cells("Account Id").Value) AndAlso CInt(s.Cells("Account Id").Value) <> 0).Select(Function(x) x.Cells("Account Id").Value).ToArray
+        Dim mArr As Object() = DGV.Rows.Cast(Of DataGridViewRow).Where(Function(s) Val(NullOK(s.Cells("Account Id").Value)) <> 0).Select(Function(x) x.Cells("Account Id").Value).ToArray
         If mArr.Length > 0 Then
             Dim Dt As DataTable
 

@@ -67,13 +67,11 @@ Public Class GLJETests
         Assert.Equal({150.0, 150.0}, {G(9, 0).Value, G(10, 1).Value})
         Assert.Equal("150.00", C(Of CustomTextBox)("T_CR_FUN").T_1.Text)
 
-        ' A loaded line with no account is left out when another line's account is chosen.
-        Entry(1, "GL-JE", "JE1", 10) : Sql("INSERT INTO ame_gl_je_det (int_jid, int_line, dou_amt) VALUES (1, 3, 0)")
-        C(Of TextBox)("T_ID").Text = "1"
-        J.T_ID_KeyPress(Nothing, New KeyPressEventArgs(ChrW(13)))
-        G(0, 0).Value = "1100" : G.CurrentCell = G(0, 0)
+        ' A line whose account is cleared is left out when another line's account is chosen.
+        G.CurrentCell = G(0, 1) : G.BeginEdit(True) : G.EditingControl.Text = "" : G.EndEdit()
+        G.CurrentCell = G(0, 0)
         J.DGV_KeyDown(G, New KeyEventArgs(Keys.F12))
-        Assert.Equal("Bank EUR", G(1, 0).Value)
+        Assert.Equal({"Bank EUR", "EUR"}, {G(1, 0).Value, C(Of CustomTextBox)("T_DR").T_2.Text})
     End Sub
 
     <Fact>
