@@ -187,8 +187,10 @@ Public Class SHOW
                                     End If
                                 End If
                             End Sub)
-                            ' This affects only rows created after this point.
+                            ' The template covers rows created after this point; the rows already
+                            ' bound are made as tall here.
                             DGV.RowTemplate.Height = 60
+                            DGV.Rows.Cast(Of DataGridViewRow).ToList.ForEach(Sub(rr) rr.Height = 60)
                         End If
                     End If
                 End If

@@ -118,6 +118,7 @@ Public Class SYS_GEN
                         Call Load_Data()
                     End With
                 End If
+                .Dispose()
             End With
         End If
     End Sub
