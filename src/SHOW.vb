@@ -157,6 +157,9 @@ Public Class SHOW
                         MyColimg.DisplayIndex = 0
                         MyColimg.ImageLayout = DataGridViewImageCellLayout.Zoom
                         DGV.Columns.Add(MyColimg)
+                        ' A row with no picture holds DBNull, which Mono cannot paint as an image:
+                        ' it is shown empty.
+                        AddHandler DGV.CellFormatting, Sub(o, ev) If ev.ColumnIndex = MyColimg.Index AndAlso IsDBNull(ev.Value) Then ev.Value = Nothing : ev.FormattingApplied = True
 
                         ' This throws when the config has no IMG_PATH row, and the error is caught
                         ' below.
