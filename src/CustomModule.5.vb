@@ -385,25 +385,25 @@ Partial Public Module CustomModule
     End Function
 
     Public Sub LoadOptionField(ByVal TP As TabPage, ByVal P1 As FIELD_FORM)
-        Dim XFP As New al
-        XFP.im = TP
+        Dim XFP As New FieldForm
+        XFP.Tab = TP
 
         Try
-            Dim XIpanel As New al.am
-            XIpanel.ip = XFP
-            XIpanel.io = New FlowLayoutPanel
+            Dim XIpanel As New FieldForm.FieldPanel
+            XIpanel.Owner = XFP
+            XIpanel.FP = New FlowLayoutPanel
             ' The other optional-field methods look this panel up by the name "FP".
-            XIpanel.io.Name = "FP"
-            XIpanel.io.Dock = DockStyle.Fill
-            XIpanel.io.FlowDirection = FlowDirection.TopDown
+            XIpanel.FP.Name = "FP"
+            XIpanel.FP.Dock = DockStyle.Fill
+            XIpanel.FP.FlowDirection = FlowDirection.TopDown
             ' All existing controls on the tab page are removed before the fields are rebuilt.
-            XFP.im.Controls.Clear()
-            XFP.im.Controls.Add(XIpanel.io)
+            XFP.Tab.Controls.Clear()
+            XFP.Tab.Controls.Add(XIpanel.FP)
 
             Dim dtList As DataTable = GetProcedure("AME_PRO_LOAD_MT_OF", _
                                                    "P1", P1.ToString).Tables(0)
 
-            dtList.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XIpanel.iq)
+            dtList.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XIpanel.AddField)
 
         Catch ex As Exception
             Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)

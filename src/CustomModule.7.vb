@@ -260,23 +260,23 @@ End Module
 #Region "SetFieldLocation"
 
 Partial Public Module CustomModule
-    Partial Friend Class al
-        Partial Friend Class am
-            Public io As FlowLayoutPanel
-            Public ip As CustomModule.al
+    Partial Friend Class FieldForm
+        Partial Friend Class FieldPanel
+            Public FP As FlowLayoutPanel
+            Public Owner As CustomModule.FieldForm
 
             ''' <summary>
-            ''' Adds one labelled entry row to io for a user-defined field described by r.
+            ''' Adds one labelled entry row to FP for a user-defined field described by r.
             ''' Control names end in int_id, so int_id must be unique per panel or lookups by
             ''' name collide.
             ''' </summary>
-            Sub iq(ByVal r As DataRow)
+            Sub AddField(ByVal r As DataRow)
                 Dim p As New Panel
                 With p
                     .Padding = New Padding(0, 0, 0, 0)
                     .Margin = New Padding(0, 1, 0, 0)
-                    ' The row is two widths of ip.im wide and 28 pixels high.
-                    .Size = New Size(ip.im.Width * 2, 28)
+                    ' The row is two widths of Owner.Tab wide and 28 pixels high.
+                    .Size = New Size(Owner.Tab.Width * 2, 28)
                     .Name = "P_" & r("int_id")
                     .Tag = CStr(r("int_id"))
                 End With
@@ -397,7 +397,7 @@ Partial Public Module CustomModule
                     End If
                 End With
                 p.Controls.Add(Tbl_L)
-                io.Controls.Add(p)
+                FP.Controls.Add(p)
             End Sub
         End Class
     End Class

@@ -6,8 +6,8 @@
 ''' column 4. The choices of a list field are the rows of ame_mt_of_list.
 ''' </summary>
 Partial Public Module CustomModule
-    Partial Friend Class al
-        Public im As TabPage
+    Partial Friend Class FieldForm
+        Public Tab As TabPage
     End Class
 
     Private Function OptionFieldTable(ByVal TP As TabPage, ByVal int_id As Object) As MyTableLayoutPanel
