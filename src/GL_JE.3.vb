@@ -142,7 +142,7 @@ Partial Public Class GL_JE
         BTN_GRID.Visible = False
         ' Reset for every new or copied entry. Click_Delete instead sets it from INDEX_NUM before
         ' clicking B_N.
-        ARR_INDEX(31) = -1
+        ARR_INDEX(OFFSET.GL_JE) = -1
         ' These actions stay disabled until the entry has been saved.
         EnableCtrl(False, M_DELETE, M_PRINT, M_COPY_1, M_ACTION, M_ATTACH)
         MyCurrency(1)
@@ -231,7 +231,7 @@ Partial Public Class GL_JE
                     Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_DEL, "journal entry", T_ID.Text.Trim)
                     ' Moves the navigation index to the deleted id's position, then B_N reloads
                     ' the screen from there.
-                    ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+                    ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
                     B_N.PerformClick()
 
                 End If
@@ -260,12 +260,11 @@ Partial Public Class GL_JE
         With frm
             .Pro_ProcedureName = "AME_PRO_DIALOG_AP_IN"
             .Pro_Param.Add("")
-            ' 1 is DialogResult.OK.
-            If .ShowDialog = 1 Then
+            If .ShowDialog = DialogResult.OK Then
                 Dim r As DataGridViewRow = .dgv.SelectedRows(0)
                 Dim dt As DataTable = GetTable("ame_gl_je", "int_jid", Nothing, {"var_modid", "=", "AP-IN", "AND", "var_docid", "=", r.Cells(0).Value}, Nothing, Nothing)
                 If dt.Rows.Count = 0 Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU) : Exit Sub
-                ARR_INDEX(31) = INDEX_NUM("ame_gl_je", dt(0)(0), "")
+                ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", dt(0)(0), "")
                 B_N.PerformClick()
                 If Exist("ame_gl_je", "int_jid", {"int_jid", "=", str}, {"journal entry", str}, False) = True Then
                     M_SAVE.Tag = "Save"
@@ -275,7 +274,7 @@ Partial Public Class GL_JE
                     M_SAVE.Tag = ""
                 End If
                 ClearCtrl({L_STATUS}, True)
-                ARR_INDEX(31) = -1
+                ARR_INDEX(OFFSET.GL_JE) = -1
                 Enable(True)
                 EnableCtrl(False, M_DELETE, M_PRINT, M_COPY_1, M_ACTION)
 
@@ -289,7 +288,7 @@ Partial Public Class GL_JE
 
         M_SAVE.Tag = ""
         ClearCtrl({L_STATUS}, True)
-        ARR_INDEX(31) = -1
+        ARR_INDEX(OFFSET.GL_JE) = -1
         Enable(True)
         EnableCtrl(False, M_DELETE, M_PRINT, M_COPY_1, M_ACTION)
     End Sub

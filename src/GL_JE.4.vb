@@ -182,7 +182,7 @@ Partial Public Class GL_JE
         ' Enter finds the typed entry: the index stops one row before it and B_N steps onto it.
         If e.KeyChar = ControlChars.Cr Then
             If Not Exist("ame_gl_je", "int_jid", {"int_jid", "=", T_ID.Text.Trim}, {}, False) Then Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_NOT_FOU) : Exit Sub
-            ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+            ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
             B_N.PerformClick()
         End If
     End Sub

@@ -24,7 +24,7 @@ Partial Public Class GL_JE
                         ' loading an entry.
                         ROW = .dgv.SelectedRows(0)
                         '---------------------------------
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", ROW.Cells(0).Value, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", ROW.Cells(0).Value, "")
                         '---------------------------------
                         B_N.PerformClick()
                     End If
@@ -32,7 +32,7 @@ Partial Public Class GL_JE
                 End With
             ElseIf sender Is B_GL_JE Then
                 ' This is the same flow as the B_ID branch but uses a different dialog procedure.
-                ' Both pass the trimmed T_ID text as the only parameter and write slot 31.
+                ' Both pass the trimmed T_ID text as the only parameter and write slot OFFSET.GL_JE.
                 Dim FRM As DIALOG
                 FRM = New DIALOG
                 With FRM
@@ -45,7 +45,7 @@ Partial Public Class GL_JE
                         Dim ROW As DataGridViewRow
                         ROW = .dgv.SelectedRows(0)
                         '---------------------------------
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", ROW.Cells(0).Value, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", ROW.Cells(0).Value, "")
                         '---------------------------------
                         B_N.PerformClick()
                     End If
@@ -117,7 +117,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(7) = INDEX_NUM("ame_ap_in", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AP_IN) = INDEX_NUM("ame_ap_in", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -141,7 +141,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(8) = INDEX_NUM("ame_ap_ret", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AP_RET) = INDEX_NUM("ame_ap_ret", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -165,7 +165,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(9) = INDEX_NUM("ame_ap_dn", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AP_DN) = INDEX_NUM("ame_ap_dn", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -189,7 +189,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(10) = INDEX_NUM("ame_ap_py", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AP_PY) = INDEX_NUM("ame_ap_py", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -217,7 +217,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(11) = INDEX_NUM("ame_refund", T_NUM.Text.Trim, 0)
+                        ARR_INDEX(OFFSET.AP_RF) = INDEX_NUM("ame_refund", T_NUM.Text.Trim, 0)
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -243,7 +243,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(14) = INDEX_NUM("ame_ar_in", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AR_IN) = INDEX_NUM("ame_ar_in", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -267,7 +267,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(17) = INDEX_NUM("ame_ar_ret", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AR_RET) = INDEX_NUM("ame_ar_ret", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -291,7 +291,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(18) = INDEX_NUM("ame_ar_cn", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AR_CN) = INDEX_NUM("ame_ar_cn", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -316,7 +316,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.AR_PY) = INDEX_NUM("ame_ar_py", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -341,7 +341,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(22) = INDEX_NUM("ame_refund", T_NUM.Text.Trim, 1)
+                        ARR_INDEX(OFFSET.AR_RF) = INDEX_NUM("ame_refund", T_NUM.Text.Trim, 1)
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -368,7 +368,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(24) = INDEX_NUM("ame_ic_iu", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.IC_IU) = INDEX_NUM("ame_ic_iu", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -392,7 +392,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(25) = INDEX_NUM("ame_ic_icuom", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.IC_ICUOM) = INDEX_NUM("ame_ic_icuom", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -416,7 +416,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(27) = INDEX_NUM("ame_ic_ia", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.IC_IA) = INDEX_NUM("ame_ic_ia", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -440,7 +440,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(26) = INDEX_NUM("ame_ic_ip", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.IC_IP) = INDEX_NUM("ame_ic_ip", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -468,7 +468,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(29) = INDEX_NUM("ame_cb_car", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.CB_CAR) = INDEX_NUM("ame_cb_car", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -494,7 +494,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(30) = INDEX_NUM("ame_cb_cac", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.CB_CAC) = INDEX_NUM("ame_cb_cac", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -520,7 +520,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(33) = INDEX_NUM("pos_ar_in", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.POS_AR_IN) = INDEX_NUM("pos_ar_in", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With
@@ -543,7 +543,7 @@ Partial Public Class GL_JE
                         .MdiParent = F
                         .Show()
                         '---------------------------------
-                        ARR_INDEX(40) = INDEX_NUM("pos_card_tran", T_NUM.Text.Trim, "")
+                        ARR_INDEX(OFFSET.POS_CARD_TRAN) = INDEX_NUM("pos_card_tran", T_NUM.Text.Trim, "")
                         '---------------------------------
                         .B_N.PerformClick()
                     End With

@@ -49,7 +49,7 @@ Partial Public Class GL_JE
 
                         ' The index is refreshed before the B_N click, so the click sees the value
                         ' for this entry.
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
 
                         B_N.PerformClick()
 
@@ -89,7 +89,7 @@ Partial Public Class GL_JE
 
                         Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {"Repost"})
 
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
 
                         B_N.PerformClick()
 
@@ -123,7 +123,7 @@ Partial Public Class GL_JE
 
                     Loading_Message(MSG_TYPE.INF, MSG_KEY.INF_SUC, {"Delete Posted Transaction"})
 
-                    ARR_INDEX(31) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
+                    ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", T_ID.Text.Trim, "")
 
                     B_N.PerformClick()
 

@@ -138,7 +138,7 @@ Partial Public Class POST
                         ' Uses the last checked row, not the last row actually processed. GRD
                         ' cannot be empty here because of the Count check above, so GRD.Count - 1
                         ' is at least 0.
-                        ARR_INDEX(7) = INDEX_NUM("ame_ap_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AP_IN) = INDEX_NUM("ame_ap_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         ' Runs the child's B_N handler as if the user had clicked it, after the
                         ' index has been stored.
                         .B_N.PerformClick()
@@ -196,7 +196,7 @@ Partial Public Class POST
                     With CType(Child, Lib1.AP_RET)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(8) = INDEX_NUM("ame_ap_ret", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AP_RET) = INDEX_NUM("ame_ap_ret", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -248,7 +248,7 @@ Partial Public Class POST
                     With CType(Child, Lib1.AP_DN)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(9) = INDEX_NUM("ame_ap_dn", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AP_DN) = INDEX_NUM("ame_ap_dn", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -300,7 +300,7 @@ Partial Public Class POST
                     With CType(Child, Lib1.AP_PY)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(10) = INDEX_NUM("ame_ap_py", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AP_PY) = INDEX_NUM("ame_ap_py", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -353,7 +353,7 @@ Partial Public Class POST
                     With CType(Child, Lib1.AP_RF)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(11) = INDEX_NUM("ame_ap_rf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AP_RF) = INDEX_NUM("ame_ap_rf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -407,7 +407,7 @@ Partial Public Class POST
                     With CType(Child, Lib2.AR_IN)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(14) = INDEX_NUM("ame_ar_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AR_IN) = INDEX_NUM("ame_ar_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -466,7 +466,7 @@ Partial Public Class POST
                     With CType(Child, Lib2.AR_RET)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(17) = INDEX_NUM("ame_ar_ret", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AR_RET) = INDEX_NUM("ame_ar_ret", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -521,7 +521,7 @@ Partial Public Class POST
                     With CType(Child, Lib2.AR_CN)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(18) = INDEX_NUM("ame_ar_cn", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AR_CN) = INDEX_NUM("ame_ar_cn", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -573,7 +573,7 @@ Partial Public Class POST
                     With CType(Child, Lib2.AR_PY)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AR_PY) = INDEX_NUM("ame_ar_py", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -623,7 +623,7 @@ Partial Public Class POST
                     With CType(Child, Lib2.AR_RF)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(22) = INDEX_NUM("ame_ar_rf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.AR_RF) = INDEX_NUM("ame_ar_rf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -673,7 +673,7 @@ Partial Public Class POST
                     With CType(Child, Lib3.IC_TF)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(23) = INDEX_NUM("ame_ic_tf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.IC_TF) = INDEX_NUM("ame_ic_tf", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -734,7 +734,7 @@ Partial Public Class POST
                     With CType(Child, Lib3.IC_IU)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(24) = INDEX_NUM("ame_ic_iu", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.IC_IU) = INDEX_NUM("ame_ic_iu", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -785,7 +785,7 @@ Partial Public Class POST
                     With CType(Child, Lib3.IC_ICUOM)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(25) = INDEX_NUM("ame_ic_icuom", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.IC_ICUOM) = INDEX_NUM("ame_ic_icuom", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -836,7 +836,7 @@ Partial Public Class POST
                     With CType(Child, Lib3.IC_IP)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(26) = INDEX_NUM("ame_ic_ip", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.IC_IP) = INDEX_NUM("ame_ic_ip", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -888,7 +888,7 @@ Partial Public Class POST
                     With CType(Child, Lib3.IC_IA)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(27) = INDEX_NUM("ame_ic_ia", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.IC_IA) = INDEX_NUM("ame_ic_ia", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -944,7 +944,7 @@ Partial Public Class POST
                     With CType(Child, GL_JE)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -995,7 +995,7 @@ Partial Public Class POST
                     With CType(Child, POS.AR_IN_POS)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(33) = INDEX_NUM("pos_ar_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.POS_AR_IN) = INDEX_NUM("pos_ar_in", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If
@@ -1044,7 +1044,7 @@ Partial Public Class POST
                     With CType(Child, POS.POS_CARD_TRAN)
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(40) = INDEX_NUM("pos_card_tran", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
+                        ARR_INDEX(OFFSET.POS_CARD_TRAN) = INDEX_NUM("pos_card_tran", GRD(GRD.Count - 1).Cells("Entry No").Value, "")
                         .B_N.PerformClick()
                     End With
                 End If

@@ -143,9 +143,9 @@ Partial Public Class POST
                         .MdiParent = F
                         .Show()
                         ' The slot is written before B_N is clicked, so anything the click runs
-                        ' sees the new value. Each case writes its own fixed slot (7 here), so
+                        ' sees the new value. Each case writes its own fixed slot, so
                         ' keep the slot and the form paired as they are.
-                        ARR_INDEX(7) = INDEX_NUM("ame_ap_in", VAL, "")
+                        ARR_INDEX(OFFSET.AP_IN) = INDEX_NUM("ame_ap_in", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AP-RET"
@@ -161,7 +161,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(8) = INDEX_NUM("ame_ap_ret", VAL, "")
+                        ARR_INDEX(OFFSET.AP_RET) = INDEX_NUM("ame_ap_ret", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AP-DN"
@@ -178,7 +178,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(9) = INDEX_NUM("ame_ap_dn", VAL, "")
+                        ARR_INDEX(OFFSET.AP_DN) = INDEX_NUM("ame_ap_dn", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AP-PY"
@@ -194,7 +194,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(10) = INDEX_NUM("ame_ap_py", VAL, "")
+                        ARR_INDEX(OFFSET.AP_PY) = INDEX_NUM("ame_ap_py", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AP-RF"
@@ -212,7 +212,7 @@ Partial Public Class POST
                         .Show()
                         ' The same ame_refund table serves AP-RF and AR-RF. The third argument
                         ' differs, 0 here and 1 for AR-RF, where other cases pass an empty string.
-                        ARR_INDEX(11) = INDEX_NUM("ame_refund", VAL, 0)
+                        ARR_INDEX(OFFSET.AP_RF) = INDEX_NUM("ame_refund", VAL, 0)
                         .B_N.PerformClick()
                     End With
 
@@ -229,7 +229,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(14) = INDEX_NUM("ame_ar_in", VAL, "")
+                        ARR_INDEX(OFFSET.AR_IN) = INDEX_NUM("ame_ar_in", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AR-RET"
@@ -245,7 +245,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(17) = INDEX_NUM("ame_ar_ret", VAL, "")
+                        ARR_INDEX(OFFSET.AR_RET) = INDEX_NUM("ame_ar_ret", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AR-CN"
@@ -261,7 +261,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(18) = INDEX_NUM("ame_ar_cn", VAL, "")
+                        ARR_INDEX(OFFSET.AR_CN) = INDEX_NUM("ame_ar_cn", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AR-PY"
@@ -277,7 +277,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(21) = INDEX_NUM("ame_ar_py", VAL, "")
+                        ARR_INDEX(OFFSET.AR_PY) = INDEX_NUM("ame_ar_py", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "AR-RF"
@@ -293,7 +293,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(22) = INDEX_NUM("ame_refund", VAL, 1)
+                        ARR_INDEX(OFFSET.AR_RF) = INDEX_NUM("ame_refund", VAL, 1)
                         .B_N.PerformClick()
                     End With
 
@@ -310,7 +310,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(23) = INDEX_NUM("ame_ic_tf", VAL, "")
+                        ARR_INDEX(OFFSET.IC_TF) = INDEX_NUM("ame_ic_tf", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "IC-IU"
@@ -326,7 +326,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(24) = INDEX_NUM("ame_ic_iu", VAL, "")
+                        ARR_INDEX(OFFSET.IC_IU) = INDEX_NUM("ame_ic_iu", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "IC-ICUOM"
@@ -342,7 +342,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(25) = INDEX_NUM("ame_ic_icuom", VAL, "")
+                        ARR_INDEX(OFFSET.IC_ICUOM) = INDEX_NUM("ame_ic_icuom", VAL, "")
                         .B_N.PerformClick()
                     End With
 
@@ -359,7 +359,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(26) = INDEX_NUM("ame_ic_ip", VAL, "")
+                        ARR_INDEX(OFFSET.IC_IP) = INDEX_NUM("ame_ic_ip", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "IC-IA"
@@ -375,7 +375,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(27) = INDEX_NUM("ame_ic_ia", VAL, "")
+                        ARR_INDEX(OFFSET.IC_IA) = INDEX_NUM("ame_ic_ia", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "GL-JE"
@@ -391,7 +391,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(31) = INDEX_NUM("ame_gl_je", VAL, "")
+                        ARR_INDEX(OFFSET.GL_JE) = INDEX_NUM("ame_gl_je", VAL, "")
                         .B_N.PerformClick()
                     End With
                 Case "POS-AR-IN"
@@ -407,7 +407,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(33) = INDEX_NUM("pos_ar_in", VAL, "")
+                        ARR_INDEX(OFFSET.POS_AR_IN) = INDEX_NUM("pos_ar_in", VAL, "")
                         .B_N.PerformClick()
 
 					' Only a newly created form is added to the open windows, so a reused form is
@@ -429,7 +429,7 @@ Partial Public Class POST
                         .BringToFront()
                         .MdiParent = F
                         .Show()
-                        ARR_INDEX(40) = INDEX_NUM("pos_card_tran", VAL, "")
+                        ARR_INDEX(OFFSET.POS_CARD_TRAN) = INDEX_NUM("pos_card_tran", VAL, "")
                         .B_N.PerformClick()
 					If IsNothing(CHILD) Then
 						F.AddToOpenWindows(.Name, "", "")
