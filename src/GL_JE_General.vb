@@ -160,7 +160,7 @@ Partial Public Class GL_JE
             ' Only "admin" in any letter case skips the role check. Other users need a role row
             ' for "MJE" with tin_per1 = 1 to edit entries from other modules.
             If Not (UID.ToLower = "admin") Then
-                Dim dtian As DataTable = GetTable(
+                Dim DtPer As DataTable = GetTable(
                 "ame_user_per_oth T1 LEFT JOIN ame_user_role T2 ON T1.int_id = T2.int_id",
                 "T1.int_id",
                 Nothing,
@@ -172,7 +172,7 @@ Partial Public Class GL_JE
                 Nothing,
                 Nothing
             )
-                If (dtian.Rows.Count = 0) Then
+                If (DtPer.Rows.Count = 0) Then
                     Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_PER, {"Edit"})
                     Return True
                 End If
@@ -231,17 +231,17 @@ Partial Public Class GL_JE
 
         ' Balance checking
 
-        Dim Sum3 As Double
-        Dim Sum4 As Double
-        Sum3 = ToDouble(T_DR.T_1.Text.Trim, P_DEC_AMT_FOR)
-        Sum4 = ToDouble(T_CR.T_1.Text.Trim, P_DEC_AMT_FOR)
+        Dim DrTotal As Double
+        Dim CrTotal As Double
+        DrTotal = ToDouble(T_DR.T_1.Text.Trim, P_DEC_AMT_FOR)
+        CrTotal = ToDouble(T_CR.T_1.Text.Trim, P_DEC_AMT_FOR)
         ' Both totals zero means nothing to post. Otherwise the difference is rounded to
         ' P_DEC_AMT_FOR before comparing, so tiny floating-point leftovers from the subtraction
         ' don't count as imbalance.
-        If Sum3 = 0 And Sum4 = 0 Then
+        If DrTotal = 0 And CrTotal = 0 Then
             Loading_Message(MSG_TYPE.WAR, MSG_KEY.ZERO_AMT, New String() {})
             Return True
-        ElseIf ToDouble(Sum3 - Sum4, P_DEC_AMT_FOR) <> 0 Then
+        ElseIf ToDouble(DrTotal - CrTotal, P_DEC_AMT_FOR) <> 0 Then
             MsgBox("The transaction is not in balance. Please make sure the total amount in the debit column equals the total amount in the credit column.", MsgBoxStyle.Exclamation, AppMsg)
             Return True
         End If
@@ -249,7 +249,7 @@ Partial Public Class GL_JE
         ' Multi currency checking
 
         Dim ListAccID As Object() = (From Ro As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)()
-                                 Where Not CBool(Ro.IsNewRow) AndAlso Not String.IsNullOrEmpty(Ro.Cells(C_ACC.Name).Value)
+                                 Where Not Ro.IsNewRow AndAlso Not String.IsNullOrEmpty(Ro.Cells(C_ACC.Name).Value)
                                  Select Ro.Cells(C_ACC.Name).Value).ToArray
         ' No query is built when no line has an account.
         If ListAccID.Length > 0 Then
@@ -283,7 +283,7 @@ Partial Public Class GL_JE
         With Da(0).SelectCommand
             .Transaction = Tr
         End With
-        Dim Custom As New MySqlCommandBuilder(Da(0))
+        Dim Builder As New MySqlCommandBuilder(Da(0))
         ' A row that fails to insert throws, so the caller reports the error instead of success.
         Da(0).ContinueUpdateOnError = False
 
@@ -297,7 +297,7 @@ Partial Public Class GL_JE
 
             ' Insert detail ' Need to insert rounding difference to the last line
             Dim ListEach = From Row As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)()
-                           Where CBool(Row.IsNewRow) = False
+                           Where Row.IsNewRow = False
                            Select Row
             ListEach.ToList.ForEach(Sub(Row) Add_Detail(Num, Row))
 
@@ -362,7 +362,7 @@ Partial Public Class GL_JE
             ' Sum total amount before Insert If need the case of work plan, be sure that we already get the value from the textbox which maybe lost focus
 
             Dim ListEach = From Row As DataGridViewRow In DGV.Rows.Cast(Of DataGridViewRow)()
-                           Where CBool(Row.IsNewRow) = False
+                           Where Row.IsNewRow = False
                            Select Row
 
             ListEach.ToList.ForEach(Sub(Row) Add_Detail(Num, Row))
@@ -421,7 +421,7 @@ Partial Public Class GL_JE
         End If
 
         ' Makes the builder generate its insert command from the select command before Update.
-        Custom.GetInsertCommand()
+        Builder.GetInsertCommand()
         Da(0).Update(Ds.Tables(0))
         Da(0).ContinueUpdateOnError = False
     End Sub

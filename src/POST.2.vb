@@ -26,7 +26,7 @@ Partial Public Class POST
         DGV.Select()
         ' Set when a row check stops the batch. It wins over SM: LoadSysPost runs again and no
         ' success message is shown, even if earlier rows went through.
-        Dim iheck As Boolean = False
+        Dim Stopped As Boolean = False
         ' Set once any row reaches its stored procedure; the success message depends on it.
         Dim SM As Boolean = False
         Dim MID As String
@@ -58,7 +58,7 @@ Partial Public Class POST
                             If EntryPeriod.Rows.Count > 0 Then
                                 ' A locked period stops the batch at this row. Rows before it stay
                                 ' posted and rows after it are not tried.
-                                If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Purchases check stock on post through this function rather than
                                 ' SysNegativeMsg. An empty result means nothing to report, and a
                                 ' non-empty one is read as text;flag, so it must hold a ';' for
@@ -70,8 +70,8 @@ Partial Public Class POST
                                     ' user choose, and answering No stops the batch in the same
                                     ' way.
                                     If NEG(1) = "0" Then
-                                        MsgBox(NEG(0), MsgBoxStyle.Exclamation, AppMsg) : iheck = True : Exit For
-                                    ElseIf MsgBox(NEG(0) & "Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, AppMsg) = MsgBoxResult.No Then : iheck = True : Exit For
+                                        MsgBox(NEG(0), MsgBoxStyle.Exclamation, AppMsg) : Stopped = True : Exit For
+                                    ElseIf MsgBox(NEG(0) & "Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, AppMsg) = MsgBoxResult.No Then : Stopped = True : Exit For
                                     End If
                                 End If
                                 ' Reached only after every check above has passed for this row.
@@ -89,7 +89,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_in", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' The same _2 procedure serves both repost and delete posted, and
                                 ' P3 picks between them: 1 here and 0 under DELETE.
                                 ExecuteProcedue("AME_PRO_POST_AP_IN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
@@ -108,14 +108,14 @@ Partial Public Class POST
                                 ' comparison and the currency passed below never receive DBNull.
                                 Dim EntryPeriod As DataTable = GetTable("ame_ap_in", "COALESCE(var_type, '') AS `var_type`, DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("purchase", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ' A document that other documents are linked to stops the
                                     ' batch before anything is reversed.
-                                    If MyLinkedTransaction("AP-IN", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If MyLinkedTransaction("AP-IN", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ' Only "Purchase Inventory" documents get the stock check on
                                     ' reversal; other purchase types skip it.
                                     If EntryPeriod(0)("var_type") = "Purchase Inventory" Then
-                                        If SysNegativeMsg("AP-IN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                        If SysNegativeMsg("AP-IN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     End If
                                     ExecuteProcedue("AME_PRO_POST_AP_IN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     ' The payment status is recomputed for this document after the
@@ -151,10 +151,10 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_ret", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Purchase returns use SysNegativeMsg on post, and a True result
                                 ' stops the batch before the procedure runs for this row.
-                                If SysNegativeMsg("AP-RET", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("AP-RET", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AP_RET_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1, "P7", -1)
                                 MyLog(ModuleType.AP_RET, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -165,7 +165,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_ret", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AP_RET_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AP_RET, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -177,10 +177,10 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ap_ret", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("purchase return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ' A return with linked documents stops the batch before its
                                     ' posting is undone.
-                                    If MyLinkedTransaction("AP-RET", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If MyLinkedTransaction("AP-RET", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_AP_RET_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     ' Purchase returns also get a payment-status update after
                                     ' reversal, in the currency read by the lookup above.
@@ -207,9 +207,9 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_dn", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Debit notes run the stock check on post, as purchase returns do.
-                                If SysNegativeMsg("AP-DN", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("AP-DN", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AP_DN_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1, "P7", -1)
                                 MyLog(ModuleType.AP_DN, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -220,7 +220,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_dn", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AP_DN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AP_DN, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -232,8 +232,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ap_dn", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If MyLinkedTransaction("AP-DN", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("debit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If MyLinkedTransaction("AP-DN", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ' Debit notes get no payment-status update and no stock check
                                     ' on reversal, unlike purchases and purchase returns.
                                     ExecuteProcedue("AME_PRO_POST_AP_DN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
@@ -259,7 +259,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_py", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Supplier payments pass only P3 and P4 besides the entry and
                                 ' user, and they have no stock check.
                                 ExecuteProcedue("AME_PRO_POST_AP_PY_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1)
@@ -272,7 +272,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_py", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AP_PY_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AP_PY, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -284,10 +284,10 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ap_py", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("payment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ' A payment with linked documents stops the batch before its
                                     ' posting is undone.
-                                    If MyLinkedTransaction("AP-PY", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If MyLinkedTransaction("AP-PY", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_AP_PY_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.AP_PY, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -311,7 +311,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_rf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Supplier and customer refunds share AME_PRO_POST_REFUND_1, and
                                 ' P5 tells them apart: 0 here and 1 under AR-RF.
                                 ExecuteProcedue("AME_PRO_POST_REFUND_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", 0)
@@ -324,7 +324,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ap_rf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' The shared refund reversal is told the type in P4, "AP-RF" here.
                                 ' P3 is 1 for repost and 0 for delete posted.
                                 ExecuteProcedue("AME_PRO_POST_REFUND_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1, "P4", "AP-RF")
@@ -340,7 +340,7 @@ Partial Public Class POST
                                 If EntryPeriod.Rows.Count > 0 Then
                                     ' Refund reversal in this branch checks only the period lock,
                                     ' with no linked-document check.
-                                    If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("receive refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_REFUND_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0, "P4", "AP-RF")
                                     MyLog(ModuleType.AP_RF, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -364,10 +364,10 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_in", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Sales check stock on post. Reversing a posted sale runs the
                                 ' linked-document check but no stock check.
-                                If SysNegativeMsg("AR-IN", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("AR-IN", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_IN_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.AR_IN, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -378,7 +378,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_in", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_IN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AR_IN, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -390,8 +390,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ar_in", "DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If MyLinkedTransaction("AR-IN", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("sales", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If MyLinkedTransaction("AR-IN", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_AR_IN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     ' Sales get a payment-status update after reversal in the
                                     ' invoice currency, or with '' when there is none.
@@ -418,7 +418,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_ret", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Sales returns have no stock check on post. The check runs only
                                 ' when a posted "General Item Sale" return is reversed.
                                 ExecuteProcedue("AME_PRO_POST_AR_RET_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1, "P7", -1)
@@ -431,7 +431,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_ret", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_RET_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AR_RET, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -443,13 +443,13 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ar_ret", "COALESCE(var_type, '') AS `var_type`, DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If MyLinkedTransaction("AR-RET", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("sales return", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If MyLinkedTransaction("AR-RET", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ' Only returns of type "General Item Sale" go through the
                                     ' stock check on reversal; var_type is '' when null, so a null
                                     ' type skips it.
                                     If EntryPeriod(0)("var_type") = "General Item Sale" Then
-                                        If SysNegativeMsg("AR-RET", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                        If SysNegativeMsg("AR-RET", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     End If
                                     ExecuteProcedue("AME_PRO_POST_AR_RET_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     ' The payment-status update follows the reversal for sales
@@ -478,7 +478,7 @@ Partial Public Class POST
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_cn", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
                                 ' Credit notes have no stock check on post.
-                                If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_CN_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1, "P7", -1)
                                 MyLog(ModuleType.AR_CN, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -489,7 +489,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_cn", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_CN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AR_CN, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -501,12 +501,12 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ar_cn", "COALESCE(var_type, '') AS `var_type`, DATE(dat_date) AS `dat_date`, COALESCE(var_cur, '') AS `var_cur`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If MyLinkedTransaction("AR-CN", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("credit note", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If MyLinkedTransaction("AR-CN", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ' Only credit notes of type "General Item Sale" get the stock
                                     ' check on reversal.
                                     If EntryPeriod(0)("var_type") = "General Item Sale" Then
-                                        If SysNegativeMsg("AR-CN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                        If SysNegativeMsg("AR-CN", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     End If
                                     ' Credit notes get no payment-status update after reversal.
                                     ExecuteProcedue("AME_PRO_POST_AR_CN_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
@@ -534,7 +534,7 @@ Partial Public Class POST
                             If EntryPeriod.Rows.Count > 0 Then
                                 ' Receipts pass only P3 and P4 besides the entry and user, and
                                 ' they have no stock check.
-                                If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_PY_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1)
                                 MyLog(ModuleType.AR_PY, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -545,7 +545,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_py", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_AR_PY_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.AR_PY, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -557,10 +557,10 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ar_py", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("receipt", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ' A receipt with linked documents stops the batch before its
                                     ' posting is undone.
-                                    If MyLinkedTransaction("AR-PY", row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If MyLinkedTransaction("AR-PY", row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_AR_PY_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.AR_PY, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -584,7 +584,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_rf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' P5 = 1 marks the customer side of the shared refund procedure.
                                 ExecuteProcedue("AME_PRO_POST_REFUND_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", 1)
                                 MyLog(ModuleType.AR_RF, ActionType.POST, row.Cells("Entry No").Value)
@@ -596,7 +596,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ar_rf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' P4 = "AR-RF" tells the shared reversal procedure which refund
                                 ' table the entry belongs to.
                                 ExecuteProcedue("AME_PRO_POST_REFUND_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1, "P4", "AR-RF")
@@ -610,7 +610,7 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ar_rf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("pay refund", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_REFUND_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0, "P4", "AR-RF")
                                     MyLog(ModuleType.AR_RF, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -634,9 +634,9 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_tf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Transfers check stock both on post and on delete posted.
-                                If SysNegativeMsg("IC-TF", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("IC-TF", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_TF_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1)
                                 MyLog(ModuleType.IC_TF, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -647,7 +647,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_tf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_TF_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.IC_TF, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -659,8 +659,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ic_tf", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If SysNegativeMsg("IC-TF", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("inventory transfer", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If SysNegativeMsg("IC-TF", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_IC_TF_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.IC_TF, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -684,7 +684,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_iu", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Internal usage runs both stock checks in turn, first the
                                 ' item-negative function and then SysNegativeMsg, and either one
                                 ' can stop the batch.
@@ -692,11 +692,11 @@ Partial Public Class POST
                                 If ItemNegative <> "" Then
                                     Dim NEG() = ItemNegative.Split(";")
                                     If NEG(1) = "0" Then
-                                        MsgBox(NEG(0), MsgBoxStyle.Exclamation, AppMsg) : iheck = True : Exit For
-                                    ElseIf MsgBox(NEG(0) & "Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, AppMsg) = MsgBoxResult.No Then : iheck = True : Exit For
+                                        MsgBox(NEG(0), MsgBoxStyle.Exclamation, AppMsg) : Stopped = True : Exit For
+                                    ElseIf MsgBox(NEG(0) & "Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, AppMsg) = MsgBoxResult.No Then : Stopped = True : Exit For
                                     End If
                                 End If
-                                If SysNegativeMsg("IC-IU", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("IC-IU", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_IU_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1)
                                 MyLog(ModuleType.IC_IU, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -707,7 +707,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_iu", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_IU_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.IC_IU, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -719,7 +719,7 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ic_iu", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("internal usage", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                     ' Reversing internal usage runs only the period-lock check,
                                     ' with no stock or linked-document check.
                                     ExecuteProcedue("AME_PRO_POST_IC_IU_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
@@ -745,10 +745,10 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_icuom", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Unit-of-measure conversions check stock both on post and on
                                 ' delete posted.
-                                If SysNegativeMsg("IC-ICUOM", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("IC-ICUOM", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_ICUOM_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.IC_ICUOM, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -759,7 +759,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_icuom", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_ICUOM_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.IC_ICUOM, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -771,8 +771,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ic_icuom", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If SysNegativeMsg("IC-ICUOM", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("inventory convert uom", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If SysNegativeMsg("IC-ICUOM", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_IC_ICUOM_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.IC_ICUOM, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -796,10 +796,10 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_ip", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Production entries check stock both on post and on delete
                                 ' posted.
-                                If SysNegativeMsg("IC-IP", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("IC-IP", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_IP_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.IC_IP, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -810,7 +810,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_ip", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_IP_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.IC_IP, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -822,8 +822,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ic_ip", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If SysNegativeMsg("IC-IP", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("inventory production", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If SysNegativeMsg("IC-IP", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_IC_IP_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.IC_IP, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -847,9 +847,9 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_ia", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Adjustments check stock both on post and on delete posted.
-                                If SysNegativeMsg("IC-IA", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("IC-IA", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_IC_IA_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.IC_IA, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -860,7 +860,7 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_ic_ia", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' Adjustments are reversed or reposted through their own _2
                                 ' procedure, with P3 set to 1 here and 0 under delete posted.
                                 ExecuteProcedue("AME_PRO_POST_IC_IA_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
@@ -874,8 +874,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_ic_ia", "DATE(dat_date) AS `dat_date`", Nothing, {"var_id", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If SysNegativeMsg("IC-IA", row.Cells("Entry No").Value, "DELETEPOST") = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("inventory adjustment", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If SysNegativeMsg("IC-IA", row.Cells("Entry No").Value, "DELETEPOST") = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_IC_IA_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.IC_IA, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -901,10 +901,10 @@ Partial Public Class POST
                             ' cell is matched against that column.
                             Dim EntryPeriod As DataTable = GetTable("ame_gl_je", "DATE(dat_date) AS `dat_date`", Nothing, {"int_jid", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Open"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
                                 ' MyValidJournal runs for post, repost and delete posted alike,
                                 ' and a True result stops the batch before the procedure.
-                                If MyValidJournal(row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                If MyValidJournal(row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                 ' The journal post procedure takes only the entry and the user.
                                 ExecuteProcedue("AME_PRO_POST_GL_JE_1", "P1", row.Cells("Entry No").Value, "P2", UID)
                                 MyLog(ModuleType.GL_JE, ActionType.POST, row.Cells("Entry No").Value)
@@ -916,8 +916,8 @@ Partial Public Class POST
                         For Each row As DataGridViewRow In GRD
                             Dim EntryPeriod As DataTable = GetTable("ame_gl_je", "DATE(dat_date) AS `dat_date`", Nothing, {"int_jid", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                             If EntryPeriod.Rows.Count > 0 Then
-                                If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                If MyValidJournal(row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                If MyValidJournal(row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("AME_PRO_POST_GL_JE_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 1)
                                 MyLog(ModuleType.GL_JE, ActionType.REPOST, row.Cells("Entry No").Value)
                                 SM = True
@@ -929,8 +929,8 @@ Partial Public Class POST
                             For Each row As DataGridViewRow In GRD
                                 Dim EntryPeriod As DataTable = GetTable("ame_gl_je", "DATE(dat_date) AS `dat_date`", Nothing, {"int_jid", "=", row.Cells("Entry No").Value, "AND", "var_status", "=", "Posted"}, Nothing, Nothing)
                                 If EntryPeriod.Rows.Count > 0 Then
-                                    If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : iheck = True : Exit For : End If
-                                    If MyValidJournal(row.Cells("Entry No").Value) = True Then : iheck = True : Exit For : End If
+                                    If SysLockPeriod("journal entry", row.Cells("Entry No").Value, EntryPeriod(0)("dat_date")) = True Then : Stopped = True : Exit For : End If
+                                    If MyValidJournal(row.Cells("Entry No").Value) = True Then : Stopped = True : Exit For : End If
                                     ExecuteProcedue("AME_PRO_POST_GL_JE_2", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", 0)
                                     MyLog(ModuleType.GL_JE, ActionType.DELETE_POSTED, row.Cells("Entry No").Value)
                                     SM = True
@@ -959,7 +959,7 @@ Partial Public Class POST
                             If EntryPeriod.Rows.Count > 0 Then
                                 ' The stock check runs only on post; repost and delete posted of
                                 ' POS sales run no checks after the status lookup.
-                                If SysNegativeMsg("POS-AR-IN", row.Cells("Entry No").Value, "POST") = True Then : iheck = True : Exit For : End If
+                                If SysNegativeMsg("POS-AR-IN", row.Cells("Entry No").Value, "POST") = True Then : Stopped = True : Exit For : End If
                                 ExecuteProcedue("POS_PRO_POST_AR_IN_1", "P1", row.Cells("Entry No").Value, "P2", UID, "P3", -1, "P4", -1, "P5", -1, "P6", -1)
                                 MyLog(ModuleType.POS_AR_IN, ActionType.POST, row.Cells("Entry No").Value)
                                 SM = True
@@ -1051,7 +1051,7 @@ Partial Public Class POST
             End If
             ' After a stop, LoadSysPost runs so the list shows the rows changed before the stop,
             ' and no success message is given.
-            If iheck = True Then : LoadSysPost() : Exit Sub : End If
+            If Stopped = True Then : LoadSysPost() : Exit Sub : End If
             ' SM stays False when every checked row was skipped by its status filter, so nothing
             ' is shown and nothing is reloaded.
             If SM = True Then
