@@ -307,7 +307,6 @@ Partial Public Module CustomModule
     Sub ExecuteProcedue(ByVal ProName As String, ByVal ParamArray Params() As Object)
         Dim MyCon As New MySql.Data.MySqlClient.MySqlConnection(ConString)
         Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(ProName, MyCon)
-        Dim Adt As New MySql.Data.MySqlClient.MySqlDataAdapter(cmd)
         Try
             If MyCon.State = System.Data.ConnectionState.Closed Then MyCon.Open()
             cmd.CommandType = System.Data.CommandType.StoredProcedure

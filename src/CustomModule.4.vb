@@ -198,7 +198,7 @@ Partial Public Module CustomModule
         Dim LSS As List(Of List(Of String))
         Dim TMP_Da() As MySql.Data.MySqlClient.MySqlDataAdapter
         Dim LoopTo As Integer
-        Dim Uf1, Uf2 As Integer
+        Dim NameIdx, TypeIdx As Integer
 
         '@ GET THE MySqlDbType
         '@ AND DATATYPE
@@ -221,9 +221,9 @@ Partial Public Module CustomModule
             TMP_Da(Idx).InsertCommand = New MySql.Data.MySqlClient.MySqlCommand()
 
             '@ CONSTANTS FOR LOADING COLUMN NAME AND COLUMN TYPE IN LSS
-            Uf1 = ((((Idx * 2) + 2)) + Idx)
-            Uf2 = Idx * 3
-            TMP_Da(Idx).SelectCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & String.Join(",", LSS(Uf1)) & " FROM " & Tables(Idx), New MySql.Data.MySqlClient.MySqlConnection(ConString))
+            NameIdx = Idx * 3 + 2
+            TypeIdx = Idx * 3
+            TMP_Da(Idx).SelectCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT " & String.Join(",", LSS(NameIdx)) & " FROM " & Tables(Idx), New MySql.Data.MySqlClient.MySqlConnection(ConString))
 
             With TMP_Da(Idx).InsertCommand
                 '@ SET NEW CONNECTION
@@ -231,17 +231,17 @@ Partial Public Module CustomModule
                 '@ NO LIMIT OF TIME OUT
                 .CommandTimeout = 0
                 '@ SET INSERT SQL COMMAND
-                .CommandText = "INSERT INTO " & Tables(Idx) & "(" & String.Join(",", LSS(Uf1)) & ") VALUES (@" & String.Join(",@", LSS(Uf1)) & ")"
-                For Each ID As String In LSS(Uf1)
+                .CommandText = "INSERT INTO " & Tables(Idx) & "(" & String.Join(",", LSS(NameIdx)) & ") VALUES (@" & String.Join(",@", LSS(NameIdx)) & ")"
+                For Each ID As String In LSS(NameIdx)
                     Dim Parameter, DV As String
                     Parameter = "@" & ID
-                    DV = LSS(Uf1).Item(LSS(Uf1).IndexOf(ID))
+                    DV = LSS(NameIdx).Item(LSS(NameIdx).IndexOf(ID))
                     '@ GET THE DB TYPE
-                    '@ LSS(Uf2).IndexOf(ID) <- INDEX OF DB TYPE CORRESPOND TO COLUMN NAME LSS(Uf1)
-                    .Parameters.Add(Parameter, DbType(LSS(Uf2).Item(LSS(Uf1).IndexOf(ID))))
+                    '@ LSS(TypeIdx).IndexOf(ID) <- INDEX OF DB TYPE CORRESPOND TO COLUMN NAME LSS(NameIdx)
+                    .Parameters.Add(Parameter, DbType(LSS(TypeIdx).Item(LSS(NameIdx).IndexOf(ID))))
                     .Parameters.Item(Parameter).SourceColumn = DV
                     '@ ADD COLUMN NAME TO DATASET <DS>
-                    Ds.Tables(Idx).Columns.Add(DV, VBType(LSS(Uf2).Item(LSS(Uf1).IndexOf(ID))))
+                    Ds.Tables(Idx).Columns.Add(DV, VBType(LSS(TypeIdx).Item(LSS(NameIdx).IndexOf(ID))))
                 Next ID
             End With
             '@ END FOR INSERT STARTEGY DESIGN
@@ -257,8 +257,8 @@ Partial Public Module CustomModule
                 .Connection = New MySql.Data.MySqlClient.MySqlConnection(ConString)
                 '@ NO LIMIT OF TIME OUT
                 .CommandTimeout = 0
-                '@ FIND LSS(Uf1)
-                Dim LSC As List(Of String) = LSS(Uf1).ToList()
+                '@ FIND LSS(NameIdx)
+                Dim LSC As List(Of String) = LSS(NameIdx).ToList()
                 '@ INITIALIZE LSC TO SETTED FIELD NAME
                 Dim LSC2 As List(Of String) = New List(Of String)()
                 LSC.ForEach(Sub(ColumnName As String)
@@ -266,11 +266,11 @@ Partial Public Module CustomModule
                             End Sub)
                 '@ SET UPDATE SQL COMMAND
                 .CommandText = "UPDATE " & Tables(Idx) & " SET " & String.Join(",", LSC2) & (If(Cond.Length > 0, " WHERE " & Cond(Idx), ""))
-                For Each ID As String In LSS(Uf1)
+                For Each ID As String In LSS(NameIdx)
                     Dim Parameter, DV As String
                     Parameter = "@" & ID
-                    DV = LSS(Uf1).Item(LSS(Uf1).IndexOf(ID))
-                    .Parameters.Add(Parameter, DbType(LSS(Uf2).Item(LSS(Uf1).IndexOf(ID))))
+                    DV = LSS(NameIdx).Item(LSS(NameIdx).IndexOf(ID))
+                    .Parameters.Add(Parameter, DbType(LSS(TypeIdx).Item(LSS(NameIdx).IndexOf(ID))))
                     .Parameters.Item(Parameter).SourceColumn = DV
                 Next ID
             End With

@@ -235,7 +235,7 @@ Partial Public Module CustomModule
                                  "P1", P1.ToString, _
                                  "P2", P2).Tables(0)
 
-            dtVal.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XPANEL.dtVal)
+            dtVal.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf XPANEL.ShowValue)
 
         Catch ex As Exception
             Loading_Message(MSG_TYPE.ERR, MSG_KEY.ERR_EXC, ex.Message)
@@ -265,7 +265,7 @@ Partial Public Module CustomModule
                               "P1", P1.ToString).Tables(0)
             ' Rows flagged by datCheck are passed to chkData, which sets hasErr, the control and
             ' the field name. True is returned when a required field fails.
-            dt.Rows.Cast(Of DataRow).ToList.Where(Function(X) CBool(datCheck(X) = True)).ToList.ForEach(AddressOf chkPanel.chkData)
+            dt.Rows.Cast(Of DataRow).ToList.Where(Function(X) datCheck(X)).ToList.ForEach(AddressOf chkPanel.chkData)
 
             If chkPanel.hasErr = True Then
                 Loading_Message(MSG_TYPE.WAR, MSG_KEY.WAR_BLANK_OPT, chkPanel.constName)
@@ -286,7 +286,7 @@ Partial Public Module CustomModule
         Dim FP As FlowLayoutPanel = TP.Controls.Item("FP")
         ' Only panels whose TBL Tag is "SHOW" are reset (the panel Tag holds the field id). Every
         ' control in FP must be a Panel, or the cast throws.
-        FP.Controls.Cast(Of Panel).Where(Function(X) X.Controls.Item("TBL").Tag = "SHOW").ToList.ForEach(AddressOf ForEachVisibleTrue)
+        FP.Controls.Cast(Of Panel).Where(Function(X) X.Controls.Item("TBL").Tag = "SHOW").ToList.ForEach(AddressOf ClearFieldPanel)
     End Sub
 
     Public Sub SaveOptionField(ByVal TP As TabPage, _
@@ -340,7 +340,7 @@ Partial Public Module CustomModule
             Dim _FP As FlowLayoutPanel = TP.Controls.Item("FP")
             ' The panel Tag holds the field id. The value control sits at column 1, row 0 of TBL.
             ' Nothing is returned when the field is not found or an error occurs.
-            Dim _PN As Panel = _FP.Controls.Cast(Of Panel).Where(Function(x) CInt(x.Tag) = int_id).Select(Function(x) x).FirstOrDefault
+            Dim _PN As Panel = _FP.Controls.Cast(Of Panel).Where(Function(x) CInt(x.Tag) = int_id).FirstOrDefault
             If Not IsNothing(_PN) Then
                 Dim _TBL As MyTableLayoutPanel = _PN.Controls.Item("TBL")
                 _result = _TBL.GetControlFromPosition(1, 0)
@@ -357,7 +357,7 @@ Partial Public Module CustomModule
         Dim _result As String = ""
         Try
             Dim _FP As FlowLayoutPanel = TP.Controls.Item("FP")
-            Dim _PN As Panel = _FP.Controls.Cast(Of Panel).Where(Function(x) CInt(x.Tag) = int_id).Select(Function(x) x).FirstOrDefault
+            Dim _PN As Panel = _FP.Controls.Cast(Of Panel).Where(Function(x) CInt(x.Tag) = int_id).FirstOrDefault
             If Not IsNothing(_PN) Then
                 Dim _TBL As MyTableLayoutPanel = _PN.Controls.Item("TBL")
                 Select Case var_type
@@ -379,9 +379,7 @@ Partial Public Module CustomModule
     Public Function IsUnicode(ByVal input As Object) As Boolean
         ' A non-ASCII character counts as one byte in ASCII but two to four in UTF-8. "abc" gives
         ' 3 and 3, so False; "é" gives 1 and 2, so True.
-        Dim asciiBytesCount As Object = Encoding.ASCII.GetByteCount(input)
-        Dim unicodBytesCount As Object = Encoding.UTF8.GetByteCount(input)
-        Return asciiBytesCount <> unicodBytesCount
+        Return Encoding.ASCII.GetByteCount(input) <> Encoding.UTF8.GetByteCount(input)
     End Function
 
     Public Sub LoadOptionField(ByVal TP As TabPage, ByVal P1 As FIELD_FORM)

@@ -1,7 +1,6 @@
 Partial Public Module CustomModule
 
-#Region "sEASY files"
-    ' ''THE BUTOON
+#Region "MyCustomButton"
     Public Class MyCustomButton
         Inherits Button
         ''' <summary>

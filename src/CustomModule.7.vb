@@ -7,7 +7,7 @@ Imports System.Text
 Imports System.Threading
 
 Partial Public Module CustomModule
-#Region "Paths"
+#Region "Enums"
     Public Enum MSG_TYPE
         ERR
         INF
@@ -475,7 +475,7 @@ Public Class ClientSocket
             Dim so As New StateObject
             so.workSocket = clientSocket
             ' The buffer is 6144 bytes, which is 3072 UTF-16 characters per read.
-            clientSocket.BeginReceive(so.buffer, 0, 6144, SocketFlags.None, New AsyncCallback(AddressOf OnRecieve), so)
+            clientSocket.BeginReceive(so.buffer, 0, StateObject.BufferSize, SocketFlags.None, New AsyncCallback(AddressOf OnRecieve), so)
             Connected = True
         Catch ex As Exception
             Connected = False
@@ -531,7 +531,7 @@ Public Class ClientSocket
                     End If
                 Next
                 so.sb.Remove(0, start)
-                clientSocket.BeginReceive(so.buffer, 0, 6144, SocketFlags.None, New AsyncCallback(AddressOf OnRecieve), so)
+                clientSocket.BeginReceive(so.buffer, 0, StateObject.BufferSize, SocketFlags.None, New AsyncCallback(AddressOf OnRecieve), so)
             End If
         Catch ex As Exception
         End Try

@@ -490,7 +490,7 @@ Partial Public Module CustomModule
     Public Function GetChild(FrmName As String, Tag As String) As Form
         ' Appending "" turns a Nothing Tag into "", so an untagged window matches an empty Tag.
         ' Returns Nothing when no child matches.
-        Return CType(F, Form).MdiChildren.Cast(Of Form).ToList.Where(Function(x) x.GetType().Name() = FrmName And x.Tag & "" = Tag).FirstOrDefault
+        Return F.MdiChildren.Cast(Of Form).ToList.Where(Function(x) x.GetType().Name() = FrmName And x.Tag & "" = Tag).FirstOrDefault
     End Function
     Public Sub MdiForm(IP As String, Port As String, ComName As String)
         ' GridProperty and GetChild read F, so this must run before them.

@@ -27,7 +27,7 @@ Partial Public Module CustomModule
         Public FP As FlowLayoutPanel
         Public PN As Panel
 
-        Sub dtVal(ByVal r As DataRow)
+        Sub ShowValue(ByVal r As DataRow)
             PN = FP.Controls.Cast(Of Panel).Where(Function(x) x.Tag & "" = r("int_ofid") & "").FirstOrDefault
             If IsNothing(PN) Then Exit Sub
             Dim TBL As MyTableLayoutPanel = PN.Controls.Item("TBL")
@@ -67,7 +67,7 @@ Partial Public Module CustomModule
     End Class
 
     ''' <summary>Empties a field's editor and its name box.</summary>
-    Friend Sub ForEachVisibleTrue(ByVal p As Panel)
+    Friend Sub ClearFieldPanel(ByVal p As Panel)
         Dim TBL As MyTableLayoutPanel = p.Controls.Item("TBL")
         Dim c As Control = TBL.GetControlFromPosition(1, 0)
         If TypeOf c Is DateTimePicker Then CType(c, DateTimePicker).Value = Now Else c.Text = ""

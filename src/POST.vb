@@ -50,17 +50,17 @@ Partial Public Class POST
 							  "P7", D_T.Value.Date.ToString("yyyy-MM-dd")).Tables(0)
 			' Clone copies only the schema, and DataColumn.DataType can be changed only while the
 			' table holds no rows. This is why the copy is emptied before column 0 becomes Boolean
-			' and before any source row is handed to CR.G.
-			CR.od = DT.Clone
-			CR.od.Rows.Clear()
+			' and before any source row is handed to CR.AddRow.
+			CR.Table = DT.Clone
+			CR.Table.Rows.Clear()
 			' Column 0 becomes the Boolean column that the grid shows as a checkbox. Later steps
 			' read column 0 as Boolean, so it must stay first.
-			CR.od.Columns(0).DataType = GetType(Boolean)
-			DT.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf CR.G)
+			CR.Table.Columns(0).DataType = GetType(Boolean)
+			DT.Rows.Cast(Of DataRow).ToList.ForEach(AddressOf CR.AddRow)
 
 			' Clearing the source first detaches the previous table before the new one is bound.
 			DGV.DataSource = Nothing
-			DGV.DataSource = CR.od
+			DGV.DataSource = CR.Table
 			DGV.Columns(0).Name = ""
 			DGV.Columns(0).HeaderText = ""
 			DGV.Columns(0).Width = 40

@@ -1,10 +1,10 @@
 ''' <summary>
-''' Collects rows into od, whose columns the caller has set (POST makes column 0 Boolean first).
+''' Collects rows into Table, whose columns the caller has set (POST makes column 0 Boolean first).
 ''' </summary>
 Public Class cls_Combobox
-    Public od As DataTable
+    Public Table As DataTable
 
-    Public Sub G(ByVal R As DataRow)
-        od.Rows.Add(R.ItemArray)
+    Public Sub AddRow(ByVal R As DataRow)
+        Table.Rows.Add(R.ItemArray)
     End Sub
 End Class
