@@ -211,8 +211,8 @@ Public Class CustomDataGridView : Inherits DataGridView
             If Not IsNothing(Me.CurrentCell) Then
                 ' On the last visible column Tab goes through ProcessTabKey; elsewhere it moves
                 ' one cell right. (Mono's GetLastColumn finds no column by the Visible state.)
-                Dim LastColInSelectedCells As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Last.Index
-                If Me.CurrentCell.ColumnIndex = LastColInSelectedCells Then
+                Dim LastVisibleColumnIndex As Integer = Me.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Last.Index
+                If Me.CurrentCell.ColumnIndex = LastVisibleColumnIndex Then
                     ProcessTabKey(e.KeyData) : Return True
                 Else
                     ProcessRightKey(e.KeyData) : Return True
@@ -348,7 +348,7 @@ Public Class CustomDataGridView : Inherits DataGridView
                         ' throws while painting. The top is centred for a 16 px icon: a 23 px row
                         ' gives an offset of 3.5.
                         Using I As New System.Drawing.Icon(Application.StartupPath & "\File\IMG\MN.ico")
-                            e.Graphics.DrawIcon(I, CInt(e.RowBounds.Location.X), CInt(e.RowBounds.Location.Y + (e.RowBounds.Height - 16) / 2))
+                            e.Graphics.DrawIcon(I, e.RowBounds.Location.X, CInt(e.RowBounds.Location.Y + (e.RowBounds.Height - 16) / 2))
                         End Using
                     End If
                 End If

@@ -270,14 +270,14 @@ Partial Public Module CustomModule
     ''' procedure must return the total row count and the page number in table 0 and the page rows
     ''' in table 1.
     ''' </summary>
-    Public Sub Pagination_GridView(Dgv As CustomDataGridView, Txt As ToolStripTextBox, Lbl As ToolStripMenuItem, DoEvents As Integer, Optional Offset As Integer = 0)
+    Public Sub Pagination_GridView(Dgv As CustomDataGridView, Txt As ToolStripTextBox, Lbl As ToolStripMenuItem, PageMode As Integer, Optional Offset As Integer = 0)
         Try
             Dim totalrow As Integer
-            Dim ds As DataSet = GetProcedure(ProcedureName, "int_offset", Offset, "tin_count", DoEvents, "var_column", ColumnName)
+            Dim ds As DataSet = GetProcedure(ProcedureName, "int_offset", Offset, "tin_count", PageMode, "var_column", ColumnName)
             totalrow = ds.Tables(0)(0)(0)
             Dim nap As Integer = ds.Tables(0)(0)(1)
-            ' When DoEvents is 3, the page box keeps the text it already had.
-            If DoEvents <> 3 Then
+            ' When PageMode is 3, the page box keeps the text it already had.
+            If PageMode <> 3 Then
                 Txt.Text = CStr(nap)
             End If
             Dgv.Rows.Clear()

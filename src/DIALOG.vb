@@ -205,21 +205,21 @@ Public Class DIALOG
         End Try
     End Sub
 
-    Sub Refresh_Data(DoEvents As Integer, Optional Offset As Integer = 0)
+    Sub Refresh_Data(PageMode As Integer, Optional Offset As Integer = 0)
         Try
             Dim Col As Object() = Nothing
             Dim OriginalLength As Integer
-            Dim SqlParameter As Integer
+            Dim PairOffset As Integer
             Dim Position As Integer
 
             If C_RANGE.Visible Then
-                Col = {"int_offset", Offset, "tin_count", DoEvents, "var_column", C_SB.Text.Trim, "var_range", C_RANGE.Text.Trim, "dat_df", D_F.Value, "dat_dt", D_T.Value}
+                Col = {"int_offset", Offset, "tin_count", PageMode, "var_column", C_SB.Text.Trim, "var_range", C_RANGE.Text.Trim, "dat_df", D_F.Value, "dat_dt", D_T.Value}
                 ' OriginalLength must equal the number of entries in Col just above (six
                 ' name/value pairs here, three below), or the appended params would overwrite or
                 ' leave gaps.
                 OriginalLength = 12
             Else
-                Col = {"int_offset", Offset, "tin_count", DoEvents, "var_column", C_SB.Text.Trim}
+                Col = {"int_offset", Offset, "tin_count", PageMode, "var_column", C_SB.Text.Trim}
                 OriginalLength = 6
             End If
 
@@ -236,9 +236,9 @@ Public Class DIALOG
             ' "P1", value 1, "P2", value 2.
             Array.Resize(Col, Col.Length + Param.Count * 2)
             Param.ForEach(Sub(P)
-                              Col(OriginalLength + SqlParameter) = "P" & Position + 1
-                              Col(OriginalLength + SqlParameter + 1) = P
-                              SqlParameter += 2
+                              Col(OriginalLength + PairOffset) = "P" & Position + 1
+                              Col(OriginalLength + PairOffset + 1) = P
+                              PairOffset += 2
                               Position += 1
                           End Sub)
 
@@ -299,10 +299,10 @@ Public Class DIALOG
                 If TIN_R <= -1 Then : TIN_R = 0 : End If
             End If
 
-            Dim RowC As Integer = ResultSet.Tables(0).AsEnumerable.ElementAtOrDefault(0).Item(1)
+            Dim PageNo As Integer = ResultSet.Tables(0).AsEnumerable.ElementAtOrDefault(0).Item(1)
             ' The page buttons have already written the new page number into txtR. Only the other
             ' modes (1, 2 and 4) take the page value returned in table 0, column 1.
-            If DoEvents <> 3 Then : txtR.Text = RowC : End If
+            If PageMode <> 3 Then : txtR.Text = PageNo : End If
 
             dgv.DataSource = ResultSet.Tables(1)
             dgv.Columns.Cast(Of DataGridViewColumn).ToList.ForEach(Sub(c)
@@ -330,16 +330,16 @@ Public Class DIALOG
             If dgv.SelectedRows.Count > 0 Then
 
                 If dgv.SelectedRows(0).Index < dgv.RowCount - 1 Then
-                    ' d5 is half the visible rows. Scrolling happens only when the selection falls
-                    ' outside the middle band. The selected row is then placed about d5 rows below
-                    ' the top: with 20 rows visible, selecting row 35 puts row 25 at the top.
-                    Dim d5 As Integer = dgv.DisplayedRowCount(False) / 2
-                    If dgv.FirstDisplayedScrollingRowIndex + d5 <= dgv.SelectedRows(0).Index AndAlso _
-                        dgv.FirstDisplayedScrollingRowIndex + dgv.DisplayedRowCount(False) - d5 > dgv.SelectedRows(0).Index Then
+                    ' HalfVisible is half the visible rows. Scrolling happens only when the selection
+                    ' falls outside the middle band. The selected row is then placed about HalfVisible
+                    ' rows below the top: with 20 rows visible, selecting row 35 puts row 25 at the top.
+                    Dim HalfVisible As Integer = dgv.DisplayedRowCount(False) / 2
+                    If dgv.FirstDisplayedScrollingRowIndex + HalfVisible <= dgv.SelectedRows(0).Index AndAlso _
+                        dgv.FirstDisplayedScrollingRowIndex + dgv.DisplayedRowCount(False) - HalfVisible > dgv.SelectedRows(0).Index Then
                     Else
                         ' scroll
                         Dim idx = dgv.SelectedRows(0).Index
-                        idx = Math.Max(idx - d5, 0)
+                        idx = Math.Max(idx - HalfVisible, 0)
                         dgv.FirstDisplayedScrollingRowIndex = idx
                     End If
                 End If

@@ -132,8 +132,8 @@ Public Class GroupCheckBox
         FlowLayoutPanel1.Controls.Clear()
         ' Rows are grouped by value, so each distinct value is passed once, taking its display
         ' text from the first row of its group.
-        _list.Rows.Cast(Of DataRow)().GroupBy(Function(r) r(ValueIndex).ToString()).ToList().ForEach(Sub(ctl)
-                                                                                                         Add(ctl(0)(ValueIndex).ToString(), ctl(0)(DisplayIndex).ToString())
+        _list.Rows.Cast(Of DataRow)().GroupBy(Function(r) r(ValueIndex).ToString()).ToList().ForEach(Sub(grp)
+                                                                                                         Add(grp(0)(ValueIndex).ToString(), grp(0)(DisplayIndex).ToString())
                                                                                                      End Sub)
     End Sub
     ''' <summary>
@@ -154,8 +154,7 @@ Public Class GroupCheckBox
     ''' both value and text.
     ''' </summary>
     Private Sub CheckBox_CheckedChanged(sender As Object, e As EventArgs)
-        Dim CheckBox As CheckBox = New CheckBox
-        CheckBox = DirectCast(sender, CheckBox)
+        Dim CheckBox As CheckBox = DirectCast(sender, CheckBox)
         If CheckBox.Checked = True Then
             _listChecked.Rows.Add(CheckBox.Name, CheckBox.Text)
         Else
@@ -166,13 +165,11 @@ Public Class GroupCheckBox
         RaiseEvent ItemCheckChange(sender, e)
     End Sub
     Private Sub CheckBox_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim CheckBox As CheckBox = New CheckBox
-        CheckBox = DirectCast(sender, CheckBox)
+        Dim CheckBox As CheckBox = DirectCast(sender, CheckBox)
         CheckBox.BackColor = _FocusColorItem
     End Sub
     Private Sub CheckBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim CheckBox As CheckBox = New CheckBox
-        CheckBox = DirectCast(sender, CheckBox)
+        Dim CheckBox As CheckBox = DirectCast(sender, CheckBox)
         CheckBox.BackColor = _BackColorItem
     End Sub
     Public Sub Add(value As String, display As String)

@@ -61,7 +61,7 @@ Imports System.ComponentModel
             Me.MyPanel11.Curvature = value
         End Set
     End Property
-    Private Sub pbLeft_Click(sender As Object, e As EventArgs) Handles MyPanel11.Click, pb.Click, MyPanel11.DoubleClick, pb.DoubleClick
+    Private Sub MyPanel11_Click(sender As Object, e As EventArgs) Handles MyPanel11.Click, pb.Click, MyPanel11.DoubleClick, pb.DoubleClick
         RaiseEvent Click_Menu(Me, e)
     End Sub
 

@@ -87,7 +87,7 @@ Imports System.Drawing.Drawing2D
     ''' <summary>
     ''' Click and DoubleClick both raise Click_Menu, so a quick double press raises it twice.
     ''' </summary>
-    Private Sub pbLeft_Click(sender As Object, e As EventArgs) Handles MyPanel11.Click, lbl.Click, MyPanel11.DoubleClick, lbl.DoubleClick
+    Private Sub MyPanel11_Click(sender As Object, e As EventArgs) Handles MyPanel11.Click, lbl.Click, MyPanel11.DoubleClick, lbl.DoubleClick
         RaiseEvent Click_Menu(Me, e)
     End Sub
 
@@ -95,11 +95,11 @@ Imports System.Drawing.Drawing2D
     ''' <summary>
     ''' The panel colour changes only when the press lands on the label.
     ''' </summary>
-    Private Sub pb_MouseDown(sender As Object, e As MouseEventArgs) Handles lbl.MouseDown
+    Private Sub lbl_MouseDown(sender As Object, e As MouseEventArgs) Handles lbl.MouseDown
         Me.MyPanel11.BackColor = _BackColor_Selected
     End Sub
 
-    Private Sub pb_MouseUp(sender As Object, e As MouseEventArgs) Handles lbl.MouseUp
+    Private Sub lbl_MouseUp(sender As Object, e As MouseEventArgs) Handles lbl.MouseUp
         Me.MyPanel11.BackColor = Me._BackColor
     End Sub
 End Class

@@ -119,8 +119,7 @@ Public Class MyTree
             b.Cursor = Cursors.Hand
             ' ITEM_HEIGHT is read only here, so changing it later leaves existing rows as they
             ' are.
-            Dim T As New RowStyle(SizeType.Absolute, _ITEM_HEIGHT)
-            TBL.RowStyles.Add(T)
+            TBL.RowStyles.Add(New RowStyle(SizeType.Absolute, _ITEM_HEIGHT))
             TBL.Controls.Add(b, 0, TBL.RowCount - 1)
             TBL.RowCount += 1
             If b.Name = "OW" Then

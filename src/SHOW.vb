@@ -67,8 +67,7 @@ Public Class SHOW
                     IndexOffset = 6
                 End If
 
-                Dim x = Me.ProcedureName
-                Select Case x
+                Select Case Me.ProcedureName
                     Case "AME_PRO_DIALOG_MT_ITE", "AME_PRO_DIALOG_MT_ITE_FA", "AME_PRO_DIALOG_MT_EMP"
                         ' This adds to the caller's own list, so the count becomes 3 and a later
                         ' refresh won't add it again.
@@ -102,9 +101,7 @@ Public Class SHOW
                 Select Case Me.ProcedureName
                     Case "AME_PRO_DIALOG_MT_ITE", "AME_PRO_DIALOG_MT_ITE_FA", "AME_PRO_DIALOG_MT_EMP", "AME_PRO_DIALOG_MT_VEN", "AME_PRO_DIALOG_MT_CUS"
 
-                        Dim a = Pro_ProcedureName
-
-                        Select Case a
+                        Select Case Pro_ProcedureName
                             Case "AME_PRO_DIALOG_MT_ITE", "AME_PRO_DIALOG_MT_ITE_FA"
                                 ImageType = "MT_ITE"
                             Case "AME_PRO_DIALOG_MT_EMP"

@@ -102,13 +102,13 @@ Public Class ctrMenuDetail
     ''' Every part shares this handler, so moving the mouse between parts fires leave and enter in
     ''' turn. Both must fully reset the look.
     ''' </summary>
-    Private Sub ctrTreeItem_MouseLeave(sender As Object, e As EventArgs) Handles Panel1.MouseLeave, lbl.MouseLeave, pb.MouseLeave, Me.MouseLeave
+    Private Sub ctrMenuDetail_MouseLeave(sender As Object, e As EventArgs) Handles Panel1.MouseLeave, lbl.MouseLeave, pb.MouseLeave, Me.MouseLeave
         Me.BackColor = _Normalcolor
         lbl.ForeColor = _Textcolor
         pb.Image = _IMG
     End Sub
 
-    Private Sub ctrTreeItem_MouseEnter(sender As Object, e As EventArgs) Handles Panel1.MouseEnter, lbl.MouseEnter, pb.MouseEnter, Me.MouseEnter
+    Private Sub ctrMenuDetail_MouseEnter(sender As Object, e As EventArgs) Handles Panel1.MouseEnter, lbl.MouseEnter, pb.MouseEnter, Me.MouseEnter
         Me.BackColor = _OnHovercolor
         lbl.ForeColor = _OnHoverTextColor
         ' Without a hover image, the normal image stays shown.

@@ -12,9 +12,9 @@ Namespace Controls
         ''' </summary>
         Private Class Colors
             Public Shared Background As Color = Color.White
-            Public Shared Border As Color = System.Drawing.Color.FromArgb(CType(CType(151, Byte), Integer), CType(CType(151, Byte), Integer), CType(CType(151, Byte), Integer))
+            Public Shared Border As Color = System.Drawing.Color.FromArgb(151, 151, 151)
             Public Shared Text As Color = Color.Black
-            Public Shared SelectedText As Color = Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(204, Byte), Integer))
+            Public Shared SelectedText As Color = Color.FromArgb(0, 102, 204)
             Public Shared HoveringMonthBorder As Color = Color.FromArgb(185, 215, 252)
             Public Shared HoveringMonthBackgroundTop As Color = Color.FromArgb(253, 254, 255)
             Public Shared HoveringMonthBackgroundBottom As Color = Color.FromArgb(243, 248, 255)

@@ -201,7 +201,7 @@ Public Class MonthPicker
     ''' <summary>
     ''' monthIndex is 0-based.
     ''' </summary>
-    Friend Function [GetDisplayMonthName](monthIndex As Integer) As String
+    Friend Function GetDisplayMonthName(monthIndex As Integer) As String
         If Me.MonthDisplay = MonthDisplays.Fullname Then
             Return Me.GetFullMonthName(monthIndex)
         End If
