@@ -95,10 +95,10 @@ Imports System.Runtime.Serialization.Formatters.Binary
         Finally
             ReadFromBinary.Close()
         End Try
-        Dim asmp As List(Of AMEConnection) = TryCast(obj, List(Of AMEConnection))
+        Dim Connections As List(Of AMEConnection) = TryCast(obj, List(Of AMEConnection))
 
         Dim AMEsec As New AMESecurity
-        asmp.ForEach(Sub(C As AMEConnection)
+        Connections.ForEach(Sub(C As AMEConnection)
                          C.SET_P1 = C.SET_P1
                          C.SET_P2 = AMEsec.MyDec(C.SET_P2)
                          C.SET_P3 = AMEsec.MyDec(C.SET_P3)
@@ -108,7 +108,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
                          C.SET_P7 = AMEsec.MyDec(C.SET_P7)
                      End Sub)
 
-        Return asmp
+        Return Connections
 
     End Function
 
@@ -120,9 +120,9 @@ Imports System.Runtime.Serialization.Formatters.Binary
 
         DT.Rows.Cast(Of DataRow).ToList().ForEach(Sub(r As DataRow)
 
-                                                      Dim asmp As New AMEConnection(CBool(r(0)), AMEsec.MyEnc(CStr(r(1))), AMEsec.MyEnc(CStr(r(2))), AMEsec.MyEnc(CStr(r(3))), AMEsec.MyEnc(CStr(r(4))), AMEsec.MyEnc(CStr(r(5))), AMEsec.MyEnc(CStr(r(6))))
+                                                      Dim Connection As New AMEConnection(CBool(r(0)), AMEsec.MyEnc(CStr(r(1))), AMEsec.MyEnc(CStr(r(2))), AMEsec.MyEnc(CStr(r(3))), AMEsec.MyEnc(CStr(r(4))), AMEsec.MyEnc(CStr(r(5))), AMEsec.MyEnc(CStr(r(6))))
 
-                                                      List.Add(asmp)
+                                                      List.Add(Connection)
 
                                                   End Sub)
         Dim WriteToBinary As New FileStream(Application.StartupPath & "\AMEConnection.bin", FileMode.OpenOrCreate)

@@ -38,25 +38,24 @@ Public Class AMEHardware
     Public Function GetVolumeSerial(Optional strDriveLetter As String = "C") As String
         Dim os = New ManagementObject(String.Format("win32_logicaldisk.deviceid=""{0}:""", strDriveLetter))
         os.[Get]()
-        Dim serial = os("VolumeSerialNumber").ToString()
-        Return serial
+        Return os("VolumeSerialNumber").ToString()
     End Function
 
     Public Function GetDriveSerialNumber() As String
         Dim objFSO As Object
         Dim objDrive As Object
-        Dim strSerialNumber As Integer
+        Dim SerialNumber As Integer
         objFSO = CreateObject("Scripting.FileSystemObject")
         objDrive = objFSO.GetDrive(System.IO.Path.GetPathRoot(Environment.SystemDirectory & "/"))
         With objDrive
             If .IsReady Then
-                strSerialNumber = .SerialNumber
+                SerialNumber = .SerialNumber
             Else
-                strSerialNumber = -1
+                SerialNumber = -1
             End If
         End With
 
-        Return strSerialNumber.ToString("X2")
+        Return SerialNumber.ToString("X2")
     End Function
 
     Public Function GetMotherBoardID() As String

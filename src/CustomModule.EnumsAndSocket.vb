@@ -257,7 +257,7 @@ Partial Public Module CustomModule
 
 End Module
 
-#Region "SetFieldLocation"
+#Region "Optional field rows"
 
 Partial Public Module CustomModule
     Partial Friend Class FieldForm

@@ -1,5 +1,5 @@
 -- The database of the program: every table, view, procedure and function the code names, with the
--- settings rows the jobs need. Run on a fresh server: mysql -uroot -h127.0.0.1 < src/lab_ame.sql
+-- settings rows the screens need. Run on a fresh server: mysql -uroot -h127.0.0.1 < src/lab_ame.sql
 DROP DATABASE IF EXISTS lab_ame;
 CREATE DATABASE lab_ame CHARACTER SET utf8mb4;
 USE lab_ame;
