@@ -2,7 +2,7 @@ Imports CustomClass.IE
 Imports CustomClass.MT
 
 ''' <summary>
-''' The journal entry's jobs that run through the sibling modules' stand-ins: print, export/import
+''' The journal entry's functions that run through the sibling modules' stand-ins: print, export/import
 ''' and attachments.
 ''' </summary>
 Public Class SiblingTests
