@@ -275,10 +275,10 @@ Partial Public Module CustomModule
             Dim totalrow As Integer
             Dim ds As DataSet = GetProcedure(ProcedureName, "int_offset", Offset, "tin_count", PageMode, "var_column", ColumnName)
             totalrow = ds.Tables(0)(0)(0)
-            Dim nap As Integer = ds.Tables(0)(0)(1)
+            Dim PageNo As Integer = ds.Tables(0)(0)(1)
             ' When PageMode is 3, the page box keeps the text it already had.
             If PageMode <> 3 Then
-                Txt.Text = CStr(nap)
+                Txt.Text = CStr(PageNo)
             End If
             Dgv.Rows.Clear()
             ds.Tables(1).Rows.Cast(Of DataRow).ToList.ForEach(Sub(dr)

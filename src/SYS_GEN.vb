@@ -14,9 +14,9 @@ Public Class SYS_GEN
     End Sub
 
     Sub Load_Data()
-        Dim ot As DataTable
+        Dim Orders As DataTable
 
-        Dim dt_ As DataTable = CustomModule.GetProcedure("AME_PRO_DIALOG_ORDER", _
+        Dim dt As DataTable = CustomModule.GetProcedure("AME_PRO_DIALOG_ORDER", _
                                                          "var_column", "", _
                                                          "var_range", C_RANGE.Text.Trim, _
                                                          "dat_df", D_F.Value, _
@@ -26,13 +26,13 @@ Public Class SYS_GEN
 
         ' Clone copies only the schema, so the first column's type can still be changed to Boolean
         ' before any rows exist; the grid then shows that column as check boxes.
-        ot = dt_.Clone
-        ot.Clear()
-        ot.Columns(0).DataType = GetType(Boolean)
+        Orders = dt.Clone
+        Orders.Clear()
+        Orders.Columns(0).DataType = GetType(Boolean)
         ' ImportRow converts each first-column value to Boolean, so the procedure's first column
         ' must hold values that convert to a Boolean.
-        dt_.Rows.Cast(Of DataRow).ToList.ForEach(Sub(r) ot.ImportRow(r))
-        DGV.DataSource = ot
+        dt.Rows.Cast(Of DataRow).ToList.ForEach(Sub(r) Orders.ImportRow(r))
+        DGV.DataSource = Orders
         DGV.Rows.Cast(Of DataGridViewRow).ToList.ForEach(Sub(r)
                                                              ' Contains compares with Equals on Object, so ids
                                                              ' passed in must have the same type as column 1
@@ -42,7 +42,7 @@ Public Class SYS_GEN
 
         ' Only the tick column stays editable; every data column is read-only.
         DGV.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Index > 0).ToList.ForEach(Sub(c) c.ReadOnly = True)
-        ot.Columns.Cast(Of DataColumn).ToList.ForEach(Sub(c)
+        Orders.Columns.Cast(Of DataColumn).ToList.ForEach(Sub(c)
                                                           Select Case c.DataType
                                                               Case GetType(DateTime)
                                                                   DGV.Columns(c.ColumnName).DefaultCellStyle.Format = "dd-MMM-yyyy"
